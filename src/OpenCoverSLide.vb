@@ -1,0 +1,4 @@
+Partial Public Class OpenCoverSLide
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class PcLinkFORM
+    Inherits System.Windows.Forms.Form
+
+End Class
