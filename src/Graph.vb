@@ -166,7 +166,7 @@ Public Class Graph
     ''' <summary>
     ''' MulFactor is stored before the range check, so it changes even when Value is rejected.
     ''' </summary>
-    Property YMaxVisualD(ByVal multiplyfactor As Double) As Double
+    Default Property YMaxVisualD(ByVal multiplyfactor As Double) As Double
         Get
             Return _ymaxVisualD
         End Get

@@ -26,3 +26,8 @@ Public Class LambdaEditPcLinkFORM
 
     End Sub
 End Class
+
+' The wavelength dialog of PcPlugForm and CalorimetroForm: the same buttons and event.
+Public Class LambdaEditSTRUCT
+    Inherits LambdaEditPcLinkFORM
+End Class

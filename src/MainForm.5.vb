@@ -599,6 +599,7 @@ Partial Public Class MainForm
 
 #Region "PUBLIC EVENTS"
 
+    Public Delegate Sub Delegate_NoParams()
     Public Delegate Sub AreaDensityEventHandler(ByVal ActiveMdi As Form, ByVal Activate As Boolean)
     Public Delegate Sub CalDueCHBX_ChangedEventHandler(ByVal ActiveMdi As Form)
     Public Delegate Sub ChangeDisplayModeEventHandler(ByVal ActiveMdi As Form, ByVal DisplayMode As Integer)
@@ -625,6 +626,14 @@ Partial Public Class MainForm
     Public Delegate Sub ZeroADCEventHandler(ByVal ActiveMdi As Form)
 
 #End Region
+
+    ' The display modes, numbered as the device windows' DISPLAY_MODE values.
+    Public Enum DisplayMode
+        NUMBER = 1
+        TREND = 2
+        NEEDLE = 3
+        BARS = 4
+    End Enum
 
     Public Structure DevicesStruct
         Public Index As Integer

@@ -2,6 +2,7 @@ Public Class StatisticsCTRL
 
 
 #Region "DECLARATIONS"
+    Private Delegate Sub InvokeWithNoArguments()
     ''' <summary>
     ''' These values are compared directly against the integer MeasureMode.
     ''' </summary>

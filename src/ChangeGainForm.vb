@@ -1,0 +1,3 @@
+' Notice shown while the measuring range changes.
+Public Class ChangeGainForm
+End Class

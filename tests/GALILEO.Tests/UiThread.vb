@@ -1,0 +1,77 @@
+Imports System.Threading
+
+''' <summary>Runs a form with Application.Run on its own STA thread (needs an X display, e.g. Xvfb).
+''' Tests call into it with Run, wait with WaitFor, and end it with Dispose (Using).</summary>
+Public NotInheritable Class UiThread
+    Implements IDisposable
+    Public Property Form As Form
+    Private ReadOnly _thread As Thread
+    Private ReadOnly _shown As New ManualResetEventSlim()
+    Private _error As Exception
+
+    ''' <summary>create runs on the UI thread; returns once the form is shown.</summary>
+    Public Sub New(create As Func(Of Form), Optional timeoutMs As Integer = 20000)
+        _thread = New Thread(
+            Sub()
+                Try
+                    AddHandler Application.ThreadException, Sub(s, e) _error = If(_error, e.Exception)
+                    Form = create()
+                    AddHandler Form.Shown, Sub() _shown.Set()
+                    Application.Run(Form)
+                Catch ex As Exception
+                    _error = If(_error, ex)
+                Finally
+                    _shown.Set()
+                End Try
+            End Sub) With {.IsBackground = True, .Name = "UiThread"}
+        _thread.SetApartmentState(ApartmentState.STA)
+        _thread.Start()
+        If Not _shown.Wait(timeoutMs) Then Throw New TimeoutException("form was not shown")
+        Check()
+    End Sub
+
+    ''' <summary>Throws what the UI thread caught (an event handler's exception ends Application.Run under Mono).</summary>
+    Public Sub Check()
+        If _error IsNot Nothing Then Throw New Exception("UI thread failed: " & _error.Message, _error)
+    End Sub
+
+    Public Function Run(Of T)(f As Func(Of T)) As T
+        Check()
+        Return CType(Form.Invoke(f), T)
+    End Function
+
+    Public Sub Run(a As Action)
+        Check()
+        Form.Invoke(a)
+    End Sub
+
+    ''' <summary>A control of the form by Name, Friend ones too (designer fields are Friend).</summary>
+    Public Function Find(Of T As Control)(name As String) As T
+        Return Run(Function() DirectCast(Form.Controls.Find(name, True).Single(), T))
+    End Function
+
+    Public Sub WaitFor(condition As Func(Of Boolean), Optional timeoutMs As Integer = 10000)
+        Dim sw = Stopwatch.StartNew()
+        Do Until Run(condition)
+            If sw.ElapsedMilliseconds > timeoutMs Then Throw New TimeoutException("condition not met in " & timeoutMs & " ms")
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso Not Form.IsDisposed Then
+            Try
+                Form.BeginInvoke(New Action(Sub()
+                                                Try
+                                                    Form.Close()
+                                                Finally
+                                                    Application.ExitThread()
+                                                End Try
+                                            End Sub))
+            Catch ex As InvalidOperationException
+            End Try
+        End If
+        If Not _thread.Join(10000) Then Throw New TimeoutException("UI thread did not end")
+        Check()
+    End Sub
+End Class
