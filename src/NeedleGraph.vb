@@ -35,7 +35,7 @@ Public Class NeedleGraph
         End Set
     End Property
 
-    Default Public Property NeedleValue(ByVal MulFactor As Integer) As Double
+    Default Public Property Item(ByVal MulFactor As Integer) As Double
         Get
             Return _needlevalue
         End Get
