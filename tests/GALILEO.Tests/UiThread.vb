@@ -58,6 +58,38 @@ Public NotInheritable Class UiThread
         Loop
     End Sub
 
+    ''' <summary>Waits for a modal dialog on the form's thread (MessageBox, SaveFileDialog ...) and answers
+    ''' it: types fileName into a file dialog and accepts it, or clicks the button whose text starts with
+    ''' button, or closes it. Returns the dialog's title and the texts of its labels.</summary>
+    Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000) As String
+        Dim found As Form = Nothing
+        WaitFor(Function()
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                    Return found IsNot Nothing
+                End Function, timeoutMs)
+        Return Run(Function()
+                       Dim all As New List(Of Control)
+                       Dim walk As Action(Of Control) = Nothing
+                       walk = Sub(c)
+                                  all.Add(c)
+                                  For Each k As Control In c.Controls : walk(k) : Next
+                              End Sub
+                       walk(found)
+                       Dim message = found.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                       Dim text = found.Text & ": " & If(message IsNot Nothing, CStr(message.GetValue(found)), String.Join(" ", all.Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text)))
+                       If fileName IsNot Nothing Then
+                           all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                           button = If(button, If(all.OfType(Of Button)().Any(Function(b) b.Text = "Save"), "Save", "Open"))
+                       End If
+                       If button IsNot Nothing Then
+                           all.OfType(Of Button)().First(Function(b) b.Text.StartsWith(button)).PerformClick()
+                       Else
+                           found.Close()
+                       End If
+                       Return text
+                   End Function)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso Not Form.IsDisposed Then
             Try
