@@ -78,3 +78,26 @@ Namespace My
         End Sub
     End Class
 End Namespace
+
+Namespace My
+
+    Partial Friend NotInheritable Class MySettings
+
+        ' Mono's ApplicationSettingsBase keeps SettingsKey to itself; the provider reads it from the
+        ' context, so it is handed on before every load and save.
+        Default Public Overrides Property Item(propertyName As String) As Object
+            Get
+                Context("SettingsKey") = SettingsKey
+                Return MyBase.Item(propertyName)
+            End Get
+            Set(value As Object)
+                MyBase.Item(propertyName) = value
+            End Set
+        End Property
+
+        Public Overrides Sub Save()
+            Context("SettingsKey") = SettingsKey
+            MyBase.Save()
+        End Sub
+    End Class
+End Namespace

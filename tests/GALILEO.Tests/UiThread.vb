@@ -90,6 +90,19 @@ Public NotInheritable Class UiThread
                    End Function)
     End Function
 
+    ''' <summary>Raises a control's protected On... method as the user's input would (e.g. "OnDoubleClick",
+    ''' "OnLostFocus", or "OnKeyPress" with a KeyPressEventArgs). Call it on the form's thread.</summary>
+    Public Shared Sub Fire(control As Control, method As String, Optional args As EventArgs = Nothing)
+        Dim m = GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        m.Invoke(control, {If(args, EventArgs.Empty)})
+    End Sub
+
+    ''' <summary>Types text into a text box and presses Enter, as the user does.</summary>
+    Public Shared Sub TypeEnter(box As TextBox, text As String)
+        box.Text = text
+        Fire(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso Not Form.IsDisposed Then
             Try
