@@ -103,7 +103,7 @@ Partial Public Class MainForm
         'check for additioanl updates
         ActualVersion = Me.ProductVersion
 
-        Dim URL As String = "https://updates.example/Version.txt"
+        Dim URL As String = My.Settings.UpdateServer & "/Version.txt"
         Try
             LatestVersion = wClient.DownloadString(URL)
         Catch ex As Exception
@@ -145,7 +145,7 @@ Partial Public Class MainForm
         Dim ActualVersion As String
         'check for additioanl updates
         ActualVersion = Me.ProductVersion
-        Dim URL As String = "https://updates.example/Version.txt"
+        Dim URL As String = My.Settings.UpdateServer & "/Version.txt"
         Try
             LatestVersion = wClient.DownloadString(URL)
         Catch ex As Exception

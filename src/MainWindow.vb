@@ -516,7 +516,7 @@ Public Class MainWindow
 
         ActualVersion = Me.ProductVersion
 
-        Dim myFile As String = "https://updates.example/Version.txt"
+        Dim myFile As String = My.Settings.UpdateServer & "/Version.txt"
 
         '--------------------------------------------------------------
         Try
@@ -577,7 +577,7 @@ Public Class MainWindow
 
         Dim CurrentVersion As String = Me.ProductVersion
 
-        Dim myFile As String = "https://updates.example/Version.txt"
+        Dim myFile As String = My.Settings.UpdateServer & "/Version.txt"
 
         '--------------------------------------------------------------
         Try

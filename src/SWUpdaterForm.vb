@@ -27,7 +27,7 @@ Public Class SWUpdaterForm
                 FileToDownload = Me.SaveFileDialog1.FileName
 
                 ' check in the cloud if a newer version is available
-                Dim url As String = "https://updates.example/latest/File.txt?dl=1"
+                Dim url As String = My.Settings.UpdateServer & "/latest/File.txt?dl=1"
 
                 Try
                     ' gets the latest version in the cloud

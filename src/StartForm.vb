@@ -1462,7 +1462,7 @@ Public Class StartForm
 
         Dim client As New System.Net.WebClient
         ActualVersion = Me.ProductVersion
-        Dim link As String = "https://updates.example/Version.txt"
+        Dim link As String = My.Settings.UpdateServer & "/Version.txt"
 
         Try
             ' DownloadString blocks the calling thread until a reply or a failure. From

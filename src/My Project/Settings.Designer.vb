@@ -524,6 +524,15 @@ Namespace My
                 Me("FixedLambda4") = value
             End Set
         End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example")> _
+        Public Property UpdateServer() As String
+            Get
+                Return CType(Me("UpdateServer"), String)
+            End Get
+            Set(value As String)
+                Me("UpdateServer") = value
+            End Set
+        End Property
     End Class
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _

@@ -9,8 +9,37 @@ Public NotInheritable Class UiThread
     Private ReadOnly _shown As New ManualResetEventSlim()
     Private _error As Exception
 
+    ' Mono's WinForms posts async completions (WebClient, BackgroundWorker ...) to the process's first
+    ' UI thread, as the program's start form is. That thread stays for the whole test run; a form that
+    ' needs those completions runs on it (onFirstThread).
+    Private Shared First As Control
+
+    Private Shared Sub StartFirstThread()
+        SyncLock GetType(UiThread)
+            If First IsNot Nothing Then Return
+            Dim ready As New ManualResetEventSlim()
+            Dim t As New Thread(Sub()
+                                    First = New Control()
+                                    First.CreateControl()
+                                    ready.Set()
+                                    Application.Run()
+                                End Sub) With {.IsBackground = True, .Name = "FirstUiThread"}
+            t.SetApartmentState(ApartmentState.STA)
+            t.Start()
+            ready.Wait()
+        End SyncLock
+    End Sub
+
     ''' <summary>create runs on the UI thread; returns once the form is shown.</summary>
-    Public Sub New(create As Func(Of Form), Optional timeoutMs As Integer = 20000)
+    Public Sub New(create As Func(Of Form), Optional timeoutMs As Integer = 20000, Optional onFirstThread As Boolean = False)
+        StartFirstThread()
+        If onFirstThread Then
+            First.Invoke(New Action(Sub()
+                                        Form = create()
+                                        Form.Show()
+                                    End Sub))
+            Return
+        End If
         _thread = New Thread(
             Sub()
                 Try
@@ -64,7 +93,7 @@ Public NotInheritable Class UiThread
     Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000) As String
         Dim found As Form = Nothing
         WaitFor(Function()
-                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired)
                     Return found IsNot Nothing
                 End Function, timeoutMs)
         Return Run(Function()
@@ -104,6 +133,11 @@ Public NotInheritable Class UiThread
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If _thread Is Nothing Then
+            If Not Form.IsDisposed Then Run(Sub() Form.Close())
+            Check()
+            Return
+        End If
         If Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso Not Form.IsDisposed Then
             Try
                 Form.BeginInvoke(New Action(Sub()
