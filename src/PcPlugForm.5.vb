@@ -500,7 +500,7 @@ Partial Public Class PcPlugForm
             StatMinTXT.Enabled = False
             StatSecTXT.Enabled = False
 
-            If StatMode <> eStatMode.StatRepeated Then
+            If StatMode <> StatisticsCTRL.STATMODE.REPEATED Then
 
                 StatModeCMB.SelectedIndex = 1
 

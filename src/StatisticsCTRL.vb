@@ -14,7 +14,7 @@ Public Class StatisticsCTRL
     ''' <summary>
     ''' These values are compared directly against the integer StatisticMode.
     ''' </summary>
-    Private Enum STATMODE
+    Public Enum STATMODE
         OFF = 0
         CONTINUOS = 1
         REPEATED = 2
