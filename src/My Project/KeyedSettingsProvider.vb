@@ -77,4 +77,26 @@ Namespace My
             root.Save(file)
         End Sub
     End Class
+
+    ''' <summary>
+    ''' Mono's ApplicationSettingsBase keeps SettingsKey to itself and never puts it in Context, where
+    ''' the provider looks for it; it is handed on here before values are read or saved.
+    ''' </summary>
+    Partial Friend NotInheritable Class MySettings
+        Default Public Overrides Property Item(propertyName As String) As Object
+            Get
+                Context("SettingsKey") = SettingsKey
+                Return MyBase.Item(propertyName)
+            End Get
+            Set(value As Object)
+                Context("SettingsKey") = SettingsKey
+                MyBase.Item(propertyName) = value
+            End Set
+        End Property
+
+        Public Overrides Sub Save()
+            Context("SettingsKey") = SettingsKey
+            MyBase.Save()
+        End Sub
+    End Class
 End Namespace
