@@ -137,273 +137,330 @@ Public Class PcPlugFormTests
                             End Sub))
     End Sub
 
+    ''' <summary>
+    ''' Opens the window, runs the test on it and closes it. A failure may leave a dialog open, so
+    ''' the window can't close: the failure is reported, not that.
+    ''' </summary>
+    Private Shared Sub WithWindow(b As Bench, body As Action(Of UiThread))
+        Dim ui = b.Open()
+        Try
+            body(ui)
+        Catch
+            Try
+                ui.Dispose()
+            Catch ex As TimeoutException
+            End Try
+            Throw
+        End Try
+        ui.Dispose()
+    End Sub
+
     ' ---- one test per job ----
 
     <Fact> Public Sub D1_LiveNumberTrendAndNeedleWithUnitAndTemperature()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            Assert.Equal("mW", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
-            Assert.Equal("24.8°C", ui.Run(Function() Part(Of Thermometer2)(ui).Val_NumberLBL.Text))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                Assert.Equal("mW", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
+                Assert.Equal("24.8°C", ui.Run(Function() Part(Of Thermometer2)(ui).Val_NumberLBL.Text))
 
-            b.SetKey("POWER", "0.02")
-            WaitShown(ui, "20.0")
+                b.SetKey("POWER", "0.02")
+                WaitShown(ui, "20.0")
 
-            ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("TrendCHKBX")))
-            Dim trend = Part(Of Graph)(ui)
-            ui.WaitFor(Function() trend.Visible AndAlso trend.Chart1.Series("SerieDati").Points.Count > 2)
-            Assert.Equal("20.0", ui.Run(Function() Part(Of NumberForGraph)(ui).NumValueLBL.Text))
+                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("TrendCHKBX")))
+                Dim trend = Part(Of Graph)(ui)
+                ui.WaitFor(Function() trend.Visible AndAlso trend.Chart1.Series("SerieDati").Points.Count > 2)
+                Assert.Equal("20.0", ui.Run(Function() Part(Of NumberForGraph)(ui).NumValueLBL.Text))
 
-            ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("NeedleCHKBX")))
-            Dim needle = Part(Of NeedleGraph)(ui)
-            b.SetKey("POWER", "0.03")
-            ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 30)
+                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("NeedleCHKBX")))
+                Dim needle = Part(Of NeedleGraph)(ui)
+                b.SetKey("POWER", "0.03")
+                ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 30)
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D1_CoolHeadAndOverflowAlarms()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            Dim alarm = ui.Run(Function() Part(Of StatisticsCTRL)(ui).OverflowLBL)
-            Dim coolPanel = ui.Find(Of Panel)("PanelCOOL")
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                Dim alarm = ui.Run(Function() Part(Of StatisticsCTRL)(ui).OverflowLBL)
+                Dim coolPanel = ui.Find(Of Panel)("PanelCOOL")
 
-            b.SetKey("COOL", "1")
-            ui.WaitFor(Function() alarm.Visible AndAlso alarm.Text = "COOL HEAD!!" AndAlso coolPanel.Visible)
+                b.SetKey("COOL", "1")
+                ui.WaitFor(Function() alarm.Visible AndAlso alarm.Text = "COOL HEAD!!" AndAlso coolPanel.Visible)
 
-            b.SetKey("COOL", "0")
-            ui.WaitFor(Function() Not alarm.Visible AndAlso Not coolPanel.Visible)
+                b.SetKey("COOL", "0")
+                ui.WaitFor(Function() Not alarm.Visible AndAlso Not coolPanel.Visible)
 
-            b.SetKey("OVERFLOW", "1")
-            ui.WaitFor(Function() alarm.Visible AndAlso Part(Of NumberForGraph)(ui).NumValueLBL.Text = "-----")
-            b.SetKey("OVERFLOW", "0")
-            ui.WaitFor(Function() Not alarm.Visible)
+                b.SetKey("OVERFLOW", "1")
+                ui.WaitFor(Function() alarm.Visible AndAlso Part(Of NumberForGraph)(ui).NumValueLBL.Text = "-----")
+                b.SetKey("OVERFLOW", "0")
+                ui.WaitFor(Function() Not alarm.Visible)
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D2_FitAndEnergyShotsGiveLatchedResultWithLed()
         ' KEFUN 4: a FIT head that also measures energy; it opens in FIT mode.
-        Using b As New Bench("KEFUN=4"), ui = b.Open()
-            Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("FitCHBX").Checked))
-            Dim number = Part(Of DisplayNumber)(ui)
-            ' FIT: the power over the shot, 12.5 mW; the LED turns red on the result.
-            ui.WaitFor(Function() number.NumericValueLBL.Text = "12.5" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
+        Using b As New Bench("KEFUN=4")
+            WithWindow(b, Sub(ui)
+                Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("FitCHBX").Checked))
+                Dim number = Part(Of DisplayNumber)(ui)
+                ' FIT: the power over the shot, 12.5 mW; the LED turns red on the result.
+                ui.WaitFor(Function() number.NumericValueLBL.Text = "12.5" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
 
-            ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("EnergyCHBX")))
-            ui.WaitFor(Function() number.NumericValueLBL.Text = "0.0")
-            ' Energy: the shot's 8 mJ, in mJ.
-            ui.WaitFor(Function() number.NumericValueLBL.Text = "8.0" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
-            Assert.Equal("mJ", ui.Run(Function() number.MeasureUnitLBL.Text))
+                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("EnergyCHBX")))
+                ui.WaitFor(Function() number.NumericValueLBL.Text = "0.0")
+                ' Energy: the shot's 8 mJ, in mJ.
+                ui.WaitFor(Function() number.NumericValueLBL.Text = "8.0" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
+                Assert.Equal("mJ", ui.Run(Function() number.MeasureUnitLBL.Text))
+                ' Back to power, where no shot is running, before closing.
+                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("PowerCHBX")))
+                WaitShown(ui, "12.5")
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D3_RangeX10()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            Dim x10 = ui.Find(Of CheckBox)("Range100")
-            ui.Run(Sub() UserClick(x10))
-            ' The board now answers ten times the reading; the window shows it with one more decimal.
-            WaitShown(ui, "12.50")
-            Assert.True(ui.Run(Function() x10.Checked AndAlso Not ui.Find(Of CheckBox)("Range1").Checked))
-            Assert.Equal("0 - 5 mW", ui.Run(Function() x10.Text))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                Dim x10 = ui.Find(Of CheckBox)("Range100")
+                ui.Run(Sub() UserClick(x10))
+                ' The board now answers ten times the reading; the window shows it with one more decimal.
+                WaitShown(ui, "12.50")
+                Assert.True(ui.Run(Function() x10.Checked AndAlso Not ui.Find(Of CheckBox)("Range1").Checked))
+                Assert.Equal("0 - 5 mW", ui.Run(Function() x10.Text))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D4_ZeroAdc()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ClickLater(ui, ui.Find(Of Button)("ZeroADCBTN"))
-            Press(Dialog(ui, "WARNING"), "OK")
-            Dim zeroing = Dialog(ui, "ZERO")
-            ui.WaitFor(Function() Not zeroing.Visible)
-            b.SetKey("POWER", "0.013")
-            WaitShown(ui, "13.0")
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ClickLater(ui, ui.Find(Of Button)("ZeroADCBTN"))
+                Press(Dialog(ui, "WARNING"), "OK")
+                Dim zeroing = Dialog(ui, "ZERO")
+                ui.WaitFor(Function() Not zeroing.Visible)
+                b.SetKey("POWER", "0.013")
+                WaitShown(ui, "13.0")
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D5_WavelengthFromTheHeadsList()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ClickLater(ui, ui.Find(Of Button)("SelectLambdaBTN"))
-            Dim choice = DirectCast(Dialog(ui, "Wavelength Selection"), LambdaEditSTRUCT)
-            Assert.Equal({"1064", "532", "808"}, ui.Run(Function() {choice.L1_BTN.Text, choice.L2_BTN.Text, choice.L3_BTN.Text}))
-            Assert.False(ui.Run(Function() choice.L4_BTN.Enabled))
-            choice.Invoke(New Action(Sub() UserClick(choice.L2_BTN)))
-            ui.WaitFor(Function() ui.Find(Of Label)("LambdaLBL").Text = "532")
-            Assert.Equal(Color.LightSteelBlue, ui.Run(Function() ui.Find(Of Control)("CustomPanel4").BackColor))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ClickLater(ui, ui.Find(Of Button)("SelectLambdaBTN"))
+                Dim choice = DirectCast(Dialog(ui, "Wavelength Selection"), LambdaEditSTRUCT)
+                Assert.Equal({"1064", "532", "808"}, ui.Run(Function() {choice.L1_BTN.Text, choice.L2_BTN.Text, choice.L3_BTN.Text}))
+                Assert.False(ui.Run(Function() choice.L4_BTN.Enabled))
+                choice.Invoke(New Action(Sub() UserClick(choice.L2_BTN)))
+                ui.WaitFor(Function() ui.Find(Of Label)("LambdaLBL").Text = "532")
+                Assert.Equal(Color.LightSteelBlue, ui.Run(Function() ui.Find(Of Control)("CustomPanel4").BackColor))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D6_OffsetFromCurrentReading()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            Dim offset = ui.Find(Of CheckBox)("OffSetCHKBX")
-            ui.Run(Sub() UserClick(offset))
-            WaitShown(ui, "0.0")
-            Assert.Equal("12.5", ui.Run(Function() Part(Of DisplayNumber)(ui).OffSetValLBL.Text))
-            b.SetKey("POWER", "0.015")
-            WaitShown(ui, "2.5")
-            ui.Run(Sub() UserClick(offset))
-            WaitShown(ui, "15.0")
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                Dim offset = ui.Find(Of CheckBox)("OffSetCHKBX")
+                ui.Run(Sub() UserClick(offset))
+                WaitShown(ui, "0.0")
+                Assert.Equal("12.5", ui.Run(Function() Part(Of DisplayNumber)(ui).OffSetValLBL.Text))
+                b.SetKey("POWER", "0.015")
+                WaitShown(ui, "2.5")
+                ui.Run(Sub() UserClick(offset))
+                WaitShown(ui, "15.0")
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D7_ProcessLimitsWithMarkersAndAlarmColour()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ui.Run(Sub()
-                       ui.Find(Of TextBox)("LimitsMaxTXT").Text = "10"
-                       ui.Find(Of TextBox)("LimitsMINTXT").Text = "2"
-                       UserClick(ui.Find(Of CheckBox)("SetLimitsCHBX"))
-                   End Sub)
-            Dim number = Part(Of DisplayNumber)(ui)
-            ui.WaitFor(Function() number.ProcessMaxLine.Visible AndAlso number.NumericSlide.ProgressBarColor = Color.Red)
-            b.SetKey("POWER", "0.005")
-            ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ui.Run(Sub()
+                           ui.Find(Of TextBox)("LimitsMaxTXT").Text = "10"
+                           ui.Find(Of TextBox)("LimitsMINTXT").Text = "2"
+                           UserClick(ui.Find(Of CheckBox)("SetLimitsCHBX"))
+                       End Sub)
+                Dim number = Part(Of DisplayNumber)(ui)
+                ui.WaitFor(Function() number.ProcessMaxLine.Visible AndAlso number.NumericSlide.ProgressBarColor = Color.Red)
+                b.SetKey("POWER", "0.005")
+                ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D8_StatisticsSavedToFile()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ui.Run(Sub()
-                       ui.Find(Of TextBox)("StatMinTXT").Text = "0"
-                       ui.Find(Of TextBox)("StatSecTXT").Text = "1"
-                       ui.Find(Of ComboBox)("StatModeCMB").SelectedItem = "Repeated"
-                   End Sub)
-            Dim save = ui.Find(Of Button)("StatSaveBTN")
-            ClickLater(ui, save)
-            ChooseFile(ui, "Save As", b.FilePath("stat.txt"), "Save")
-            ui.WaitFor(Function() save.Text = "STOP")
-            Thread.Sleep(3000)
-            ui.Run(Sub() UserClick(save))
-            Dim lines = File.ReadAllLines(b.FilePath("stat.txt"))
-            Assert.Equal("PD50" & vbTab & "190815" & vbTab & "1064", lines(1))
-            Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (mW)", lines(2))
-            Assert.True(lines.Length >= 4, String.Join(vbLf, lines))
-            Assert.Contains("12.5", lines(3))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ui.Run(Sub()
+                           ui.Find(Of TextBox)("StatMinTXT").Text = "0"
+                           ui.Find(Of TextBox)("StatSecTXT").Text = "1"
+                           ui.Find(Of ComboBox)("StatModeCMB").SelectedItem = "Repeated"
+                       End Sub)
+                Dim save = ui.Find(Of Button)("StatSaveBTN")
+                ClickLater(ui, save)
+                ChooseFile(ui, "Statistics Save", b.FilePath("stat.txt"), "Save")
+                ui.WaitFor(Function() save.Text = "STOP")
+                Thread.Sleep(3000)
+                ui.Run(Sub() UserClick(save))
+                Dim lines = File.ReadAllLines(b.FilePath("stat.txt"))
+                Assert.Equal("PD50" & vbTab & "190815" & vbTab & "1064", lines(1))
+                Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (mW)", lines(2))
+                Assert.True(lines.Length >= 4, String.Join(vbLf, lines))
+                Assert.Contains("12.5", lines(3))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D9_DataLogOpenedInTheLogViewer()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            TypeEnter(ui, ui.Find(Of TextBox)("LogSecondsTXT"), "1")
-            Dim save = ui.Find(Of Button)("SaveLogBTN")
-            ClickLater(ui, save)
-            ChooseFile(ui, "Save As", b.FilePath("log.txt"), "Save")
-            ui.WaitFor(Function() save.Text = "STOP")
-            Thread.Sleep(3500)
-            ui.Run(Sub() UserClick(save))
-            Dim lines = File.ReadAllLines(b.FilePath("log.txt"))
-            Assert.True(lines.Length >= 5, String.Join(vbLf, lines))
-            Assert.Contains(vbTab & "12.5" & vbTab, lines(3))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                TypeEnter(ui, ui.Find(Of TextBox)("LogSecondsTXT"), "1")
+                Dim save = ui.Find(Of Button)("SaveLogBTN")
+                ClickLater(ui, save)
+                ChooseFile(ui, "Save As", b.FilePath("log.txt"), "Save")
+                ui.WaitFor(Function() save.Text = "STOP")
+                Thread.Sleep(3500)
+                ui.Run(Sub() UserClick(save))
+                Dim lines = File.ReadAllLines(b.FilePath("log.txt"))
+                Assert.True(lines.Length >= 5, String.Join(vbLf, lines))
+                Assert.Contains(vbTab & "12.5" & vbTab, lines(3))
 
-            ClickLater(ui, ui.Find(Of Button)("LoadLoggedDataBTN"))
-            ChooseFile(ui, "Open logged data file", b.FilePath("log.txt"), "Open")
-            Dim viewer = DirectCast(Dialog(ui, "Logged data visualization"), LoadDataLogForm)
-            Assert.Equal("PD50", ui.Run(Function() viewer.HeadLBL.Text))
+                ClickLater(ui, ui.Find(Of Button)("LoadLoggedDataBTN"))
+                ChooseFile(ui, "Open logged data file", b.FilePath("log.txt"), "Open")
+                Dim viewer = DirectCast(Dialog(ui, "Logged data visualization"), LoadDataLogForm)
+                Assert.Equal("PD50", ui.Run(Function() viewer.HeadLBL.Text))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D10_ResponseNaturalOrAccelerated()
-        Using b As New Bench, ui = b.Open()
-            Dim status = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AccStatusLBL)
-            Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
-            ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("AccAccCHBX")))
-            Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() status.Text))
-            Assert.False(ui.Run(Function() ui.Find(Of CheckBox)("AccNaturalCHBX").Checked))
-            ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("AccNaturalCHBX")))
-            Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                Dim status = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AccStatusLBL)
+                Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
+                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("AccAccCHBX")))
+                Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() status.Text))
+                Assert.False(ui.Run(Function() ui.Find(Of CheckBox)("AccNaturalCHBX").Checked))
+                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("AccNaturalCHBX")))
+                Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D11_MoreAndFewerDecimals()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ui.Run(Sub() UserClick(ui.Find(Of Button)("MoreDecimalsBTN")))
-            WaitShown(ui, "12.50")
-            ui.Run(Sub() UserClick(ui.Find(Of Button)("LessDecimalBTN")))
-            WaitShown(ui, "12.5")
-            ui.Run(Sub() UserClick(ui.Find(Of Button)("LessDecimalBTN")))
-            WaitShown(ui, "13")
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ui.Run(Sub() UserClick(ui.Find(Of Button)("MoreDecimalsBTN")))
+                WaitShown(ui, "12.50")
+                ui.Run(Sub() UserClick(ui.Find(Of Button)("LessDecimalBTN")))
+                WaitShown(ui, "12.5")
+                ui.Run(Sub() UserClick(ui.Find(Of Button)("LessDecimalBTN")))
+                WaitShown(ui, "13")
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D12_Averaging()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            TypeEnter(ui, ui.Find(Of TextBox)("AverageTXT"), "1")
-            Dim label = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AverageLBL)
-            Assert.Equal("Average: 1 s", ui.Run(Function() label.Text))
-            b.SetKey("POWER", "0.02")
-            WaitShown(ui, "20.0")
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                TypeEnter(ui, ui.Find(Of TextBox)("AverageTXT"), "1")
+                Dim label = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AverageLBL)
+                Assert.Equal("Average: 1 s", ui.Run(Function() label.Text))
+                b.SetKey("POWER", "0.02")
+                WaitShown(ui, "20.0")
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D13_MultiplyFactor()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            TypeEnter(ui, ui.Find(Of TextBox)("MulFactorTXT"), "2")
-            WaitShown(ui, "25.0")
-            Assert.Equal("Scale Factor = 2", ui.Run(Function() DirectCast(ui.Form, PcPlugForm).MulFactorLBL.Text))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                TypeEnter(ui, ui.Find(Of TextBox)("MulFactorTXT"), "2")
+                WaitShown(ui, "25.0")
+                Assert.Equal("Scale Factor = 2", ui.Run(Function() DirectCast(ui.Form, PcPlugForm).MulFactorLBL.Text))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D14_BeamAreaGivesPowerDensity()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ui.Run(Sub()
-                       ui.Find(Of CheckBox)("BeamCircularCHBX").Checked = True
-                       ui.Find(Of TextBox)("BeamCircDiamTXT").Text = "10"
-                   End Sub)
-            Assert.Equal("0.7854", ui.Run(Function() ui.Find(Of TextBox)("BeamAreaTXT").Text))
-            ' 12.5 mW over 0.7854 cm2.
-            WaitShown(ui, "15.9")
-            Assert.Equal("mW" & vbCrLf & "/cm2", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ui.Run(Sub()
+                           ui.Find(Of CheckBox)("BeamCircularCHBX").Checked = True
+                           ui.Find(Of TextBox)("BeamCircDiamTXT").Text = "10"
+                       End Sub)
+                Assert.Equal("0.7854", ui.Run(Function() ui.Find(Of TextBox)("BeamAreaTXT").Text))
+                ' 12.5 mW over 0.7854 cm2.
+                WaitShown(ui, "15.9")
+                Assert.Equal("mW" & vbCrLf & "/cm2", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D15_EepromTableBehindThePassword()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ClickLater(ui, ui.Find(Of Button)("EEPROMBTN"))
-            Dim pw = DirectCast(Dialog(ui, "PASSWORD REQUIRED"), EEPROM_PW)
-            pw.Invoke(New Action(Sub()
-                                     pw.PW_TXTBOX.Text = "1234"
-                                     pw.OK_BTN.PerformClick()
-                                 End Sub))
-            Assert.True(ui.Run(Function() pw.WrongPW_LBL.Visible AndAlso pw.Visible))
-            pw.Invoke(New Action(Sub()
-                                     pw.PW_TXTBOX.Text = "1607"
-                                     pw.OK_BTN.PerformClick()
-                                 End Sub))
-            Assert.True(ui.Run(Function() pw.EnableTempGraphCHBX.Visible AndAlso pw.Visible))
-            pw.Invoke(New Action(Sub()
-                                     pw.PW_TXTBOX.Text = "1978"
-                                     pw.OK_BTN.PerformClick()
-                                 End Sub))
-            Dim table = DirectCast(Dialog(ui, "EEPROM Form"), EEPROMForm)
-            Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow)().
-                                  ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(2).Value)))
-            table.Invoke(New Action(Sub() table.Close()))
-            Assert.Equal("PD50", rows("HEADN"))
-            Assert.Equal("190815", rows("SERNU"))
-            Assert.Equal("50.0", rows("FSSCH"))
-            Assert.Equal("532", rows("NOML2"))
-            Assert.Equal("1.1", rows("CFWL2"))
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ClickLater(ui, ui.Find(Of Button)("EEPROMBTN"))
+                Dim pw = DirectCast(Dialog(ui, "PASSWORD REQUIRED"), EEPROM_PW)
+                pw.Invoke(New Action(Sub()
+                                         pw.PW_TXTBOX.Text = "1234"
+                                         pw.OK_BTN.PerformClick()
+                                     End Sub))
+                Assert.True(ui.Run(Function() pw.WrongPW_LBL.Visible AndAlso pw.Visible))
+                pw.Invoke(New Action(Sub()
+                                         pw.PW_TXTBOX.Text = "1607"
+                                         pw.OK_BTN.PerformClick()
+                                     End Sub))
+                Assert.True(ui.Run(Function() pw.EnableTempGraphCHBX.Visible AndAlso pw.Visible))
+                pw.Invoke(New Action(Sub()
+                                         pw.PW_TXTBOX.Text = "1978"
+                                         pw.OK_BTN.PerformClick()
+                                     End Sub))
+                Dim table = DirectCast(Dialog(ui, "EEPROM Form"), EEPROMForm)
+                Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).
+                                      ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(2).Value)))
+                table.Invoke(New Action(Sub() table.Close()))
+                Assert.Equal("PD50", rows("HEADN"))
+                Assert.Equal("190815", rows("SERNU"))
+                Assert.Equal("50.0", rows("FSSCH"))
+                Assert.Equal("532", rows("NOML2"))
+                Assert.Equal("1.1", rows("CFWL2"))
+                          End Sub)
         End Using
     End Sub
 
     <Fact> Public Sub D17_ScreenshotToBmp()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            ClickLater(ui, ui.Run(Function() DirectCast(ui.Form, PcPlugForm).ScreenShotBTN))
-            ChooseFile(ui, "Save As", b.FilePath("shot.bmp"), "Save")
-            ui.WaitFor(Function() File.Exists(b.FilePath("shot.bmp")))
-            Thread.Sleep(300)
-            Dim size = ui.Run(Function() ui.Form.Size)
-            Using shot As New Bitmap(b.FilePath("shot.bmp"))
-                Assert.Equal(size, shot.Size)
-            End Using
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                ' The shot copies the window from the screen: it must lie on the screen (Xvfb's is 1280 wide).
+                ui.Run(Sub() ui.Form.Bounds = New Rectangle(0, 0, 1200, 700))
+                ClickLater(ui, ui.Run(Function() DirectCast(ui.Form, PcPlugForm).ScreenShotBTN))
+                ChooseFile(ui, "Save As", b.FilePath("shot.bmp"), "Save")
+                ui.WaitFor(Function() File.Exists(b.FilePath("shot.bmp")))
+                Thread.Sleep(300)
+                Dim size = ui.Run(Function() ui.Form.Size)
+                Using shot As New Bitmap(b.FilePath("shot.bmp"))
+                    Assert.Equal(size, shot.Size)
+                End Using
+                          End Sub)
         End Using
     End Sub
 
@@ -429,18 +486,20 @@ Public Class PcPlugFormTests
     End Sub
 
     <Fact> Public Sub D19_UnpluggedBoardClosesTheWindow()
-        Using b As New Bench, ui = b.Open()
-            WaitShown(ui, "12.5")
-            b.Plugged = False
-            b.Write()
-            Press(Dialog(ui, "CRTICAL ERROR"), "OK")
-            ui.WaitFor(Function() b.Disconnected IsNot Nothing)
-            Assert.Equal(b.Serial, b.Disconnected)
-            Dim sw = Stopwatch.StartNew()
-            Do Until ui.Form.IsDisposed OrElse sw.ElapsedMilliseconds > 10000
-                Thread.Sleep(50)
-            Loop
-            Assert.True(ui.Form.IsDisposed)
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                WaitShown(ui, "12.5")
+                b.Plugged = False
+                b.Write()
+                Press(Dialog(ui, "CRTICAL ERROR"), "OK")
+                ui.WaitFor(Function() b.Disconnected IsNot Nothing)
+                Assert.Equal(b.Serial, b.Disconnected)
+                Dim sw = Stopwatch.StartNew()
+                Do Until ui.Form.IsDisposed OrElse sw.ElapsedMilliseconds > 10000
+                    Thread.Sleep(50)
+                Loop
+                Assert.True(ui.Form.IsDisposed)
+                          End Sub)
         End Using
     End Sub
 End Class
