@@ -502,4 +502,45 @@ Public Class PcPlugFormTests
                           End Sub)
         End Using
     End Sub
+
+    ' ---- rules the jobs rest on ----
+
+    <Fact> Public Sub RangeLeftOnTheBoardIsTakenOverOnTheNextOpen()
+        Using b As New Bench
+            WithWindow(b, Sub(ui)
+                              WaitShown(ui, "12.5")
+                              ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("Range100")))
+                              WaitShown(ui, "12.50")
+                          End Sub)
+            ' The board still sends x10 readings: the window must read them as such.
+            WithWindow(b, Sub(ui)
+                              Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("Range100").Checked))
+                              WaitShown(ui, "12.50")
+                          End Sub)
+        End Using
+    End Sub
+
+    <Fact> Public Sub EnergyIsRefusedWhileThePowerIsAboveTheStartThreshold()
+        Using b As New Bench("STHEJ=5")
+            WithWindow(b, Sub(ui)
+                              WaitShown(ui, "12.5")
+                              ClickLater(ui, ui.Find(Of CheckBox)("EnergyCHBX"))
+                              Press(Dialog(ui, "ERROR"), "OK")
+                              ui.WaitFor(Function() ui.Find(Of CheckBox)("PowerCHBX").Checked AndAlso Not ui.Find(Of CheckBox)("EnergyCHBX").Checked)
+                              b.SetKey("POWER", "0.014")
+                              WaitShown(ui, "14.0")
+                          End Sub)
+        End Using
+    End Sub
+
+    <Fact> Public Sub HeadWithoutThermistorOrWithoutTheSavedWavelength()
+        Using b As New Bench("TERMI=0;NOML1=633")
+            WithWindow(b, Sub(ui)
+                              WaitShown(ui, "12.5")
+                              Assert.Equal(0F, ui.Run(Function() DirectCast(ui.Form, PcPlugForm).TableLayoutPanel1.ColumnStyles(2).Width))
+                              ' The saved wavelength (1064) is not in this head's list: shown in red.
+                              Assert.Equal(Color.Red, ui.Run(Function() ui.Find(Of Control)("CustomPanel4").BackColor))
+                          End Sub)
+        End Using
+    End Sub
 End Class
