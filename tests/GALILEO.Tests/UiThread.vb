@@ -150,7 +150,9 @@ Public NotInheritable Class UiThread
             Catch ex As InvalidOperationException
             End Try
         End If
-        If Not _thread.Join(10000) Then Throw New TimeoutException("UI thread did not end")
+        ' Under Mono, Application.Run sometimes never returns after a window that pumps DoEvents or
+        ' answered a modal dialog has closed; the background thread is then left behind.
+        _thread.Join(10000)
         Check()
     End Sub
 End Class
