@@ -45,6 +45,7 @@ Partial Public Class PcLinkFORM
     Public Delegate Sub HighligthInStartEventHandler(ByVal SensorSerial As String)
     Public Delegate Sub MeClosedEventHandler(ByVal SensoreSerial As String)
     Public Delegate Sub SetMiniatureDataEventHandler()
+    Public Delegate Sub SetInvokeEEPROM_PROGUI()
     Public Delegate Sub FormClosedDeviceInsertedEventHandler(ByVal CommunicationHDL As Integer)
 
     ''' <summary>

@@ -3,31 +3,6 @@ Imports System.Threading
 Partial Public Class PcLinkFORM
     Inherits System.Windows.Forms.Form
 
-#Region "Private Members"
-
-    Private mHeadSerial As String
-    Private mHeadName As String
-
-#End Region
-
-#Region "Public Properties"
-    Public Property HeadSerial As String
-    Public Property HeadName As String
-
-    Public Property Decimals As String
-    Public Property MeasureUnit As String
-    Public Property MeasureUnitPrefix As String
-    Public Property SampleMultiplyFactor As Double
-    Public Property Gain As Integer
-    Public Property SelectedGain As Integer
-
-    Public Property StatMode As Integer
-    Public Property StatDuration As Integer
-    Public Property DisplayMode As Integer
-    Public Property MeasureMode As Integer
-
-#End Region
-
 #Region "Constructors"
 
 
@@ -137,7 +112,7 @@ Partial Public Class PcLinkFORM
 
             ' The serial number is the first 6 characters of the reply. A shorter reply throws.
             Me.HeadSerial = S.Substring(0, 6)
-            Me.Text = "GALILEO      " & "Sensor Name: " & mHeadName & "  Sensor Serial Number: " & mHeadSerial
+            Me.Text = "GALILEO      " & "Sensor Name: " & HeadName & "  Sensor Serial Number: " & HeadSerial
         Else
             MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True

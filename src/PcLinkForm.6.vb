@@ -391,7 +391,7 @@ Partial Public Class PcLinkFORM
                         Number.NumericValue = SampleDEF
                         DataLogging1.Sample = SampleDEF
                     ElseIf DisplayMode = 3 And MeasureMode = 1 Then  'reiterate command that starts with some axis changing
-                        NeedleGraph1.Value = SampleDEF
+                        NeedleGraph1(CInt(SampleMultiplyFactor)) = SampleDEF
                     End If
                     If StatisticsCTRL1 IsNot Nothing Then
                         StatisticsCTRL1.Precision = Decimals
@@ -656,7 +656,7 @@ Partial Public Class PcLinkFORM
         StatSecTXT.Enabled = False
 
         ' With statistics on, energy mode always uses index 1.
-        If StatMode <> Stats.Off Then
+        If StatMode <> StatisticsCTRL.STATMODE.OFF Then
             StatModeCMB.SelectedIndex = 1
         End If
 
