@@ -150,14 +150,14 @@ Partial Public Class PcLinkFORM
             Graphnumber.Visible = False
             NeedleGraph1.Visible = True
 
-            ' The needle always runs on range 2. Both range buttons are cleared and locked so the
-            ' user cannot switch range while it is shown.
+            ' The needle always runs on range x1, the full scale (the board has no auto range). Both
+            ' range buttons are cleared and locked so the user cannot switch range while it is shown.
             Range1.Checked = False
             Range100.Checked = False
             Range1.Enabled = False
             Range100.Enabled = False
             Application.DoEvents()
-            ChangeRange(2)
+            ChangeRange(1)
 
         End If
 

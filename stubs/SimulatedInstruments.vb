@@ -530,7 +530,8 @@ Namespace GALILEO
                     If command.StartsWith("SETX1", StringComparison.Ordinal) Then
                         Dim code As Integer = DigitsAfter(command, 5)
                         If code >= 0 AndAlso code <= 3 Then board.GainCode = code
-                        Answer(openHandle, board, "OK")
+                        ' Without a value (*SETX1:) it is a question: the range the board is set to.
+                        Answer(openHandle, board, If(code < 0, board.GainCode.ToString(CultureInfo.InvariantCulture), "OK"))
                     ElseIf command.StartsWith("SETLAM", StringComparison.Ordinal) Then
                         Dim index As Integer = DigitsAfter(command, 6)
                         If index >= 1 Then board.LambdaIndex = index

@@ -1,0 +1,419 @@
+Imports System.IO
+
+''' <summary>D1-D15, D17-D19: the PC-Link window, opened as StartForm.LaunchNewForm opens it (New,
+''' DeviceSerial, DeviceNumber, Application.Run on an STA thread), against a simulated PC-Link.</summary>
+Public Class PcLinkFORMTests
+
+    Private Const Serial As String = "PLK00777"
+    Private Const Head As String = "HEADN=A10;SERNU=200777;KEFUN=3;TERMI=1;VISCA=1;WSENS=0.5;JSENS=0.6;FSSCH=10;FSSCJ=5;PNOMW=10;PMSEW=1;ENOMJ=5;EMSEJ=0.5;STHEJ=20;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;CFWL1=1;CFWL2=0;CFWL3=1;CFWL4=1;CFWL5=1;CFWL6=1"
+    Private Const Measuring As String = "POWER=3.2;ENERGY=1.5;TEMP=26.1"
+
+    Private ReadOnly devices As String = Path.GetTempFileName()
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+
+    ''' <summary>Writes the devices file: one PC-Link, its head, then keys (later keys win).</summary>
+    Private Sub Plug(keys As String)
+        File.WriteAllText(devices, "PC-Link;" & Serial & ";" & Head & ";" & keys & vbLf)
+        File.SetLastWriteTimeUtc(devices, Date.UtcNow.AddSeconds(-1))
+    End Sub
+
+    Private Function Open(Optional keys As String = Measuring) As UiThread
+        Plug(keys)
+        Environment.SetEnvironmentVariable("GALILEO_DEVICES", devices)
+        Environment.SetEnvironmentVariable("GALILEO_SETTINGS", folder)
+        Dim ui As New UiThread(Function()
+                                   Dim f As New PcLinkFORM
+                                   f.DeviceSerial = Serial
+                                   f.DeviceNumber = 1
+                                   Return f
+                               End Function, 60000)
+        ui.WaitFor(Function() Window(ui).TimerAcquisition.Enabled AndAlso Window(ui).MainTabCTRL.Enabled, 30000)
+        Return ui
+    End Function
+
+    Private Shared Function Window(ui As UiThread) As PcLinkFORM
+        Return CType(ui.Form, PcLinkFORM)
+    End Function
+
+    ''' <summary>A private field of the window (its display controls are made in Load).</summary>
+    Private Shared Function Field(Of T)(ui As UiThread, name As String) As T
+        Return CType(GetType(PcLinkFORM).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ui.Form), T)
+    End Function
+
+    Private Shared Function Shown(ui As UiThread) As String
+        Dim number = Field(Of DisplayNumber)(ui, "Number")
+        Return ui.Run(Function() number.NumericValueLBL.Text)
+    End Function
+
+    Private Shared Sub WaitShown(ui As UiThread, text As String, Optional timeoutMs As Integer = 10000)
+        ui.WaitFor(Function() Field(Of DisplayNumber)(ui, "Number").NumericValueLBL.Text = text, timeoutMs)
+    End Sub
+
+    Private Shared Sub Click(ui As UiThread, c As Control)
+        ui.Run(Sub() UiThread.Fire(c, "OnClick"))
+    End Sub
+
+    <Fact> Public Sub D1_OpensTheHeadAndMeasuresLive()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim number = Field(Of DisplayNumber)(ui, "Number")
+            WaitShown(ui, "3.2")
+            ui.Run(Sub()
+                       Assert.Contains("A10", f.Text)
+                       Assert.Contains("200777", f.Text)
+                       Assert.Equal("W", number.MeasureUnitLBL.Text)
+                       Assert.Equal(26.1, Field(Of Thermometer2)(ui, "Thermo2").Value, 3)
+                   End Sub)
+            ' Trend graph: the readings become points.
+            Dim trend = Field(Of Graph)(ui, "TrendGraph")
+            Click(ui, f.TrendCHKBX)
+            ui.WaitFor(Function() trend.Visible AndAlso trend.Chart1.Series("SerieDati").Points.Count >= 2)
+            Assert.Equal(3.2, ui.Run(Function() trend.Chart1.Series("SerieDati").Points.Last().YValues(0)), 3)
+            ' Needle: follows the live reading.
+            Dim needle = Field(Of NeedleGraph)(ui, "NeedleGraph1")
+            Click(ui, f.NeedleCHKBX)
+            Plug("POWER=4.5;TEMP=26.1")
+            ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 4.5)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D1_AlarmsOverflowAndCoolHead()
+        Using ui = Open(Measuring & ";OVERFLOW=1")
+            Dim stats = Field(Of StatisticsCTRL)(ui, "StatisticsCTRL1")
+            WaitShown(ui, "-----")
+            Assert.True(ui.Run(Function() stats.OverflowLBL.Visible))
+            Plug(Measuring & ";COOL=1")
+            ui.WaitFor(Function() Window(ui).PanelCOOL.Visible AndAlso stats.OverflowLBL.Text = "COOL HEAD!!")
+            Plug(Measuring)
+            WaitShown(ui, "3.2")
+            Assert.False(ui.Run(Function() Window(ui).PanelCOOL.Visible OrElse stats.OverflowLBL.Visible))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D2_EnergyShotIsLatchedThenBackToPower()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim number = Field(Of DisplayNumber)(ui, "Number")
+            WaitShown(ui, "3.2")
+            Assert.True(ui.Run(Function() f.PowerCHBX.Visible AndAlso f.EnergyCHBX.Visible AndAlso Not f.FitCHBX.Visible))
+            Click(ui, f.EnergyCHBX)
+            Assert.Equal("J", ui.Run(Function() number.MeasureUnitLBL.Text))
+            ' The instrument runs the shot; the window shows its result with a red LED and keeps it.
+            WaitShown(ui, "1.5", 15000)
+            ui.Run(Sub()
+                       Assert.True(number.EnergyLed1.Visible)
+                       Assert.Equal(Color.Red, number.EnergyLed1.LedColor)
+                   End Sub)
+            Click(ui, f.PowerCHBX)
+            WaitShown(ui, "3.2")
+            Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D3_RangeX10AndBack()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            Assert.Equal("0 - 10 W", ui.Run(Function() f.Range1.Text))
+            Assert.Equal("0 - 1 W", ui.Run(Function() f.Range100.Text))
+            Click(ui, f.Range100)
+            ' At x10 the board answers ten times the reading; the window shows it with one more decimal.
+            WaitShown(ui, "3.20")
+            Assert.True(ui.Run(Function() f.Range100.Checked AndAlso Not f.Range1.Checked))
+            Click(ui, f.Range1)
+            WaitShown(ui, "3.2")
+        End Using
+    End Sub
+
+    <Fact> Public Sub D4_ZeroShowsTheNoticeThenDone()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            Dim seen As New List(Of String)
+            ui.Run(Sub()
+                       Dim z = GALILEO.My.MyProject.Forms.ZeroingForm
+                       AddHandler z.VisibleChanged, Sub() If z.Visible AndAlso z.Label1.Visible Then seen.Add(z.Label1.Text)
+                       AddHandler z.Label2.VisibleChanged, Sub() If z.Label2.Visible Then seen.Add(z.Label2.Text)
+                   End Sub)
+            f.BeginInvoke(New Action(Sub() f.ZeroADCBTN.PerformClick()))
+            Assert.Contains("reset ADC", ui.AnswerDialog(button:="OK"))
+            ui.WaitFor(Function() seen.Count = 2 AndAlso f.TimerAcquisition.Enabled)
+            Assert.Equal({"Zeroing ADC, please wait...", "Zeroing done"}, seen.ToArray())
+            WaitShown(ui, "3.2")
+        End Using
+    End Sub
+
+    <Fact> Public Sub D5_WavelengthPickedFromTheHeadsSlots()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim lambda = Field(Of LambdaEditPcLinkFORM)(ui, "EditLambdaForm")
+            ' Every slot with a coefficient is offered; Erb has none.
+            ui.Run(Sub()
+                       Assert.Equal({"CO2", "---", "YAG", "LD", "VIS", "EXC"}, {lambda.L1_BTN.Text, lambda.L2_BTN.Text, lambda.L3_BTN.Text, lambda.L4_BTN.Text, lambda.L5_BTN.Text, lambda.L6_BTN.Text})
+                       Assert.False(lambda.L2_BTN.Enabled)
+                       Assert.True(lambda.L6_BTN.Enabled)
+                   End Sub)
+            f.BeginInvoke(New Action(Sub() f.SelectLambdaBTN.PerformClick()))
+            ui.WaitFor(Function() lambda.Visible)
+            Click(ui, lambda.L3_BTN)
+            ui.WaitFor(Function() Not lambda.Visible AndAlso f.TimerAcquisition.Enabled)
+            ui.Run(Sub()
+                       Assert.Equal("YAG", f.LambdaLBL.Text)
+                       Assert.Equal("Wavelength: YAG", f.LambdaTXT.Text)
+                       Assert.Equal(Color.LightSteelBlue, f.CustomPanel4.BackColor)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D6_OffsetFromTheCurrentReading()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim number = Field(Of DisplayNumber)(ui, "Number")
+            WaitShown(ui, "3.2")
+            Click(ui, f.OffSetCHKBX)
+            WaitShown(ui, "0.0")
+            Assert.True(ui.Run(Function() number.OffSetValLBL.Visible AndAlso number.OffSetValLBL.Text = "3.2"))
+            Click(ui, f.OffSetCHKBX)
+            WaitShown(ui, "3.2")
+            Assert.False(ui.Run(Function() number.OffSetValLBL.Visible))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D7_ProcessLimitsMarkAndColourTheReading()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim number = Field(Of DisplayNumber)(ui, "Number")
+            WaitShown(ui, "3.2")
+            ui.Run(Sub()
+                       f.LimitsMaxTXT.Text = "3"
+                       f.LimitsMINTXT.Text = "1"
+                   End Sub)
+            Click(ui, f.SetLimitsCHBX)
+            ui.WaitFor(Function() number.ProcessMaxLine.Visible AndAlso number.NumericSlide.ProgressBarColor = Color.Red)
+            ' A new maximum typed with Enter: the reading is back inside.
+            ui.Run(Sub() UiThread.TypeEnter(f.LimitsMaxTXT, "5"))
+            ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+            Click(ui, f.SetLimitsCHBX)
+            ui.WaitFor(Function() Not number.ProcessMaxLine.Visible)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D8_StatisticsRunResetAndSave()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim stats = Field(Of StatisticsCTRL)(ui, "StatisticsCTRL1")
+            WaitShown(ui, "3.2")
+            Assert.False(ui.Run(Function() f.StatSaveBTN.Enabled))
+            ui.Run(Sub() f.StatModeCMB.SelectedIndex = 1)
+            ui.WaitFor(Function() stats.MaxLBL.Text = "3.2" AndAlso stats.AverageLBL.Text.StartsWith("3.2"))
+            ui.Run(Sub() f.ResetStatBTN.PerformClick())
+            Assert.NotEqual("3.2", ui.Run(Function() stats.MaxLBL.Text))
+            Dim file = Path.Combine(folder, "stat.txt")
+            Directory.CreateDirectory(folder)
+            f.BeginInvoke(New Action(Sub() f.StatSaveBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() f.StatSaveBTN.Text = "STOP" AndAlso f.StatSavingLBL.Visible)
+            ui.WaitFor(Function() stats.MaxLBL.Text = "3.2")
+            Threading.Thread.Sleep(1000)
+            ui.Run(Sub() f.StatSaveBTN.PerformClick())
+            Assert.Equal("SAVE...", ui.Run(Function() f.StatSaveBTN.Text))
+            Dim lines = IO.File.ReadAllLines(file)
+            Assert.Equal("A10" & vbTab & "200777" & vbTab & "1064", lines(1))
+            Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (W)", lines(2))
+            Assert.True(lines.Length > 3)
+            Assert.Equal("3.2", lines(3).Split(vbTab)(2))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D9_TimedLogWrittenAndViewed()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            Dim file = Path.Combine(folder, "log.txt")
+            Directory.CreateDirectory(folder)
+            ui.Run(Sub()
+                       UiThread.TypeEnter(f.LogSecondsTXT, "0.5")
+                       UiThread.Fire(f.LogTimedCHBX, "OnClick")
+                       f.TDLogSecondsTXT.Text = "03"
+                   End Sub)
+            f.BeginInvoke(New Action(Sub() f.SaveLogBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() f.SaveLogBTN.Text = "STOP" AndAlso f.LogSavingLBL.Visible)
+            ' The timed log ends by itself.
+            ui.WaitFor(Function() f.SaveLogBTN.Text = "SAVE...", 10000)
+            Dim rows = IO.File.ReadAllLines(file).Skip(3).ToArray()
+            Assert.InRange(rows.Length, 4, 8)
+            Assert.Equal("3.2", rows(0).Split(vbTab)(2))
+            ' View it.
+            f.BeginInvoke(New Action(Sub() f.LoadLoggedDataBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() Application.OpenForms.OfType(Of LoadDataLogForm).Any())
+            Dim viewer = Application.OpenForms.OfType(Of LoadDataLogForm).First()
+            Assert.Equal("A10", ui.Run(Function() viewer.HeadLBL.Text))
+            ui.Run(Sub() viewer.Close())
+        End Using
+    End Sub
+
+    <Fact> Public Sub D10_ResponseChoiceIsNotOfferedByThePcLink()
+        Using ui = Open()
+            Dim f = Window(ui)
+            ui.Run(Sub()
+                       Assert.False(f.AccAccCHBX.Visible)
+                       Assert.False(f.AccNaturalCHBX.Visible)
+                       Assert.False(f.AccStatusLBL.Visible)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D11_MoreAndFewerDecimals()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            ui.Run(Sub() f.MoreDecimalsBTN.PerformClick())
+            WaitShown(ui, "3.20")
+            ui.Run(Sub() f.MoreDecimalsBTN.PerformClick())
+            WaitShown(ui, "3.200")
+            ui.Run(Sub() f.LessDecimalBTN.PerformClick())
+            WaitShown(ui, "3.20")
+        End Using
+    End Sub
+
+    <Fact> Public Sub D12_AveragingOverTypedSeconds()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            ui.Run(Sub() UiThread.TypeEnter(f.AverageTXT, "1"))
+            Assert.True(ui.Run(Function() f.AverageLBL.Visible AndAlso f.AverageLBL.Text = "Average: 1 s"))
+            ' The mean of a second of readings, half at 3.2 W and half at 4.8 W at most, lands between.
+            Plug("POWER=4.8;TEMP=26.1")
+            WaitShown(ui, "4.8")
+            ' Out of range is refused and averaging stays as it was.
+            f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.AverageTXT, "200")))
+            Assert.Contains("between 0.2s and 99s", ui.AnswerDialog())
+            Assert.Equal("Average: 1 s", ui.Run(Function() f.AverageLBL.Text))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D13_MultiplyFactorScalesReadingAndRanges()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            ui.Run(Sub() UiThread.TypeEnter(f.MulFactorTXT, "2"))
+            WaitShown(ui, "6.4")
+            ui.Run(Sub()
+                       Assert.Equal("Scale Factor = 2", f.MulFactorLBL.Text)
+                       Assert.Equal("0 - 20 W", f.Range1.Text)
+                   End Sub)
+            f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.MulFactorTXT, "0")))
+            Assert.Contains("greater than 0", ui.AnswerDialog())
+            WaitShown(ui, "6.4")
+        End Using
+    End Sub
+
+    <Fact> Public Sub D14_BeamAreaGivesWattsPerCm2()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim number = Field(Of DisplayNumber)(ui, "Number")
+            WaitShown(ui, "3.2")
+            Click(ui, f.BeamCircularCHBX)
+            ui.Run(Sub() f.BeamCircDiamTXT.Text = "10")
+            Assert.Equal("0.7854", ui.Run(Function() f.BeamAreaTXT.Text))
+            Assert.Equal("W/cm2", ui.Run(Function() number.MeasureUnitLBL.Text))
+            WaitShown(ui, (3.2 / 0.7854).ToString("#0.0"))
+            Click(ui, f.BeamCircularCHBX)
+            WaitShown(ui, "3.2")
+            Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D15_EepromTableBehindThePassword()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim table = Field(Of EEPROMForm)(ui, "EEPROMForm")
+            Dim pw = ui.Run(Function() GALILEO.My.MyProject.Forms.EEPROM_PW)
+            ' A wrong password is refused.
+            f.BeginInvoke(New Action(Sub() f.EEPROMBTN.PerformClick()))
+            ui.WaitFor(Function() pw.Visible)
+            ui.Run(Sub()
+                       pw.PW_TXTBOX.Text = "1111"
+                       pw.OK_BTN.PerformClick()
+                   End Sub)
+            Assert.True(ui.Run(Function() pw.WrongPW_LBL.Visible AndAlso Not table.Visible))
+            ' 1978 opens the head's table.
+            ui.Run(Sub()
+                       pw.PW_TXTBOX.Text = "1978"
+                       pw.OK_BTN.PerformClick()
+                   End Sub)
+            ui.WaitFor(Function() table.Visible)
+            Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(2).Value)))
+            Assert.Equal("A10", rows("HEADN"))
+            Assert.Equal("200777", rows("SERNU"))
+            Assert.Equal("10.0", rows("FSSCH"))
+            ui.Run(Sub() table.Close())
+        End Using
+    End Sub
+
+    <Fact> Public Sub D17_ScreenshotSavedAsBmp()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim file = Path.Combine(folder, "shot.bmp")
+            Directory.CreateDirectory(folder)
+            f.BeginInvoke(New Action(Sub() f.ScreenShotBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0)
+            Dim size = ui.Run(Function() f.Bounds.Size)
+            Using b As New Bitmap(file)
+                Assert.Equal(size, b.Size)
+            End Using
+        End Using
+    End Sub
+
+    <Fact> Public Sub D18_SettingsKeptPerHeadSerial()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            ui.Run(Sub() UiThread.TypeEnter(f.MulFactorTXT, "2"))
+            Click(ui, f.TrendCHKBX)
+            Click(ui, f.Range100)
+        End Using
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "6.40")
+            ui.Run(Sub()
+                       Assert.Equal("2", f.MulFactorTXT.Text)
+                       Assert.True(f.TrendCHKBX.Checked)
+                       Assert.True(f.Range100.Checked)
+                       Assert.True(Field(Of Graph)(ui, "TrendGraph").Visible)
+                   End Sub)
+        End Using
+        ' Another head on the same board starts from its own (default) settings.
+        Using ui = Open(Measuring & ";SERNU=200888")
+            Dim f = Window(ui)
+            ui.Run(Sub()
+                       Assert.Equal("1", f.MulFactorTXT.Text)
+                       Assert.True(f.NumberCHKBX.Checked)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D19_UnpluggedBoardClosesTheWindow()
+        Using ui = Open()
+            Dim f = Window(ui)
+            WaitShown(ui, "3.2")
+            Dim gone As String = Nothing
+            Dim closed = False
+            AddHandler f.Device_Disconnected, Sub(s) gone = s
+            AddHandler f.FormClosed, Sub() closed = True
+            IO.File.WriteAllText(devices, "")
+            IO.File.SetLastWriteTimeUtc(devices, Date.UtcNow.AddSeconds(-1))
+            Assert.Contains("Communication with device lost", ui.AnswerDialog())
+            Dim sw = Stopwatch.StartNew()
+            Do Until closed OrElse sw.ElapsedMilliseconds > 10000
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.True(closed)
+            Assert.Equal(Serial, gone)
+        End Using
+    End Sub
+
+End Class
