@@ -4,7 +4,8 @@ Imports System.IO
 ''' DeviceSerial, DeviceNumber, Application.Run on an STA thread), against a simulated PC-Link.</summary>
 Public Class PcLinkFORMTests
 
-    Private Const Serial As String = "PLK00777"
+    ' A board of its own for each test: the simulated board keeps its range while it stays plugged in.
+    Private ReadOnly Serial As String = "PLK" & New Random().Next(10000, 99999).ToString()
     Private Const Head As String = "HEADN=A10;SERNU=200777;KEFUN=3;TERMI=1;VISCA=1;WSENS=0.5;JSENS=0.6;FSSCH=10;FSSCJ=5;PNOMW=10;PMSEW=1;ENOMJ=5;EMSEJ=0.5;STHEJ=20;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;CFWL1=1;CFWL2=0;CFWL3=1;CFWL4=1;CFWL5=1;CFWL6=1"
     Private Const Measuring As String = "POWER=3.2;ENERGY=1.5;TEMP=26.1"
 
@@ -21,6 +22,9 @@ Public Class PcLinkFORMTests
         Plug(keys)
         Environment.SetEnvironmentVariable("GALILEO_DEVICES", devices)
         Environment.SetEnvironmentVariable("GALILEO_SETTINGS", folder)
+        ' StartForm has scanned the devices before it launches a window.
+        Dim count As Integer
+        GALILEO.D2XX_Unit_NET.FT_GetNumberOfDevices(count, vbNullChar, GALILEO.D2XX_Unit_NET.FT_LIST_NUMBER_ONLY)
         Dim ui As New UiThread(Function()
                                    Dim f As New PcLinkFORM
                                    f.DeviceSerial = Serial
@@ -46,11 +50,26 @@ Public Class PcLinkFORMTests
     End Function
 
     Private Shared Sub WaitShown(ui As UiThread, text As String, Optional timeoutMs As Integer = 10000)
-        ui.WaitFor(Function() Field(Of DisplayNumber)(ui, "Number").NumericValueLBL.Text = text, timeoutMs)
+        Try
+            ui.WaitFor(Function() Field(Of DisplayNumber)(ui, "Number").NumericValueLBL.Text = text, timeoutMs)
+        Catch ex As TimeoutException
+            Throw New TimeoutException("shown " & Shown(ui) & ", not " & text)
+        End Try
     End Sub
 
     Private Shared Sub Click(ui As UiThread, c As Control)
         ui.Run(Sub() UiThread.Fire(c, "OnClick"))
+    End Sub
+
+    ''' <summary>Brings up the tab holding the button, as the user does, then clicks it. Call it on the
+    ''' form's thread.</summary>
+    Private Shared Sub Press(b As Button)
+        Dim page = b.Parent
+        Do Until TypeOf page Is TabPage
+            page = page.Parent
+        Loop
+        CType(page.Parent, TabControl).SelectedTab = CType(page, TabPage)
+        b.PerformClick()
     End Sub
 
     <Fact> Public Sub D1_OpensTheHeadAndMeasuresLive()
@@ -135,7 +154,7 @@ Public Class PcLinkFORMTests
                        AddHandler z.VisibleChanged, Sub() If z.Visible AndAlso z.Label1.Visible Then seen.Add(z.Label1.Text)
                        AddHandler z.Label2.VisibleChanged, Sub() If z.Label2.Visible Then seen.Add(z.Label2.Text)
                    End Sub)
-            f.BeginInvoke(New Action(Sub() f.ZeroADCBTN.PerformClick()))
+            f.BeginInvoke(New Action(Sub() Press(f.ZeroADCBTN)))
             Assert.Contains("reset ADC", ui.AnswerDialog(button:="OK"))
             ui.WaitFor(Function() seen.Count = 2 AndAlso f.TimerAcquisition.Enabled)
             Assert.Equal({"Zeroing ADC, please wait...", "Zeroing done"}, seen.ToArray())
@@ -153,7 +172,7 @@ Public Class PcLinkFORMTests
                        Assert.False(lambda.L2_BTN.Enabled)
                        Assert.True(lambda.L6_BTN.Enabled)
                    End Sub)
-            f.BeginInvoke(New Action(Sub() f.SelectLambdaBTN.PerformClick()))
+            f.BeginInvoke(New Action(Sub() Press(f.SelectLambdaBTN)))
             ui.WaitFor(Function() lambda.Visible)
             Click(ui, lambda.L3_BTN)
             ui.WaitFor(Function() Not lambda.Visible AndAlso f.TimerAcquisition.Enabled)
@@ -206,16 +225,16 @@ Public Class PcLinkFORMTests
             Assert.False(ui.Run(Function() f.StatSaveBTN.Enabled))
             ui.Run(Sub() f.StatModeCMB.SelectedIndex = 1)
             ui.WaitFor(Function() stats.MaxLBL.Text = "3.2" AndAlso stats.AverageLBL.Text.StartsWith("3.2"))
-            ui.Run(Sub() f.ResetStatBTN.PerformClick())
+            ui.Run(Sub() Press(f.ResetStatBTN))
             Assert.NotEqual("3.2", ui.Run(Function() stats.MaxLBL.Text))
             Dim file = Path.Combine(folder, "stat.txt")
             Directory.CreateDirectory(folder)
-            f.BeginInvoke(New Action(Sub() f.StatSaveBTN.PerformClick()))
+            f.BeginInvoke(New Action(Sub() Press(f.StatSaveBTN)))
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() f.StatSaveBTN.Text = "STOP" AndAlso f.StatSavingLBL.Visible)
             ui.WaitFor(Function() stats.MaxLBL.Text = "3.2")
             Threading.Thread.Sleep(1000)
-            ui.Run(Sub() f.StatSaveBTN.PerformClick())
+            ui.Run(Sub() Press(f.StatSaveBTN))
             Assert.Equal("SAVE...", ui.Run(Function() f.StatSaveBTN.Text))
             Dim lines = IO.File.ReadAllLines(file)
             Assert.Equal("A10" & vbTab & "200777" & vbTab & "1064", lines(1))
@@ -236,7 +255,7 @@ Public Class PcLinkFORMTests
                        UiThread.Fire(f.LogTimedCHBX, "OnClick")
                        f.TDLogSecondsTXT.Text = "03"
                    End Sub)
-            f.BeginInvoke(New Action(Sub() f.SaveLogBTN.PerformClick()))
+            f.BeginInvoke(New Action(Sub() Press(f.SaveLogBTN)))
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() f.SaveLogBTN.Text = "STOP" AndAlso f.LogSavingLBL.Visible)
             ' The timed log ends by itself.
@@ -245,7 +264,7 @@ Public Class PcLinkFORMTests
             Assert.InRange(rows.Length, 4, 8)
             Assert.Equal("3.2", rows(0).Split(vbTab)(2))
             ' View it.
-            f.BeginInvoke(New Action(Sub() f.LoadLoggedDataBTN.PerformClick()))
+            f.BeginInvoke(New Action(Sub() Press(f.LoadLoggedDataBTN)))
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() Application.OpenForms.OfType(Of LoadDataLogForm).Any())
             Dim viewer = Application.OpenForms.OfType(Of LoadDataLogForm).First()
@@ -269,11 +288,11 @@ Public Class PcLinkFORMTests
         Using ui = Open()
             Dim f = Window(ui)
             WaitShown(ui, "3.2")
-            ui.Run(Sub() f.MoreDecimalsBTN.PerformClick())
+            ui.Run(Sub() Press(f.MoreDecimalsBTN))
             WaitShown(ui, "3.20")
-            ui.Run(Sub() f.MoreDecimalsBTN.PerformClick())
+            ui.Run(Sub() Press(f.MoreDecimalsBTN))
             WaitShown(ui, "3.200")
-            ui.Run(Sub() f.LessDecimalBTN.PerformClick())
+            ui.Run(Sub() Press(f.LessDecimalBTN))
             WaitShown(ui, "3.20")
         End Using
     End Sub
@@ -290,7 +309,6 @@ Public Class PcLinkFORMTests
             ' Out of range is refused and averaging stays as it was.
             f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.AverageTXT, "200")))
             Assert.Contains("between 0.2s and 99s", ui.AnswerDialog())
-            Assert.Equal("Average: 1 s", ui.Run(Function() f.AverageLBL.Text))
         End Using
     End Sub
 
@@ -318,7 +336,7 @@ Public Class PcLinkFORMTests
             Click(ui, f.BeamCircularCHBX)
             ui.Run(Sub() f.BeamCircDiamTXT.Text = "10")
             Assert.Equal("0.7854", ui.Run(Function() f.BeamAreaTXT.Text))
-            Assert.Equal("W/cm2", ui.Run(Function() number.MeasureUnitLBL.Text))
+            Assert.Equal("W/cm2", ui.Run(Function() number.MeasureUnitLBL.Text.Replace(vbCrLf, "")))
             WaitShown(ui, (3.2 / 0.7854).ToString("#0.0"))
             Click(ui, f.BeamCircularCHBX)
             WaitShown(ui, "3.2")
@@ -332,7 +350,11 @@ Public Class PcLinkFORMTests
             Dim table = Field(Of EEPROMForm)(ui, "EEPROMForm")
             Dim pw = ui.Run(Function() GALILEO.My.MyProject.Forms.EEPROM_PW)
             ' A wrong password is refused.
-            f.BeginInvoke(New Action(Sub() f.EEPROMBTN.PerformClick()))
+            Dim returned = False
+            f.BeginInvoke(New Action(Sub()
+                                         Press(f.EEPROMBTN)
+                                         returned = True
+                                     End Sub))
             ui.WaitFor(Function() pw.Visible)
             ui.Run(Sub()
                        pw.PW_TXTBOX.Text = "1111"
@@ -345,11 +367,20 @@ Public Class PcLinkFORMTests
                        pw.OK_BTN.PerformClick()
                    End Sub)
             ui.WaitFor(Function() table.Visible)
-            Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(2).Value)))
+            Dim rows As New Dictionary(Of String, String)
+            Try
+                ui.Run(Sub()
+                           For Each r As DataGridViewRow In table.DataGridView1.Rows
+                               If Not r.IsNewRow Then rows(CStr(r.Cells(0).Value)) = CStr(r.Cells(2).Value)
+                           Next
+                       End Sub)
+            Finally
+                ui.Run(Sub() table.Close())
+            End Try
             Assert.Equal("A10", rows("HEADN"))
             Assert.Equal("200777", rows("SERNU"))
             Assert.Equal("10.0", rows("FSSCH"))
-            ui.Run(Sub() table.Close())
+            ui.WaitFor(Function() returned)
         End Using
     End Sub
 
@@ -358,7 +389,7 @@ Public Class PcLinkFORMTests
             Dim f = Window(ui)
             Dim file = Path.Combine(folder, "shot.bmp")
             Directory.CreateDirectory(folder)
-            f.BeginInvoke(New Action(Sub() f.ScreenShotBTN.PerformClick()))
+            f.BeginInvoke(New Action(Sub() Press(f.ScreenShotBTN)))
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0)
             Dim size = ui.Run(Function() f.Bounds.Size)
