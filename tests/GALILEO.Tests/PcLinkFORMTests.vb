@@ -129,6 +129,16 @@ Public Class PcLinkFORMTests
         End Using
     End Sub
 
+    <Fact> Public Sub D2_FitHeadStartsInFitAndLatchesTheShot()
+        Using ui = Open(Measuring & ";KEFUN=4")
+            Dim f = Window(ui)
+            Dim number = Field(Of DisplayNumber)(ui, "Number")
+            Assert.True(ui.Run(Function() f.FitCHBX.Checked AndAlso f.EnergyCHBX.Visible AndAlso Not f.PowerCHBX.Visible))
+            WaitShown(ui, "3.2", 15000)
+            Assert.Equal(Color.Red, ui.Run(Function() number.EnergyLed1.LedColor))
+        End Using
+    End Sub
+
     <Fact> Public Sub D3_RangeX10AndBack()
         Using ui = Open()
             Dim f = Window(ui)
