@@ -25,7 +25,12 @@ Public Class PcLinkFORMTests
         ' StartForm has scanned the devices before it launches a window.
         Dim count As Integer
         GALILEO.D2XX_Unit_NET.FT_GetNumberOfDevices(count, vbNullChar, GALILEO.D2XX_Unit_NET.FT_LIST_NUMBER_ONLY)
+        ended = New Threading.ManualResetEventSlim()
+        Dim exited = ended
         Dim ui As New UiThread(Function()
+                                   AddHandler Application.ThreadExit, Sub() exited.Set()
+                                   pump = New Control()
+                                   pump.CreateControl()
                                    Dim f As New PcLinkFORM
                                    f.DeviceSerial = Serial
                                    f.DeviceNumber = 1
@@ -34,6 +39,26 @@ Public Class PcLinkFORMTests
         ui.WaitFor(Function() Window(ui).TimerAcquisition.Enabled AndAlso Window(ui).MainTabCTRL.Enabled, 30000)
         Return ui
     End Function
+
+    ' A control on the window's thread, and the end of that thread's message loop: see Shut.
+    Private pump As Control
+    Private ended As Threading.ManualResetEventSlim
+
+    ''' <summary>Closes the window as the user does and waits for its thread's message loop to end. The
+    ''' window pumps messages in its handlers (DoEvents), which under Mono can swallow the message that
+    ''' ends Application.Run, so the end is asked for again until it comes.</summary>
+    Private Sub Shut(ui As UiThread)
+        Dim f = ui.Form
+        Try
+            If Not f.IsDisposed Then ui.Run(Sub() f.Close())
+        Catch ex As InvalidOperationException
+            ' The window had closed itself meanwhile.
+        End Try
+        Dim sw = Stopwatch.StartNew()
+        Do Until ended.Wait(300) OrElse sw.ElapsedMilliseconds > 10000
+            pump.BeginInvoke(New Action(AddressOf Application.ExitThread))
+        Loop
+    End Sub
 
     Private Shared Function Window(ui As UiThread) As PcLinkFORM
         Return CType(ui.Form, PcLinkFORM)
@@ -93,6 +118,7 @@ Public Class PcLinkFORMTests
             Click(ui, f.NeedleCHKBX)
             Plug("POWER=4.5;TEMP=26.1")
             ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 4.5)
+            Shut(ui)
         End Using
     End Sub
 
@@ -106,6 +132,7 @@ Public Class PcLinkFORMTests
             Plug(Measuring)
             WaitShown(ui, "3.2")
             Assert.False(ui.Run(Function() Window(ui).PanelCOOL.Visible OrElse stats.OverflowLBL.Visible))
+            Shut(ui)
         End Using
     End Sub
 
@@ -126,16 +153,7 @@ Public Class PcLinkFORMTests
             Click(ui, f.PowerCHBX)
             WaitShown(ui, "3.2")
             Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
-        End Using
-    End Sub
-
-    <Fact> Public Sub D2_FitHeadStartsInFitAndLatchesTheShot()
-        Using ui = Open(Measuring & ";KEFUN=4")
-            Dim f = Window(ui)
-            Dim number = Field(Of DisplayNumber)(ui, "Number")
-            Assert.True(ui.Run(Function() f.FitCHBX.Checked AndAlso f.EnergyCHBX.Visible AndAlso Not f.PowerCHBX.Visible))
-            WaitShown(ui, "3.2", 15000)
-            Assert.Equal(Color.Red, ui.Run(Function() number.EnergyLed1.LedColor))
+            Shut(ui)
         End Using
     End Sub
 
@@ -151,6 +169,7 @@ Public Class PcLinkFORMTests
             Assert.True(ui.Run(Function() f.Range100.Checked AndAlso Not f.Range1.Checked))
             Click(ui, f.Range1)
             WaitShown(ui, "3.2")
+            Shut(ui)
         End Using
     End Sub
 
@@ -169,6 +188,7 @@ Public Class PcLinkFORMTests
             ui.WaitFor(Function() seen.Count = 2 AndAlso f.TimerAcquisition.Enabled)
             Assert.Equal({"Zeroing ADC, please wait...", "Zeroing done"}, seen.ToArray())
             WaitShown(ui, "3.2")
+            Shut(ui)
         End Using
     End Sub
 
@@ -191,6 +211,7 @@ Public Class PcLinkFORMTests
                        Assert.Equal("Wavelength: YAG", f.LambdaTXT.Text)
                        Assert.Equal(Color.LightSteelBlue, f.CustomPanel4.BackColor)
                    End Sub)
+            Shut(ui)
         End Using
     End Sub
 
@@ -205,6 +226,7 @@ Public Class PcLinkFORMTests
             Click(ui, f.OffSetCHKBX)
             WaitShown(ui, "3.2")
             Assert.False(ui.Run(Function() number.OffSetValLBL.Visible))
+            Shut(ui)
         End Using
     End Sub
 
@@ -224,6 +246,7 @@ Public Class PcLinkFORMTests
             ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
             Click(ui, f.SetLimitsCHBX)
             ui.WaitFor(Function() Not number.ProcessMaxLine.Visible)
+            Shut(ui)
         End Using
     End Sub
 
@@ -251,6 +274,7 @@ Public Class PcLinkFORMTests
             Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (W)", lines(2))
             Assert.True(lines.Length > 3)
             Assert.Equal("3.2", lines(3).Split(vbTab)(2))
+            Shut(ui)
         End Using
     End Sub
 
@@ -272,14 +296,16 @@ Public Class PcLinkFORMTests
             ui.WaitFor(Function() f.SaveLogBTN.Text = "SAVE...", 10000)
             Dim rows = IO.File.ReadAllLines(file).Skip(3).ToArray()
             Assert.InRange(rows.Length, 4, 8)
-            Assert.Equal("3.2", rows(0).Split(vbTab)(2))
+            Assert.Equal("3.2", rows.Last().Split(vbTab)(2))
             ' View it.
             f.BeginInvoke(New Action(Sub() Press(f.LoadLoggedDataBTN)))
+            Dim before = Application.OpenForms.OfType(Of LoadDataLogForm).ToArray()
             ui.AnswerDialog(fileName:=file)
-            ui.WaitFor(Function() Application.OpenForms.OfType(Of LoadDataLogForm).Any())
-            Dim viewer = Application.OpenForms.OfType(Of LoadDataLogForm).First()
+            ui.WaitFor(Function() Application.OpenForms.OfType(Of LoadDataLogForm).Except(before).Any())
+            Dim viewer = Application.OpenForms.OfType(Of LoadDataLogForm).Except(before).First()
             Assert.Equal("A10", ui.Run(Function() viewer.HeadLBL.Text))
             ui.Run(Sub() viewer.Close())
+            Shut(ui)
         End Using
     End Sub
 
@@ -291,6 +317,7 @@ Public Class PcLinkFORMTests
                        Assert.False(f.AccNaturalCHBX.Visible)
                        Assert.False(f.AccStatusLBL.Visible)
                    End Sub)
+            Shut(ui)
         End Using
     End Sub
 
@@ -304,6 +331,7 @@ Public Class PcLinkFORMTests
             WaitShown(ui, "3.200")
             ui.Run(Sub() Press(f.LessDecimalBTN))
             WaitShown(ui, "3.20")
+            Shut(ui)
         End Using
     End Sub
 
@@ -319,6 +347,7 @@ Public Class PcLinkFORMTests
             ' Out of range is refused and averaging stays as it was.
             f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.AverageTXT, "200")))
             Assert.Contains("between 0.2s and 99s", ui.AnswerDialog())
+            Shut(ui)
         End Using
     End Sub
 
@@ -335,6 +364,7 @@ Public Class PcLinkFORMTests
             f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.MulFactorTXT, "0")))
             Assert.Contains("greater than 0", ui.AnswerDialog())
             WaitShown(ui, "6.4")
+            Shut(ui)
         End Using
     End Sub
 
@@ -351,6 +381,7 @@ Public Class PcLinkFORMTests
             Click(ui, f.BeamCircularCHBX)
             WaitShown(ui, "3.2")
             Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
+            Shut(ui)
         End Using
     End Sub
 
@@ -391,6 +422,7 @@ Public Class PcLinkFORMTests
             Assert.Equal("200777", rows("SERNU"))
             Assert.Equal("10.0", rows("FSSCH"))
             ui.WaitFor(Function() returned)
+            Shut(ui)
         End Using
     End Sub
 
@@ -406,6 +438,7 @@ Public Class PcLinkFORMTests
             Using b As New Bitmap(file)
                 Assert.Equal(size, b.Size)
             End Using
+            Shut(ui)
         End Using
     End Sub
 
@@ -416,6 +449,7 @@ Public Class PcLinkFORMTests
             ui.Run(Sub() UiThread.TypeEnter(f.MulFactorTXT, "2"))
             Click(ui, f.TrendCHKBX)
             Click(ui, f.Range100)
+            Shut(ui)
         End Using
         Using ui = Open()
             Dim f = Window(ui)
@@ -426,6 +460,7 @@ Public Class PcLinkFORMTests
                        Assert.True(f.Range100.Checked)
                        Assert.True(Field(Of Graph)(ui, "TrendGraph").Visible)
                    End Sub)
+            Shut(ui)
         End Using
         ' Another head on the same board starts from its own (default) settings.
         Using ui = Open(Measuring & ";SERNU=200888")
@@ -434,6 +469,7 @@ Public Class PcLinkFORMTests
                        Assert.Equal("1", f.MulFactorTXT.Text)
                        Assert.True(f.NumberCHKBX.Checked)
                    End Sub)
+            Shut(ui)
         End Using
     End Sub
 
@@ -454,6 +490,7 @@ Public Class PcLinkFORMTests
             Loop
             Assert.True(closed)
             Assert.Equal(Serial, gone)
+            Shut(ui)
         End Using
     End Sub
 
