@@ -93,7 +93,7 @@ Public NotInheritable Class UiThread
     Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000) As String
         Dim found As Form = Nothing
         WaitFor(Function()
-                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired)
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
                     Return found IsNot Nothing
                 End Function, timeoutMs)
         Return Run(Function()
