@@ -3,7 +3,6 @@ Imports System.Threading
 Imports System.Globalization
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.IO
-Namespace Global.ELSAVAN
 Partial Public Class CalorimetroForm
     Inherits Form
 
@@ -39,23 +38,13 @@ Partial Public Class CalorimetroForm
     Public Delegate Sub HighligthInStartEventHandler(ByVal SensorSerial As String)
     Public Delegate Sub MeClosedEventHandler(ByVal SensoreSerial As String)
     Public Delegate Sub SetMiniatureDataEventHandler()
+    Public Delegate Sub DelegateUpdateGraphics()
 #End Region
 
     Public Structure LASTENERGYFITSAMPLE
         Dim samplevalue As Double
         Dim gain As Integer
     End Structure
-
-#Region "Variable declaration"
-    Private COMHandle As Integer
-    Private CalorimetroEEPROM1 As CalorimetroEEPROM
-    Private oldvalue As Integer
-    Friend WithEvents AverageTXT As TextBox
-    Friend WithEvents ReadingEEPROMProgBar As CustomProgressBar
-    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
-    Friend WithEvents AverageLBL As ToolStripTextBox
-    Friend WithEvents TimerAcquisition As System.Windows.Forms.Timer
-#End Region
 
 #Region "Device Management"
 
@@ -280,7 +269,6 @@ Partial Public Class CalorimetroForm
             End If
         End If
     End Sub
-    Private SaveScreenShotDialog As SaveFileDialog
     Public Function SendSerialCommand(ByVal Command As String) As String
         Dim BytesWritten As Integer = 0
         Dim RxByte As Integer = 0
@@ -372,8 +360,6 @@ Partial Public Class CalorimetroForm
             End If
         End If
     End Sub
-    Private AverageVal As Double
-    Private AverageListCount As Integer
 #End Region
 
 End Class
@@ -713,4 +699,3 @@ Public Class CalorimetroSAMPLES
 
 End Class
 #End Region
-End Namespace

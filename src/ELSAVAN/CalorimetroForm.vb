@@ -2,88 +2,11 @@ Imports GALILEO
 Imports System.Math
 Imports System.Globalization
 Imports CustomPanelControl
-Imports ELSAVAN.CalorimetroSAMPLES
 Imports System.Windows.Forms.DataVisualization.Charting
 
 
-Namespace Global.ELSAVAN
 Partial Public Class CalorimetroForm
     Inherits System.Windows.Forms.Form
-
-#Region "Attributes"
-
-    '
-    ' Declare Reference to Objects used in this application 
-    '
-    Private EEPROMForm As EEPROMForm
-    Private CalorimetroSamples1 As CalorimetroSAMPLES
-    Private StatisticsCTRL1 As StatisticsCTRL
-    Private EditLambdaFormStruct As LambdaEditSTRUCT
-    Private Number As DisplayNumber
-    Private Graphnumber As NumberForGraph
-    Private TrendGraph As Graph
-    Private DataLogging1 As DataLogging
-    Private EnergyFitChart As EnergyFitGraph
-
-    Private LambdaCoeffArray() As Double 'Lambda calibration array for energy fit
-    Private LambdaNamesArray() As String 'Lambda calibration array for energy fit
-
-    Private _area As Double
-    Private MultiplyFactor As Double
-    Private plus2formSettings As My.MySettings
-    '
-    ' Declare Properties for Form settings
-    '
-    Private ProcessMax As Double
-    Private ProcessMin As Double
-
-    '
-    ' Declare properties for Real Time Trend and Timed Logging
-    '
-    Dim LogSamplingRate As Integer
-    '
-    ' Declare properties for Timed Logging
-    '
-    Dim LogTimedDuration As Integer
-
-    ' Declare Data Logging data file data for loading
-    Private LoggedDataForm As LoadDataLogForm
-
-    '
-    ' Controls
-    '
-    Friend WithEvents OffSetCHKBX As System.Windows.Forms.CheckBox
-    Friend WithEvents SetLimitsCHBX As System.Windows.Forms.CheckBox
-    Friend WithEvents LimitsMINTXT As System.Windows.Forms.TextBox
-    Friend WithEvents LimitsMaxTXT As System.Windows.Forms.TextBox
-    Friend WithEvents CustomPanel4 As CustomPanelControl.CustomPanel
-    Friend WithEvents LambdaLBL As System.Windows.Forms.Label
-    Friend WithEvents StatSecTXT As System.Windows.Forms.TextBox
-    Friend WithEvents StatHoursTXT As System.Windows.Forms.TextBox
-    Friend WithEvents StatMinTXT As System.Windows.Forms.TextBox
-    Friend WithEvents StatSaveBTN As System.Windows.Forms.Button
-    Friend WithEvents StatModeCMB As System.Windows.Forms.ComboBox
-    Friend WithEvents LogTimedCHBX As System.Windows.Forms.CheckBox
-    Friend WithEvents TDLogSecondsTXT As System.Windows.Forms.TextBox
-    Friend WithEvents SaveLogBTN As System.Windows.Forms.Button
-    Friend WithEvents LogSecondsTXT As System.Windows.Forms.TextBox
-    Friend WithEvents TDLogHoursTXT As System.Windows.Forms.TextBox
-    Friend WithEvents LogHoursTXT As System.Windows.Forms.TextBox
-    Friend WithEvents TDLogMinutesTXT As System.Windows.Forms.TextBox
-    Friend WithEvents LogMinutesTXT As System.Windows.Forms.TextBox
-    Friend WithEvents AccAccCHBX As System.Windows.Forms.CheckBox
-    Friend WithEvents AccNaturalCHBX As System.Windows.Forms.CheckBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents AccStatusLBL As System.Windows.Forms.ToolStripTextBox
-    Friend WithEvents LambdaTXT As System.Windows.Forms.ToolStripTextBox
-    Friend WithEvents StatSavingLBL As System.Windows.Forms.ToolStripTextBox
-    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents LogSavingLBL As System.Windows.Forms.ToolStripTextBox
-    Friend WithEvents SavingLogBlinkingTimer As System.Windows.Forms.Timer
-    Friend WithEvents SavingStatBlinkingTimer As System.Windows.Forms.Timer
-    Friend WithEvents OpenLoggedDataDialog As System.Windows.Forms.OpenFileDialog
-
-#End Region
 
 #Region "Process Limits"
 
@@ -836,4 +759,3 @@ Partial Public Class CalorimetroForm
 #End Region
 
 End Class
-End Namespace
