@@ -562,6 +562,7 @@ Partial Public Class CalorimetroForm
             PanelCOOL.Visible = True
             FluxLOW_LBL.Visible = True
             PanelCOOL.BringToFront()
+            DataLogging1.FluxAlarm = True
             Application.DoEvents()
 
             Exit Sub
@@ -576,6 +577,7 @@ Partial Public Class CalorimetroForm
         Application.DoEvents()
         DataLogging1.OverFlowAlarm = False
         DataLogging1.CoolAlarm = False
+        DataLogging1.FluxAlarm = False
         StatisticsCTRL1.OverflowLBL.Visible = False
 
         If Number IsNot Nothing Then
@@ -860,6 +862,18 @@ Partial Public Class CalorimetroForm
             MeasureUnit = MeasureUnit.Remove((MeasureUnit.Length) - 5, 5)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The area shown is the one readings are divided by; with no area the divisor is 1.
+    ''' </summary>
+    Private Sub BeamAreaTXT_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BeamAreaTXT.TextChanged
+        If Not String.IsNullOrEmpty(BeamAreaTXT.Text) Then
+            _area = Double.Parse(BeamAreaTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Else
+            _area = 1
+        End If
+        SetCTRLSMaxRanges()
     End Sub
 
 
