@@ -859,7 +859,7 @@ Partial Public Class CalorimetroForm
         If Activate = True Then
             MeasureUnit = MeasureUnit & "/cm2"
         Else
-            MeasureUnit = MeasureUnit.Remove((MeasureUnit.Length) - 5, 5)
+            MeasureUnit = MeasureUnit.Remove((MeasureUnit.Length) - 4, 4)
         End If
 
     End Sub

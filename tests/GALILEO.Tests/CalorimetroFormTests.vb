@@ -363,7 +363,7 @@ Public Class CalorimetroFormTests
                End Sub)
         ui.Run(Sub()
                    Assert.Equal((3.1416).ToString("#0.0000"), f.BeamAreaTXT.Text)
-                   Assert.Equal("kW/cm2", Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text)
+                   Assert.Equal("kW/cm2", Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text.Replace(vbCrLf, ""))
                End Sub)
         ui.WaitFor(Function() Shown(ui) = (2.5 / 3.1416).ToString("#0.000"))
         ' A rectangle 10 x 20 mm is 2 cm2.
@@ -380,8 +380,10 @@ Public Class CalorimetroFormTests
     <Fact> Public Sub D15_EepromTableBehindThePasswordStartsTheWriterTool()
         Dim ui = Open()
         Dim f = Window(ui)
+        ' The program writes the tool next to its own exe: here that is the test host's folder.
         Dim tool = IO.Path.Combine(Application.StartupPath, "appres.exe")
         IO.File.Delete(tool)
+        Dim clicked = Date.Now.AddSeconds(-1)
         Dim done = Begin(ui, f.ExtrasTab, Sub() f.EEPROMBTN.PerformClick())
         ui.WaitFor(Function() Application.OpenForms.OfType(Of EEPROM_PW)().Any(Function(p) p.Visible))
         ui.Run(Sub()
@@ -402,10 +404,11 @@ Public Class CalorimetroFormTests
         Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(WriterFolder(), "EEpromWriter4.exe")), IO.File.ReadAllBytes(tool))
         Dim pid As Integer = 0
         ui.WaitFor(Function()
-                       pid = ProcessRunning("appres.exe")
+                       pid = ProcessRunning("appres.exe", clicked)
                        Return pid <> 0
                    End Function)
         Process.GetProcessById(pid).Kill()
+        IO.File.Delete(tool)
         ui.Run(Sub() table.Close())
         Assert.True(done.Wait(10000))
     End Sub
@@ -419,13 +422,15 @@ Public Class CalorimetroFormTests
         Return IO.Path.Combine(d.FullName, "stubs", "EEpromWriter4", "bin")
     End Function
 
-    ''' <summary>Id of a running process whose command line names program; 0 if none.</summary>
-    Private Shared Function ProcessRunning(program As String) As Integer
+    ''' <summary>Id of a process started since a time whose command line names program (under Mono a
+    ''' .exe runs as "mono program"); 0 if none.</summary>
+    Private Shared Function ProcessRunning(program As String, since As Date) As Integer
         For Each p In IO.Directory.GetDirectories("/proc")
             Dim id As Integer
             If Not Integer.TryParse(IO.Path.GetFileName(p), id) Then Continue For
             Try
-                If IO.File.ReadAllText(IO.Path.Combine(p, "cmdline")).Contains(program) Then Return id
+                If IO.File.ReadAllText(IO.Path.Combine(p, "cmdline")).Contains(program) AndAlso
+                   Process.GetProcessById(id).StartTime >= since Then Return id
             Catch ex As Exception
             End Try
         Next
