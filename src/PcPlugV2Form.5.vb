@@ -57,9 +57,9 @@ Partial Public Class PcPlugV2Form
                         Number.SlideMinLabel = "0"
                         Number.SlideMin = 0
                         TrendGraph.YMaxRealD = Math.Round(PcPlugV2EEPROM1.FSSCH * MultiplyFactor / _area, 2)
-                        TrendGraph.YMaxX1 = Math.Round(PcPlugV2EEPROM1.FSSCH * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
+                        TrendGraph(RangesMultiplyFactorX1) = Math.Round(PcPlugV2EEPROM1.FSSCH * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
                         EnergyFitChart.YMaxRealD = Math.Round(PcPlugV2EEPROM1.FSSCH * MultiplyFactor / _area, 2)
-                        EnergyFitChart.YMaxX1 = Math.Round(PcPlugV2EEPROM1.FSSCH * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
+                        EnergyFitChart(RangesMultiplyFactorX1) = Math.Round(PcPlugV2EEPROM1.FSSCH * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
                         NeedleGraph1.Max = Math.Round(PcPlugV2EEPROM1.FSSCH * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
                         PcPlugV2Samples1.MaxX1 = Math.Round(PcPlugV2EEPROM1.FSSCH * MultiplyFactor / _area, 2)
                     Case 10 'X10
@@ -70,9 +70,9 @@ Partial Public Class PcPlugV2Form
                         Number.SlideMinLabel = "0"
                         Number.SlideMin = 0
                         TrendGraph.YMaxRealD = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 2)
-                        TrendGraph.YMaxX10 = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
+                        TrendGraph(RangesMultiplyFactorX10) = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
                         EnergyFitChart.YMaxRealD = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 2)
-                        EnergyFitChart.YMaxX10 = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
+                        EnergyFitChart(RangesMultiplyFactorX10) = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
                         NeedleGraph1.Max = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
                         PcPlugV2Samples1.MaxX10 = Math.Round(PcPlugV2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 2)
                 End Select
@@ -84,13 +84,13 @@ Partial Public Class PcPlugV2Form
                         Number.SlideMin = 0
                         Number.SlideMinLabel = "0"
                         EnergyFitChart.YMaxRealD = Math.Round(PcPlugV2EEPROM1.FSSCJ * MultiplyFactor / _area, 2)
-                        EnergyFitChart.YMaxX1 = Math.Round(PcPlugV2EEPROM1.FSSCJ * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
+                        EnergyFitChart(RangesMultiplyFactorX1) = Math.Round(PcPlugV2EEPROM1.FSSCJ * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
                         NeedleGraph1.Max = Math.Round(PcPlugV2EEPROM1.FSSCJ * RangesMultiplyFactorX1 * MultiplyFactor / _area, 2)
                         PcPlugV2Samples1.MaxX1 = Math.Round(PcPlugV2EEPROM1.FSSCJ * MultiplyFactor / _area, 2)
                     Case 10 'X10
                         Number.SlideMaxlabel = Math.Round(PcPlugV2EEPROM1.FSSCJ / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2) & ""
                         EnergyFitChart.YMaxRealD = Math.Round(PcPlugV2EEPROM1.FSSCJ / 10 * MultiplyFactor / _area, 2)
-                        EnergyFitChart.YMaxX10 = Math.Round(PcPlugV2EEPROM1.FSSCJ / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
+                        EnergyFitChart(RangesMultiplyFactorX10) = Math.Round(PcPlugV2EEPROM1.FSSCJ / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
                         Number.SlideMax = Math.Round(PcPlugV2EEPROM1.FSSCJ / 10 * RangesMultiplyFactorX10 * MultiplyFactor / _area, 2)
                         Number.SlideMin = 0
                         Number.SlideMinLabel = "0"
@@ -100,8 +100,8 @@ Partial Public Class PcPlugV2Form
         End Select
         ' Formatted with the invariant culture, so the decimal separator is "." whatever the
         ' user's locale.
-        TrendGraph.YMax_TXTBX.Text = TrendGraph.YMaxX1.ToString(CultureInfo.InvariantCulture)
-        EnergyFitChart.YMax_TXTBX.Text = EnergyFitChart.YMaxX1.ToString(CultureInfo.InvariantCulture)
+        TrendGraph.YMax_TXTBX.Text = TrendGraph(RangesMultiplyFactorX1).ToString(CultureInfo.InvariantCulture)
+        EnergyFitChart.YMax_TXTBX.Text = EnergyFitChart(RangesMultiplyFactorX1).ToString(CultureInfo.InvariantCulture)
     End Sub
 
     Public Sub SetDisplayCTRLS()

@@ -67,7 +67,7 @@ Partial Public Class PcPlugV2Form
         If Ledcolor = 3 Then 'This is for LED without visible blinking. Usually used while here needs 2 actions (Acquisition AND fitting)
             ' BeginInvoke queues TimerFitLedEnable on the form's message loop, so the timer starts
             ' after this call returns rather than partway through it.
-            Dim d As Notifydone = New Notifydone(AddressOf TimerFitLedEnable)
+            Dim d As MethodInvoker = New MethodInvoker(AddressOf TimerFitLedEnable)
             Me.BeginInvoke(d)
             Number.NumericValueLBL.ForeColor = SystemColors.ControlDark
             ' While the fit is pending, the greyed display shows only the current offset, which is
