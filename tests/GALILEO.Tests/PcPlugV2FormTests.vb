@@ -1,0 +1,153 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports GALILEO
+
+''' <summary>
+''' PcPlugV2Form opened as StartForm.LaunchPcPlugV2 opens it (New, DeviceSerial, DeviceNumber,
+''' Application.Run on an STA thread), against a simulated PCPlug_V2 (head A40, 12.5 W at 1064 nm).
+''' </summary>
+Public Class PcPlugV2FormTests
+    Implements IDisposable
+
+    Private Const Serial As String = "V2T00001"
+    Private Const Head As String = "PCPlug_V2;" & Serial & ";HEADN=A40;SERNU=220342;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.25;JSENS=0.5;COTEB=0.008;CALDU=01/06/2026;FSSCH=40;FSSCJ=10;PNOMW=40;PMSEW=4;ENOMJ=10;EMSEJ=1;STHEJ=0.05;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;L200=200;L266=266;L355=355;L532=532;L625=625;L700=700;L835=835;L925=925;L1064=1064;L1310=1310;L1480=1480;L1550=1550;L1625=1625;L2100=2100;L2940=2940;L10600=10600;CF200=1.080;CF266=1.060;CF355=1.040;CF532=1.020;CF625=1.010;CF700=1.005;CF835=1.000;CF925=1.000;CF1064=1.000;CF1310=0.995;CF1480=0.990;CF1550=0.990;CF1625=0.985;CF2100=0.980;CF2940=0.975;CF10600=0.960;WAVEL=1064;POWER=12.5;TEMP=25.3"
+
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "pcplugv2-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Devices As String = Path.Combine(Folder, "devices.txt")
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        Environment.SetEnvironmentVariable("GALILEO_DEVICES", Devices)
+        Environment.SetEnvironmentVariable("GALILEO_SETTINGS", Folder)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Directory.Delete(Folder, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+#Region "Helpers"
+
+    ''' <summary>Plugs the board in (extra keys override the head's), or unplugs it with Nothing.</summary>
+    Private Sub Plug(extra As String)
+        Dim text = If(extra Is Nothing, "", Head & extra & Environment.NewLine)
+        File.WriteAllText(Devices, text)
+        ' The stand-in looks again at a file once it is 100 ms old.
+        Thread.Sleep(250)
+    End Sub
+
+    Private Function Open(Optional extra As String = "") As UiThread
+        Plug(extra)
+        Return New UiThread(Function()
+                                Dim f As New PcPlugV2Form
+                                f.DeviceSerial = Serial
+                                f.DeviceNumber = 1
+                                Return f
+                            End Function, 60000)
+    End Function
+
+    Private Shared Function Window(ui As UiThread) As PcPlugV2Form
+        Return DirectCast(ui.Form, PcPlugV2Form)
+    End Function
+
+    Private Shared Function Number(ui As UiThread) As DisplayNumber
+        Return ui.Find(Of DisplayNumber)("DisplayNumber")
+    End Function
+
+    Private Shared Function Parse(text As String) As Double
+        Dim value As Double
+        If Not Double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, value) Then Return Double.NaN
+        Return value
+    End Function
+
+    ''' <summary>The big number of the number display.</summary>
+    Private Shared Function Shown(ui As UiThread) As Double
+        Dim n = Number(ui)
+        Return ui.Run(Function() Parse(n.NumericValueLBL.Text))
+    End Function
+
+    Private Shared Sub WaitForReading(ui As UiThread, expected As Double, Optional tolerance As Double = 0.05, Optional timeoutMs As Integer = 15000)
+        ui.WaitFor(Function() Math.Abs(Parse(Number(ui).NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
+    End Sub
+
+    ''' <summary>A user's click (CheckBox and Button alike): OnClick runs, so AutoCheck toggles first.</summary>
+    Private Shared Sub UserClick(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub Click(ui As UiThread, c As Control)
+        ui.Run(Sub() UserClick(c))
+    End Sub
+
+    ''' <summary>Clicks without waiting, for handlers that open a modal dialog.</summary>
+    Private Shared Sub ClickLater(ui As UiThread, c As Control)
+        ui.Form.BeginInvoke(New Action(Sub() UserClick(c)))
+    End Sub
+
+    ''' <summary>Types text into a box and presses Enter.</summary>
+    Private Shared Sub Enter(ui As UiThread, box As TextBox, text As String)
+        ui.Run(Sub()
+                   box.Text = text
+                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
+               End Sub)
+    End Sub
+
+    Private Shared Function OpenForm(ui As UiThread, match As Func(Of Form, Boolean), Optional timeoutMs As Integer = 10000) As Form
+        Dim found As Form = Nothing
+        ui.WaitFor(Function()
+                       found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso match(f))
+                       Return found IsNot Nothing
+                   End Function, timeoutMs)
+        Return found
+    End Function
+
+    ''' <summary>Answers the message box with the given title.</summary>
+    Private Shared Sub Answer(ui As UiThread, title As String, button As String)
+        Dim box = OpenForm(ui, Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Text = title)
+        ui.Run(Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick())
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(k) AllControls(k)))
+    End Function
+
+    ''' <summary>Fills the open file dialog's name and accepts it.</summary>
+    Private Shared Sub ChooseFile(ui As UiThread, fileName As String, button As String)
+        Dim dialog = OpenForm(ui, Function(f) f.GetType().Name = "DialogForm")
+        ui.Run(Sub()
+                   Dim controls = AllControls(dialog).ToList()
+                   controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = fileName
+                   controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+               End Sub)
+    End Sub
+
+    Private Shared Function Lines(fileName As String) As String()
+        Using reader As New StreamReader(New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Return reader.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        End Using
+    End Function
+
+#End Region
+
+    <Fact> Public Sub D1_LiveReadingWithTemperatureAndCoolAlarm()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            Dim thermo = ui.Find(Of Thermometer2)("Thermometer2")
+            Assert.Equal("25.3°C", ui.Run(Function() thermo.Val_NumberLBL.Text))
+            Assert.Equal("W", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
+            Assert.Contains("A40", ui.Run(Function() w.Text))
+
+            Plug(";COOL=1")
+            ui.WaitFor(Function() w.PanelCOOL.Visible)
+            Dim stats = ui.Find(Of StatisticsCTRL)("StatisticsCTRL")
+            Assert.Equal("COOL HEAD!!", ui.Run(Function() stats.OverflowLBL.Text))
+            Plug("")
+            ui.WaitFor(Function() Not w.PanelCOOL.Visible)
+        End Using
+    End Sub
+End Class
