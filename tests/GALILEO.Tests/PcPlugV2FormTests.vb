@@ -150,4 +150,92 @@ Public Class PcPlugV2FormTests
             ui.WaitFor(Function() Not w.PanelCOOL.Visible)
         End Using
     End Sub
+    <Fact> Public Sub D2_FitThenEnergyFromTheStreamShots()
+        Using ui = Open(";KEFUN=8")
+            Dim w = Window(ui)
+            Dim n = Number(ui)
+            Assert.True(ui.Run(Function() w.FitCHBX.Checked AndAlso w.EnergyCHBX.Visible AndAlso Not w.PowerCHBX.Visible))
+            ' FIT: the power averaged over the shot is latched with the LED red.
+            ui.WaitFor(Function() n.EnergyLed1.LedColor = Color.Red AndAlso Math.Abs(Parse(n.NumericValueLBL.Text) - 12.5) < 0.1, 20000)
+
+            ' Energy needs a head at rest: the laser goes off, then shots of 0.8 J come.
+            Plug(";KEFUN=8;POWER=0")
+            ui.WaitFor(Function() n.EnergyLed1.LedColor = Color.Lime, 15000)
+            Thread.Sleep(2500)
+            Click(ui, w.EnergyCHBX)
+            Assert.True(ui.Run(Function() w.EnergyCHBX.Checked AndAlso n.MeasureUnitLBL.Text = "J"))
+            Plug(";KEFUN=8;POWER=0;ENERGY=0.8")
+            ui.WaitFor(Function() n.EnergyLed1.LedColor = Color.Red AndAlso Math.Abs(Parse(n.NumericValueLBL.Text) - 0.8) < 0.02, 15000)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D3_RangeX10FallsBackToX1OnOverflow()
+        Using ui = Open(";POWER=2")
+            Dim w = Window(ui)
+            WaitForReading(ui, 2)
+            Assert.Equal({"0 - 40 W", "0 - 4 W"}, ui.Run(Function() {w.Range1.Text, w.Range10.Text}))
+            Click(ui, w.Range10)
+            ' x10 shows one more decimal.
+            ui.WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(Number(ui).NumericValueLBL.Text, "^2[.,]00\d$"))
+            Assert.True(ui.Run(Function() w.Range10.Checked AndAlso Not w.Range1.Checked))
+
+            Plug(";POWER=12.5")
+            ui.WaitFor(Function() w.Range1.Checked AndAlso Not w.Range10.Checked)
+            WaitForReading(ui, 12.5)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D4_ZeroShowsNoticeThenDone()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            ClickLater(ui, w.ZeroADCBTN)
+            Answer(ui, "WARNING", "OK")
+            ' The window waits for the board's "zero done" bit with the notice up (UI thread busy,
+            ' so it is watched from here).
+            Dim notice As ZeroingForm = Nothing
+            Dim sawWorking = False, sawDone = False
+            Dim sw = Stopwatch.StartNew()
+            Do While Not sawDone AndAlso sw.ElapsedMilliseconds < 10000
+                Try
+                    If notice Is Nothing Then notice = Application.OpenForms.OfType(Of ZeroingForm)().FirstOrDefault()
+                    If notice IsNot Nothing AndAlso notice.Visible Then
+                        If notice.Label1.Visible Then sawWorking = True
+                        If sawWorking AndAlso notice.Label2.Visible AndAlso Not notice.Label1.Visible Then sawDone = True
+                    End If
+                Catch ex As InvalidOperationException
+                End Try
+                Thread.Sleep(10)
+            Loop
+            Assert.True(sawWorking, "zeroing notice")
+            Assert.True(sawDone, "zeroing done")
+            ui.WaitFor(Function() Not notice.Visible)
+            WaitForReading(ui, 12.5)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D5_WavelengthFromTableFixedAndUser()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            ClickLater(ui, w.SelectLambdaBTN)
+            Dim edit = DirectCast(OpenForm(ui, Function(f) TypeOf f Is LambdaEdit), LambdaEdit)
+            Assert.Equal("Edit Lambda from 200nm to 2100nm", ui.Run(Function() edit.EditLambdaLBL.Text))
+            Assert.Equal({"2940", "10600"}, ui.Run(Function() {edit.FixedLambdaBTN1.Text, edit.FixedLambdaBTN2.Text}))
+            ' User wavelength 1 = 600 nm, between the table's 532 nm (1.02) and 625 nm (1.01).
+            Click(ui, edit.EditUserLambdaBTN1)
+            Enter(ui, edit.UserLambdaTXT1, "600")
+            Click(ui, edit.UserLambdaBTN1)
+            ui.WaitFor(Function() w.LambdaLBL.Text = "600nm" AndAlso Not edit.Visible)
+            WaitForReading(ui, 12.5 * (1.02 - 0.01 * (600 - 532) / (625 - 532)))
+
+            ' A fixed wavelength outside the interpolated span takes its own coefficient.
+            ClickLater(ui, w.SelectLambdaBTN)
+            OpenForm(ui, Function(f) f Is edit)
+            Assert.Equal("600", ui.Run(Function() edit.UserLambdaBTN1.Text))
+            Click(ui, edit.FixedLambdaBTN1)
+            ui.WaitFor(Function() w.LambdaLBL.Text = "2940nm")
+            WaitForReading(ui, 12.5 * 0.975)
+        End Using
+    End Sub
 End Class
