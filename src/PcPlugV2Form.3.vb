@@ -117,6 +117,7 @@ Partial Public Class PcPlugV2Form
             NeedleGraph1.MeasureUnit = MeasureUnitPrefix & _measureunit
             Number.MeasureUnit = MeasureUnitPrefix & _measureunit
             Graphnumber.MeasureUnit = MeasureUnitPrefix & _measureunit
+            DataLogging1.MeasurementUnit = MeasureUnitPrefix & _measureunit
         End Set
     End Property
 

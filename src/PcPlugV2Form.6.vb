@@ -248,12 +248,12 @@ Partial Public Class PcPlugV2Form
 
     Sub AreaDensity(ByVal Activate As Boolean)
         If Activate = True Then
-            ' Calls must stay paired. The False branch trims a fixed five characters from the end,
-            ' whatever they are, and throws ArgumentOutOfRangeException if MeasureUnit is shorter
-            ' than that.
+            ' Calls must stay paired. The False branch trims the four characters of "/cm2" from the
+            ' end, whatever they are, and throws ArgumentOutOfRangeException if MeasureUnit is
+            ' shorter than that.
             MeasureUnit += "/cm2"
         Else
-            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 5)
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
         End If
     End Sub
 

@@ -238,4 +238,157 @@ Public Class PcPlugV2FormTests
             WaitForReading(ui, 12.5 * 0.975)
         End Using
     End Sub
+    <Fact> Public Sub D6_OffsetFromTheCurrentReading()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Dim n = Number(ui)
+            WaitForReading(ui, 12.5)
+            Click(ui, w.OffSetCHKBX)
+            Assert.True(ui.Run(Function() n.OffSetValLBL.Visible))
+            Assert.InRange(Parse(ui.Run(Function() n.OffSetValLBL.Text)), 12.4, 12.6)
+            WaitForReading(ui, 0)
+            Click(ui, w.OffSetCHKBX)
+            WaitForReading(ui, 12.5)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D7_ProcessLimitsMarkersAndAlarmColour()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Dim n = Number(ui)
+            WaitForReading(ui, 12.5)
+            ui.Run(Sub()
+                       w.LimitsMaxTXT.Text = "10"
+                       w.LimitsMINTXT.Text = "5"
+                   End Sub)
+            Click(ui, w.SetLimitsCHBX)
+            Assert.True(ui.Run(Function() n.ProcessMaxLine.Visible AndAlso n.ProcessMinLine.Visible))
+            ui.WaitFor(Function() n.NumericSlide.ProgressBarColor = Color.Red)
+            Enter(ui, w.LimitsMaxTXT, "20")
+            ui.WaitFor(Function() n.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+            Click(ui, w.SetLimitsCHBX)
+            Assert.False(ui.Run(Function() n.ProcessMaxLine.Visible))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D8_StatisticsResetAndSaveToFile()
+        Dim file = Path.Combine(Folder, "stat.txt")
+        Using ui = Open()
+            Dim w = Window(ui)
+            Dim stats = ui.Find(Of StatisticsCTRL)("StatisticsCTRL")
+            WaitForReading(ui, 12.5)
+            ui.Run(Sub() w.StatModeCMB.SelectedItem = "Continuos")
+            ui.WaitFor(Function() Math.Abs(Parse(stats.AverageLBL.Text) - 12.5) < 0.05 AndAlso Parse(stats.MaxLBL.Text) >= Parse(stats.MinLBL.Text))
+            Click(ui, w.ResetStatBTN)
+            Assert.Equal("-----", ui.Run(Function() stats.AverageLBL.Text))
+
+            ClickLater(ui, w.StatSaveBTN)
+            ChooseFile(ui, file, "Save")
+            ui.WaitFor(Function() w.StatSaveBTN.Text = "STOP" AndAlso w.StatSavingLBL.Available)
+            ' A row at each statistics update; the file is complete once saving stops.
+            Thread.Sleep(1500)
+            Click(ui, w.StatSaveBTN)
+            Assert.Equal("SAVE...", ui.Run(Function() w.StatSaveBTN.Text))
+        End Using
+        Dim saved = Lines(file)
+        Assert.StartsWith("A40", saved(1))
+        Assert.Contains("Pavg (W)", saved(2))
+        Assert.InRange(Parse(saved(3).Split(ControlChars.Tab)(4)), 12.45, 12.55)
+    End Sub
+
+    <Fact> Public Sub D9_DataLoggingToAFileTheViewerReads()
+        Dim file = Path.Combine(Folder, "log.txt")
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            Enter(ui, w.LogSecondsTXT, "0.5")
+            ClickLater(ui, w.SaveLogBTN)
+            ChooseFile(ui, file, "Save")
+            ui.WaitFor(Function() w.SaveLogBTN.Text = "STOP" AndAlso w.LogSavingLBL.Available)
+            ' Rows every 0.5 s; the file is complete once logging stops.
+            Thread.Sleep(2000)
+            Click(ui, w.SaveLogBTN)
+            Assert.Equal("SAVE...", ui.Run(Function() w.SaveLogBTN.Text))
+            Dim logged = Lines(file)
+            Assert.InRange(logged.Length, 6, 9)
+            Assert.Equal("A40     " & ControlChars.Tab & "220342" & ControlChars.Tab & "1064nm", logged(1))
+            Assert.Contains("Power (W)", logged(2))
+            Assert.InRange(Parse(logged(3).Split(ControlChars.Tab)(2)), 12.45, 12.55)
+
+            ClickLater(ui, w.LoadLoggedDataBTN)
+            ChooseFile(ui, file, "Open")
+            Dim viewer = DirectCast(OpenForm(ui, Function(f) TypeOf f Is LoadDataLogForm), LoadDataLogForm)
+            Assert.Equal("220342", ui.Run(Function() viewer.SerialLBL.Text))
+            ui.Run(Sub() viewer.Close())
+        End Using
+    End Sub
+
+    <Fact> Public Sub D10_ResponseNaturalAndAccelerated()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            Assert.Equal("Response Time: NATURAL", ui.Run(Function() w.AccStatusLBL.Text))
+            Click(ui, w.AccAccCHBX)
+            Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() w.AccStatusLBL.Text))
+            Assert.True(ui.Run(Function() w.AccAccCHBX.Checked AndAlso Not w.AccNaturalCHBX.Checked))
+            WaitForReading(ui, 12.5)
+            Click(ui, w.AccNaturalCHBX)
+            Assert.Equal("Response Time: NATURAL", ui.Run(Function() w.AccStatusLBL.Text))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D11_MoreAndFewerDecimals()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Dim n = Number(ui)
+            WaitForReading(ui, 12.5)
+            Assert.Matches("^12[.,]\d\d$", ui.Run(Function() n.NumericValueLBL.Text))
+            Click(ui, w.MoreDecimalsBTN)
+            ui.WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(n.NumericValueLBL.Text, "^12[.,]\d{3}$"))
+            Click(ui, w.LessDecimalBTN)
+            Click(ui, w.LessDecimalBTN)
+            ui.WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(n.NumericValueLBL.Text, "^12[.,]\d$"))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D12_Averaging()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            Enter(ui, w.AverageTXT, "1")
+            Assert.True(ui.Run(Function() w.AverageLBL.Available))
+            Assert.Equal("Average: 1 s", ui.Run(Function() w.AverageLBL.Text))
+            Plug(";POWER=6")
+            WaitForReading(ui, 6)
+            Enter(ui, w.AverageTXT, "0")
+            Assert.False(ui.Run(Function() w.AverageLBL.Available))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D13_MultiplyFactor()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            Enter(ui, w.MulFactorTXT, "2")
+            Assert.Equal("Scale Factor = 2", ui.Run(Function() w.MulFactorLBL.Text))
+            WaitForReading(ui, 25)
+            Assert.Equal("80", ui.Run(Function() Number(ui).SlideMaxLBL.Text))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D14_BeamAreaGivesPowerDensity()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Dim n = Number(ui)
+            WaitForReading(ui, 12.5)
+            Click(ui, w.BeamCircularCHBX)
+            ui.Run(Sub() w.BeamCircDiamTXT.Text = "10")
+            Assert.Equal((Math.PI * 0.25).ToString("#0.0000"), ui.Run(Function() w.BeamAreaTXT.Text))
+            Assert.Equal("W/cm2", ui.Run(Function() n.MeasureUnitLBL.Text.Replace(vbCrLf, "").Replace(vbLf, "")))
+            WaitForReading(ui, 12.5 / (Math.PI * 0.25))
+            Click(ui, w.BeamCircularCHBX)
+            Assert.Equal("W", ui.Run(Function() n.MeasureUnitLBL.Text))
+            WaitForReading(ui, 12.5)
+        End Using
+    End Sub
 End Class
