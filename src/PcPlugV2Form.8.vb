@@ -485,9 +485,9 @@ Partial Public Class PcPlugV2Form
         EEPROMForm.DataGridView1.Columns(3).Resizable = DataGridViewTriState.False
     End Sub
     Private Sub EEpromGridViewWriteClick(ByVal sender As DataGridView, ByVal e As DataGridViewCellEventArgs)
-        Dim paramName As String = EEPROMForm.DataGridView1.Rows(e.RowIndex).Cells(0).Value
+        Dim paramName As String = EEPROMForm.DataGridView1.Rows(e.RowIndex).Cells("PARAMETRO").Value
         If paramName = "WSENS" Then
-            Dim paramValue As Double = EEPROMForm.DataGridView1.Rows(e.RowIndex).Cells(2).Value
+            Dim paramValue As Double = EEPROMForm.DataGridView1.Rows(e.RowIndex).Cells("VALORE").Value
             ' The sampling object takes the new sensitivity before the serial command is sent.
             PcPlugV2Samples1.PowerSensibility = paramValue
             ' The head takes the sensitivity as an integer scaled by 100000. For example, 0.25

@@ -391,4 +391,109 @@ Public Class PcPlugV2FormTests
             WaitForReading(ui, 12.5)
         End Using
     End Sub
+    <Fact> Public Sub D15_EepromTableBehindPasswordWritesWsens()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            ClickLater(ui, w.EEPROMBTN)
+            Dim pw = DirectCast(OpenForm(ui, Function(f) TypeOf f Is EEPROM_PW), EEPROM_PW)
+            ui.Run(Sub()
+                       pw.PW_TXTBOX.Text = "1234"
+                       pw.OK_BTN.PerformClick()
+                   End Sub)
+            Assert.True(ui.Run(Function() pw.WrongPW_LBL.Visible AndAlso pw.Visible))
+            ui.Run(Sub()
+                       pw.PW_TXTBOX.Text = "1978"
+                       pw.OK_BTN.PerformClick()
+                   End Sub)
+            Dim table = DirectCast(OpenForm(ui, Function(f) TypeOf f Is EEPROMForm), EEPROMForm)
+            Dim grid = table.DataGridView1
+            Dim wsens = ui.Run(Function() grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("PARAMETRO").Value) = "WSENS"))
+            Assert.Equal("0.25", ui.Run(Function() CStr(wsens.Cells("VALORE").Value)))
+            Assert.Equal("PM New", ui.Run(Function() CStr(grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("PARAMETRO").Value) = "KEFUN").Cells("VALORE").Value)))
+            ' A new sensitivity typed in the grid, then its Write button.
+            ui.Run(Sub()
+                       wsens.Cells("VALORE").Value = "0.5"
+                       Dim write = grid.Columns.OfType(Of DataGridViewButtonColumn)().Single().Index
+                       grid.CurrentCell = wsens.Cells(write)
+                       GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(write, wsens.Index)})
+                   End Sub)
+            ui.Run(Sub() table.Close())
+            ' The head's signal is unchanged, so the reading halves with the doubled sensitivity.
+            WaitForReading(ui, 6.25)
+        End Using
+        ' The head keeps the new sensitivity: the next open reads it back.
+        Using ui = Open()
+            WaitForReading(ui, 6.25)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D16_CalibrationDueWithDontRemindMe()
+        Using ui = Open(";CALDU=01/01/2020")
+            Dim w = Window(ui)
+            Assert.Equal("January 01, 2021", ui.Run(Function() w.CalDueLBL.Text))
+            Assert.Equal(Color.Red, ui.Run(Function() w.CalibrationPanel.BackColor))
+            Assert.True(ui.Run(Function() w.CalDueExpiredLBL.Available))
+            Click(ui, w.CalDueCHBX)
+            Assert.False(ui.Run(Function() w.CalDueExpiredLBL.Available))
+        End Using
+        Using ui = Open(";CALDU=01/01/2020")
+            Dim w = Window(ui)
+            Assert.True(ui.Run(Function() w.CalDueCHBX.Checked))
+            Assert.False(ui.Run(Function() w.CalDueExpiredLBL.Available))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D17_ScreenshotToBmp()
+        Dim file = Path.Combine(Folder, "shot.bmp")
+        Using ui = Open()
+            Dim w = Window(ui)
+            ClickLater(ui, w.ScreenShotBTN)
+            ChooseFile(ui, file, "Save")
+            ui.WaitFor(Function() IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0)
+            Dim size = ui.Run(Function() w.Bounds.Size)
+            Using shot As New Bitmap(file)
+                Assert.Equal(size, shot.Size)
+            End Using
+        End Using
+    End Sub
+
+    <Fact> Public Sub D18_SettingsKeptPerHeadSerial()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Click(ui, w.TrendCHKBX)
+            Enter(ui, w.MulFactorTXT, "2")
+            Click(ui, w.Range10)
+        End Using
+        Using ui = Open()
+            Dim w = Window(ui)
+            Assert.True(ui.Run(Function() w.TrendCHKBX.Checked AndAlso Not w.NumberCHKBX.Checked))
+            Assert.True(ui.Run(Function() ui.Find(Of Graph)("Graph").Visible))
+            Assert.Equal("2", ui.Run(Function() w.MulFactorTXT.Text))
+            Assert.True(ui.Run(Function() w.Range10.Checked))
+        End Using
+        ' Another head on the same board starts from the defaults.
+        Using ui = Open(";SERNU=220999")
+            Dim w = Window(ui)
+            Assert.True(ui.Run(Function() w.NumberCHKBX.Checked AndAlso w.Range1.Checked))
+            Assert.Equal("1", ui.Run(Function() w.MulFactorTXT.Text))
+        End Using
+    End Sub
+
+    <Fact> Public Sub D19_BoardUnpluggedClosesTheWindow()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Dim gone As String = Nothing
+            ui.Run(Sub() AddHandler w.Device_Disconnected, Sub(s) gone = s)
+            WaitForReading(ui, 12.5)
+            Plug(Nothing)
+            Answer(ui, "CRTICAL ERROR", "OK")
+            Dim sw = Stopwatch.StartNew()
+            Do Until w.IsDisposed OrElse sw.ElapsedMilliseconds > 10000
+                Thread.Sleep(50)
+            Loop
+            Assert.True(w.IsDisposed, "window closed")
+            Assert.Equal(Serial, gone)
+        End Using
+    End Sub
 End Class
