@@ -448,6 +448,9 @@ Public Class PcPlugV2FormTests
         Dim file = Path.Combine(Folder, "shot.bmp")
         Using ui = Open()
             Dim w = Window(ui)
+            ' The window is wider than the test screen: the user puts it inside the screen first
+            ' (X11 refuses to copy pixels from outside the screen).
+            ui.Run(Sub() w.Bounds = New Rectangle(0, 0, 1200, 700))
             ClickLater(ui, w.ScreenShotBTN)
             ChooseFile(ui, file, "Save")
             ui.WaitFor(Function() IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0)
@@ -465,6 +468,7 @@ Public Class PcPlugV2FormTests
             Enter(ui, w.MulFactorTXT, "2")
             Click(ui, w.Range10)
         End Using
+        IO.File.AppendAllText("/tmp/i4/d18.txt", String.Join(",", Directory.GetFiles(Folder)) & vbLf)
         Using ui = Open()
             Dim w = Window(ui)
             Assert.True(ui.Run(Function() w.TrendCHKBX.Checked AndAlso Not w.NumberCHKBX.Checked))
@@ -475,6 +479,7 @@ Public Class PcPlugV2FormTests
         ' Another head on the same board starts from the defaults.
         Using ui = Open(";SERNU=220999")
             Dim w = Window(ui)
+            IO.File.AppendAllText("/tmp/i4/d18.txt", ui.Run(Function() w.TrendCHKBX.Checked & " " & w.NumberCHKBX.Checked & " " & ui.Find(Of Graph)("Graph").Visible & " " & w.MulFactorTXT.Text & " " & w.Range10.Checked & " " & w.Range1.Checked))
             Assert.True(ui.Run(Function() w.NumberCHKBX.Checked AndAlso w.Range1.Checked))
             Assert.Equal("1", ui.Run(Function() w.MulFactorTXT.Text))
         End Using
