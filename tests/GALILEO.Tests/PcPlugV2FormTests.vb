@@ -11,8 +11,9 @@ Imports GALILEO
 Public Class PcPlugV2FormTests
     Implements IDisposable
 
-    Private Const Serial As String = "V2T00001"
-    Private Const Head As String = "PCPlug_V2;" & Serial & ";HEADN=A40;SERNU=220342;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.25;JSENS=0.5;COTEB=0.008;CALDU=01/06/2026;FSSCH=40;FSSCJ=10;PNOMW=40;PMSEW=4;ENOMJ=10;EMSEJ=1;STHEJ=0.05;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;L200=200;L266=266;L355=355;L532=532;L625=625;L700=700;L835=835;L925=925;L1064=1064;L1310=1310;L1480=1480;L1550=1550;L1625=1625;L2100=2100;L2940=2940;L10600=10600;CF200=1.080;CF266=1.060;CF355=1.040;CF532=1.020;CF625=1.010;CF700=1.005;CF835=1.000;CF925=1.000;CF1064=1.000;CF1310=0.995;CF1480=0.990;CF1550=0.990;CF1625=0.985;CF2100=0.980;CF2940=0.975;CF10600=0.960;WAVEL=1064;POWER=12.5;TEMP=25.3"
+    ' Each test has its own board, so what a board remembers (a written WSENS) stays with its test.
+    Private ReadOnly Serial As String = "V2" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpperInvariant()
+    Private Const Head As String = ";HEADN=A40;SERNU=220342;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.25;JSENS=0.5;COTEB=0.008;CALDU=01/06/2026;FSSCH=40;FSSCJ=10;PNOMW=40;PMSEW=4;ENOMJ=10;EMSEJ=1;STHEJ=0.05;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;L200=200;L266=266;L355=355;L532=532;L625=625;L700=700;L835=835;L925=925;L1064=1064;L1310=1310;L1480=1480;L1550=1550;L1625=1625;L2100=2100;L2940=2940;L10600=10600;CF200=1.080;CF266=1.060;CF355=1.040;CF532=1.020;CF625=1.010;CF700=1.005;CF835=1.000;CF925=1.000;CF1064=1.000;CF1310=0.995;CF1480=0.990;CF1550=0.990;CF1625=0.985;CF2100=0.980;CF2940=0.975;CF10600=0.960;WAVEL=1064;POWER=12.5;TEMP=25.3"
 
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "pcplugv2-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Devices As String = Path.Combine(Folder, "devices.txt")
@@ -34,7 +35,7 @@ Public Class PcPlugV2FormTests
 
     ''' <summary>Plugs the board in (extra keys override the head's), or unplugs it with Nothing.</summary>
     Private Sub Plug(extra As String)
-        Dim text = If(extra Is Nothing, "", Head & extra & Environment.NewLine)
+        Dim text = If(extra Is Nothing, "", "PCPlug_V2;" & Serial & Head & extra & Environment.NewLine)
         File.WriteAllText(Devices, text)
         ' The stand-in looks again at a file once it is 100 ms old.
         Thread.Sleep(250)
@@ -75,25 +76,17 @@ Public Class PcPlugV2FormTests
     End Sub
 
     ''' <summary>A user's click (CheckBox and Button alike): OnClick runs, so AutoCheck toggles first.</summary>
-    Private Shared Sub UserClick(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     Private Shared Sub Click(ui As UiThread, c As Control)
-        ui.Run(Sub() UserClick(c))
+        ui.Run(Sub() UiThread.Fire(c, "OnClick"))
     End Sub
 
     ''' <summary>Clicks without waiting, for handlers that open a modal dialog.</summary>
     Private Shared Sub ClickLater(ui As UiThread, c As Control)
-        ui.Form.BeginInvoke(New Action(Sub() UserClick(c)))
+        ui.Form.BeginInvoke(New Action(Sub() UiThread.Fire(c, "OnClick")))
     End Sub
 
-    ''' <summary>Types text into a box and presses Enter.</summary>
     Private Shared Sub Enter(ui As UiThread, box As TextBox, text As String)
-        ui.Run(Sub()
-                   box.Text = text
-                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
-               End Sub)
+        ui.Run(Sub() UiThread.TypeEnter(box, text))
     End Sub
 
     Private Shared Function OpenForm(ui As UiThread, match As Func(Of Form, Boolean), Optional timeoutMs As Integer = 10000) As Form
@@ -104,26 +97,6 @@ Public Class PcPlugV2FormTests
                    End Function, timeoutMs)
         Return found
     End Function
-
-    ''' <summary>Answers the message box with the given title.</summary>
-    Private Shared Sub Answer(ui As UiThread, title As String, button As String)
-        Dim box = OpenForm(ui, Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Text = title)
-        ui.Run(Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick())
-    End Sub
-
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return {c}.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(k) AllControls(k)))
-    End Function
-
-    ''' <summary>Fills the open file dialog's name and accepts it.</summary>
-    Private Shared Sub ChooseFile(ui As UiThread, fileName As String, button As String)
-        Dim dialog = OpenForm(ui, Function(f) f.GetType().Name = "DialogForm")
-        ui.Run(Sub()
-                   Dim controls = AllControls(dialog).ToList()
-                   controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = fileName
-                   controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
-               End Sub)
-    End Sub
 
     Private Shared Function Lines(fileName As String) As String()
         Using reader As New StreamReader(New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
@@ -190,7 +163,7 @@ Public Class PcPlugV2FormTests
             Dim w = Window(ui)
             WaitForReading(ui, 12.5)
             ClickLater(ui, w.ZeroADCBTN)
-            Answer(ui, "WARNING", "OK")
+            Assert.StartsWith("WARNING", ui.AnswerDialog(button:="OK"))
             ' The window waits for the board's "zero done" bit with the notice up (UI thread busy,
             ' so it is watched from here).
             Dim notice As ZeroingForm = Nothing
@@ -283,7 +256,7 @@ Public Class PcPlugV2FormTests
             Assert.Equal("-----", ui.Run(Function() stats.AverageLBL.Text))
 
             ClickLater(ui, w.StatSaveBTN)
-            ChooseFile(ui, file, "Save")
+            ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() w.StatSaveBTN.Text = "STOP" AndAlso w.StatSavingLBL.Available)
             ' A row at each statistics update; the file is complete once saving stops.
             Thread.Sleep(1500)
@@ -303,7 +276,7 @@ Public Class PcPlugV2FormTests
             WaitForReading(ui, 12.5)
             Enter(ui, w.LogSecondsTXT, "0.5")
             ClickLater(ui, w.SaveLogBTN)
-            ChooseFile(ui, file, "Save")
+            ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() w.SaveLogBTN.Text = "STOP" AndAlso w.LogSavingLBL.Available)
             ' Rows every 0.5 s; the file is complete once logging stops.
             Thread.Sleep(2000)
@@ -316,7 +289,7 @@ Public Class PcPlugV2FormTests
             Assert.InRange(Parse(logged(3).Split(ControlChars.Tab)(2)), 12.45, 12.55)
 
             ClickLater(ui, w.LoadLoggedDataBTN)
-            ChooseFile(ui, file, "Open")
+            ui.AnswerDialog(fileName:=file)
             Dim viewer = DirectCast(OpenForm(ui, Function(f) TypeOf f Is LoadDataLogForm), LoadDataLogForm)
             Assert.Equal("220342", ui.Run(Function() viewer.SerialLBL.Text))
             ui.Run(Sub() viewer.Close())
@@ -452,7 +425,7 @@ Public Class PcPlugV2FormTests
             ' (X11 refuses to copy pixels from outside the screen).
             ui.Run(Sub() w.Bounds = New Rectangle(0, 0, 1200, 700))
             ClickLater(ui, w.ScreenShotBTN)
-            ChooseFile(ui, file, "Save")
+            ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0)
             Dim size = ui.Run(Function() w.Bounds.Size)
             Using shot As New Bitmap(file)
@@ -468,7 +441,6 @@ Public Class PcPlugV2FormTests
             Enter(ui, w.MulFactorTXT, "2")
             Click(ui, w.Range10)
         End Using
-        IO.File.AppendAllText("/tmp/i4/d18.txt", String.Join(",", Directory.GetFiles(Folder)) & vbLf)
         Using ui = Open()
             Dim w = Window(ui)
             Assert.True(ui.Run(Function() w.TrendCHKBX.Checked AndAlso Not w.NumberCHKBX.Checked))
@@ -479,7 +451,6 @@ Public Class PcPlugV2FormTests
         ' Another head on the same board starts from the defaults.
         Using ui = Open(";SERNU=220999")
             Dim w = Window(ui)
-            IO.File.AppendAllText("/tmp/i4/d18.txt", ui.Run(Function() w.TrendCHKBX.Checked & " " & w.NumberCHKBX.Checked & " " & ui.Find(Of Graph)("Graph").Visible & " " & w.MulFactorTXT.Text & " " & w.Range10.Checked & " " & w.Range1.Checked))
             Assert.True(ui.Run(Function() w.NumberCHKBX.Checked AndAlso w.Range1.Checked))
             Assert.Equal("1", ui.Run(Function() w.MulFactorTXT.Text))
         End Using
@@ -492,7 +463,9 @@ Public Class PcPlugV2FormTests
             ui.Run(Sub() AddHandler w.Device_Disconnected, Sub(s) gone = s)
             WaitForReading(ui, 12.5)
             Plug(Nothing)
-            Answer(ui, "CRTICAL ERROR", "OK")
+            ' The reading thread tells the user and waits for OK.
+            Dim box = OpenForm(ui, Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Text = "CRTICAL ERROR")
+            box.Invoke(New Action(Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()))
             Dim sw = Stopwatch.StartNew()
             Do Until w.IsDisposed OrElse sw.ElapsedMilliseconds > 10000
                 Thread.Sleep(50)
