@@ -89,6 +89,11 @@ Public Class PcPlugV2FormTests
         ui.Run(Sub() UiThread.TypeEnter(box, text))
     End Sub
 
+    ''' <summary>Types and presses Enter without waiting, for input refused with a message box.</summary>
+    Private Shared Sub EnterLater(ui As UiThread, box As TextBox, text As String)
+        ui.Form.BeginInvoke(New Action(Sub() UiThread.TypeEnter(box, text)))
+    End Sub
+
     Private Shared Function OpenForm(ui As UiThread, match As Func(Of Form, Boolean), Optional timeoutMs As Integer = 10000) As Form
         Dim found As Form = Nothing
         ui.WaitFor(Function()
@@ -472,6 +477,43 @@ Public Class PcPlugV2FormTests
             Loop
             Assert.True(w.IsDisposed, "window closed")
             Assert.Equal(Serial, gone)
+        End Using
+    End Sub
+
+    <Fact> Public Sub PhotodiodeHeadUsesItsSensitivityTable()
+        ' PD head: mW, sensitivities PDS000.. every 100 nm from 400 to 1100 nm (x 1000); the laser is at 650 nm.
+        Using ui = Open(";KEFUN=9;POWER=0.0125;WAVEL=650;PDLIN=400;PDLFI=1100;PDLST=100;PDS000=200;PDS001=350;PDS002=500;PDS003=650;PDS004=800;PDS005=900;PDS006=950;PDS007=700")
+            Dim w = Window(ui)
+            Assert.Equal("mW", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
+            ClickLater(ui, w.SelectLambdaBTN)
+            Dim edit = DirectCast(OpenForm(ui, Function(f) TypeOf f Is LambdaEdit), LambdaEdit)
+            Assert.Equal("Edit Lambda from 400 nm to 1100 nm", ui.Run(Function() edit.EditLambdaLBL.Text))
+            Click(ui, edit.EditUserLambdaBTN2)
+            Enter(ui, edit.UserLambdaTXT2, "650")
+            Click(ui, edit.UserLambdaBTN2)
+            ' Halfway between 600 nm (0.500) and 700 nm (0.650): the head's own 0.575, so the laser's 12.5 mW.
+            WaitForReading(ui, 12.5)
+            ClickLater(ui, w.SelectLambdaBTN)
+            OpenForm(ui, Function(f) f Is edit)
+            Click(ui, edit.EditUserLambdaBTN3)
+            Enter(ui, edit.UserLambdaTXT3, "450")
+            Click(ui, edit.UserLambdaBTN3)
+            WaitForReading(ui, 12.5 * 0.275 / 0.575)
+        End Using
+    End Sub
+
+    <Fact> Public Sub OutOfRangeChoicesAreRefused()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 12.5)
+            EnterLater(ui, w.AverageTXT, "150")
+            Assert.Equal("ERROR!: Average time must be between 0.2s and 99s", ui.AnswerDialog(button:="OK"))
+            Assert.False(ui.Run(Function() w.AverageLBL.Available))
+
+            EnterLater(ui, w.MulFactorTXT, "0")
+            Assert.Equal("ERROR: Multiply factor must be greater than 0", ui.AnswerDialog(button:="OK"))
+            Assert.Equal("Scale Factor = 1", ui.Run(Function() w.MulFactorLBL.Text))
+            WaitForReading(ui, 12.5)
         End Using
     End Sub
 End Class
