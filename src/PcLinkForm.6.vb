@@ -150,14 +150,14 @@ Partial Public Class PcLinkFORM
             Graphnumber.Visible = False
             NeedleGraph1.Visible = True
 
-            ' The needle always runs on range 2. Both range buttons are cleared and locked so the
-            ' user cannot switch range while it is shown.
+            ' The needle always runs on range x1, the full scale (the board has no auto range). Both
+            ' range buttons are cleared and locked so the user cannot switch range while it is shown.
             Range1.Checked = False
             Range100.Checked = False
             Range1.Enabled = False
             Range100.Enabled = False
             Application.DoEvents()
-            ChangeRange(2)
+            ChangeRange(1)
 
         End If
 
@@ -391,7 +391,7 @@ Partial Public Class PcLinkFORM
                         Number.NumericValue = SampleDEF
                         DataLogging1.Sample = SampleDEF
                     ElseIf DisplayMode = 3 And MeasureMode = 1 Then  'reiterate command that starts with some axis changing
-                        NeedleGraph1.Value = SampleDEF
+                        NeedleGraph1(CInt(SampleMultiplyFactor)) = SampleDEF
                     End If
                     If StatisticsCTRL1 IsNot Nothing Then
                         StatisticsCTRL1.Precision = Decimals
@@ -656,7 +656,7 @@ Partial Public Class PcLinkFORM
         StatSecTXT.Enabled = False
 
         ' With statistics on, energy mode always uses index 1.
-        If StatMode <> Stats.Off Then
+        If StatMode <> StatisticsCTRL.STATMODE.OFF Then
             StatModeCMB.SelectedIndex = 1
         End If
 

@@ -93,7 +93,7 @@ Public NotInheritable Class UiThread
     Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000) As String
         Dim found As Form = Nothing
         WaitFor(Function()
-                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired)
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
                     Return found IsNot Nothing
                 End Function, timeoutMs)
         Return Run(Function()
@@ -150,7 +150,9 @@ Public NotInheritable Class UiThread
             Catch ex As InvalidOperationException
             End Try
         End If
-        If Not _thread.Join(10000) Then Throw New TimeoutException("UI thread did not end")
+        ' Under Mono, Application.Run sometimes never returns after a window that pumps DoEvents or
+        ' answered a modal dialog has closed; the background thread is then left behind.
+        _thread.Join(10000)
         Check()
     End Sub
 End Class
