@@ -503,9 +503,15 @@ Public Class PcPlugV2FormTests
     End Sub
 
     <Fact> Public Sub OutOfRangeChoicesAreRefused()
-        Using ui = Open()
+        Using ui = Open(";KEFUN=6")
             Dim w = Window(ui)
             WaitForReading(ui, 12.5)
+            ' Energy needs a head at rest.
+            ClickLater(ui, w.EnergyCHBX)
+            Assert.Equal("ERROR: ZEROING necessary before switching to energy mode", ui.AnswerDialog(button:="OK"))
+            Assert.True(ui.Run(Function() w.PowerCHBX.Checked AndAlso Not w.EnergyCHBX.Checked))
+            Assert.Equal("W", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
+
             EnterLater(ui, w.AverageTXT, "150")
             Assert.Equal("ERROR!: Average time must be between 0.2s and 99s", ui.AnswerDialog(button:="OK"))
             Assert.False(ui.Run(Function() w.AverageLBL.Available))
