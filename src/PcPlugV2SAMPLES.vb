@@ -476,6 +476,7 @@ Public Class PcPlugV2SAMPLES
             Dim statusmessageString = Convert.ToString(statusmessage, 2).PadLeft(4, "0")
             statusmessageString = statusmessageString.Substring(statusmessageString.Length - 4, 4)
             ManageStatus(statusmessageString)
+            ManageFrame(rxBuffer)
 
 
             'convert received bytes to sample values
@@ -492,9 +493,9 @@ Public Class PcPlugV2SAMPLES
             End If
 
             If MeasureMode = 1 And Cool = False Then
-                ' Only gains 1 and 10 are handled. Any other value leaves CalcSensLED at the
+                ' Only gains 1 and 10 (100 also on the second channel) are handled. Any other value leaves CalcSensLED at the
                 ' previous frame's value, which is still added to the average.
-                Select Case SelectedGain
+                Select Case ConversionGain
                     Case 1
                         ' The PD path is fed the count × 16; the other power and energy paths get
                         ' × 4.
@@ -513,7 +514,7 @@ Public Class PcPlugV2SAMPLES
                         Else
                             _overflow = False
                         End If
-                    Case 10
+                    Case 10, 100
                         If _kefun = 9 Then
                             'use LEOPD algo defaults
                             CalcSensLED = CalcAlgoLEOPD(currentSample10 * 16)
@@ -542,7 +543,7 @@ Public Class PcPlugV2SAMPLES
             End If
 
             If MeasureMode = 2 And Cool = False Then
-                Select Case SelectedGain
+                Select Case ConversionGain
                     Case 1
                         'use LEOEx1 algo
                         CalcSensLED = CalcAlgoLEOEnergy(currentSample1 * 4)
@@ -553,7 +554,7 @@ Public Class PcPlugV2SAMPLES
                             _overflow = False
                         End If
                         EnergyCycle(CalcSensLED)
-                    Case 10
+                    Case 10, 100
 
                         'use LEOEx10 algo
                         CalcSensLED = CalcAlgoLEOEnergy(currentSample10 * 4)
@@ -567,12 +568,12 @@ Public Class PcPlugV2SAMPLES
             End If
 
             If MeasureMode = 3 And Cool = False Then
-                Select Case SelectedGain
+                Select Case ConversionGain
                     Case 1
                         'use LED2 algo
                         CalcSensLED = CalcAlgoLEO(currentSample1 * 4)
                         FITCycle(CalcSensLED)
-                    Case 10
+                    Case 10, 100
                         'use LED11 algo
                         CalcSensLED = CalcAlgoLEO(currentSample10 * 4)
                         FITCycle(CalcSensLED)
@@ -600,10 +601,23 @@ endloop_label:
 ' same thread.
 errormanagment_label:
         ReadDataThreadflag = False
-        MessageBox.Show("WARNING! Communication with device lost!", "CRTICAL ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        RaiseEvent DeviceDisconnected()
+        CommunicationLost()
 
     End Sub
+    ''' <summary>Shows that the device is lost and reports it (end of the read thread).</summary>
+    Protected Overridable Sub CommunicationLost()
+        MessageBox.Show("WARNING! Communication with device lost!", "CRTICAL ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        RaiseEvent DeviceDisconnected()
+    End Sub
+    ''' <summary>Called with each whole frame after its status; the PC-Plug V2 needs nothing more from it.</summary>
+    Protected Overridable Sub ManageFrame(ByVal Frame As Byte())
+    End Sub
+    ''' <summary>The gain whose channel and coefficient convert the frames: the selected one.</summary>
+    Protected Overridable ReadOnly Property ConversionGain() As Integer
+        Get
+            Return SelectedGain
+        End Get
+    End Property
     Public Sub ResetAvg()
         AvgPointsList.Clear()
 
@@ -635,7 +649,7 @@ errormanagment_label:
 
             coeff = 3.178962895145088 * 10 ^ -4
         Else
-            coeff = 3.178962895145088 * 10 ^ -5
+            coeff = 3.178962895145088 * 10 ^ -4 / ConversionGain
         End If
 
         currentsampleVoltEN = currentsampleEN * coeff
@@ -884,7 +898,7 @@ errormanagment_label:
 
         Else
 
-            coeff = 3.178962895145088 * 10 ^ -5
+            coeff = 3.178962895145088 * 10 ^ -4 / ConversionGain
         End If
 
         currentsampleVolt = currentsample * coeff
@@ -976,7 +990,7 @@ errormanagment_label:
         If _selectedgain = 1 Then
             coeff = 3.178962895145088 * 10 ^ -4   '(3.3/1024/2/0.34*1000/2.53)
         Else
-            coeff = 3.178962895145088 * 10 ^ -5  '(3.3/1024/2/1.7*1000/2.53)
+            coeff = 3.178962895145088 * 10 ^ -4 / ConversionGain  '(3.3/1024/2/1.7*1000/2.53)
         End If
 
         currentsampleVolt = currentsample * coeff

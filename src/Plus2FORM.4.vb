@@ -341,35 +341,6 @@ Partial Public Class Plus2FORM
 
 #Region "Propierties"
 
-    Public Property HeadSerial As String
-        Get
-            Return _headserial
-        End Get
-        Set(ByVal value As String)
-            _headserial = value
-        End Set
-    End Property
-
-    Public Property HeadName As String
-        Get
-            Return _headname
-        End Get
-        Set(ByVal value As String)
-            _headname = value
-        End Set
-    End Property
-
-    Public Property MeasureUnit As String
-
-    Public Property Gain As Integer
-
-    Public Property SelectedGain As Integer
-
-    Public Property StatMode As Integer
-
-    Public Property StatDuration As Integer
-
-    Public Property MeasureMode As Integer
 
 #End Region
 

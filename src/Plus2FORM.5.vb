@@ -51,10 +51,10 @@ Partial Class Plus2FORM
                         Number.SlideMinLabel = "0"
 
                         TrendGraph.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW * MultiplyFactor / _area, 1)
-                        TrendGraph.Ymax = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
+                        TrendGraph(_RangesMulFact) = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
 
                         EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW * MultiplyFactor / _area, 1)
-                        EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
+                        EnergyFitChart(_RangesMulFact) = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
 
                         NeedleGraph1.Max = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
 
@@ -66,10 +66,10 @@ Partial Class Plus2FORM
                         Number.SlideMinLabel = "0"
 
                         TrendGraph.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH * MultiplyFactor / _area, 1)
-                        TrendGraph.Ymax = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
+                        TrendGraph(_RangesMulFact) = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
 
                         EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH * MultiplyFactor / _area, 1)
-                        EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
+                        EnergyFitChart(_RangesMulFact) = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
 
                         NeedleGraph1.Max = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
 
@@ -89,10 +89,10 @@ Partial Class Plus2FORM
                             Number.SlideMinLabel = "0"
 
                             TrendGraph.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 1)
-                            TrendGraph.Ymax = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            TrendGraph(_RangesMulFact100) = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
 
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact100) = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             NeedleGraph1.Max = Math.Round(Plus2EEPROM1.FSSCH / 12 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                         End If
 
@@ -102,9 +102,9 @@ Partial Class Plus2FORM
                             Number.SlideMin = 0
                             Number.SlideMinLabel = "0"
                             TrendGraph.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW / 10 * MultiplyFactor / _area, 1)
-                            TrendGraph.Ymax = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            TrendGraph(_RangesMulFact100) = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW / 10 * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact100) = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             NeedleGraph1.Max = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                         End If
                 End Select
@@ -119,7 +119,7 @@ Partial Class Plus2FORM
 
                             Number.SlideMaxlabel = (Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1) & "")
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact) = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
                             Number.SlideMax = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
                             Number.SlideMin = 0
                             Number.SlideMinLabel = "0"
@@ -129,7 +129,7 @@ Partial Class Plus2FORM
 
                             Number.SlideMaxlabel = (Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1) & "")
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW / 10 * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact100) = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             Number.SlideMax = Math.Round(Plus2EEPROM1.PNOMW / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             Number.SlideMin = 0
                             Number.SlideMinLabel = "0"
@@ -144,7 +144,7 @@ Partial Class Plus2FORM
 
                             Number.SlideMaxlabel = (Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1) & "")
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.PNOMW * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact) = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
                             Number.SlideMax = Math.Round(Plus2EEPROM1.PNOMW * _RangesMulFact * MultiplyFactor / _area, 1)
                             Number.SlideMin = 0
                             Number.SlideMinLabel = "0"
@@ -157,14 +157,14 @@ Partial Class Plus2FORM
                             Number.SlideMin = 0
                             Number.SlideMinLabel = "0"
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact) = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
                             NeedleGraph1.Max = Math.Round(Plus2EEPROM1.FSSCH * _RangesMulFact * MultiplyFactor / _area, 1)
 
                         Case 100 '  gain=x100 *this is the gain of the instr.*
 
                             Number.SlideMaxlabel = (Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1) & "")
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 1)
-                            EnergyFitChart.Ymax = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            EnergyFitChart(_RangesMulFact100) = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             Number.SlideMax = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                             Number.SlideMin = 0
                             Number.SlideMinLabel = "0"
@@ -175,8 +175,8 @@ Partial Class Plus2FORM
         End Select
 
         ' Invariant culture keeps a point as the decimal separator whatever the Windows locale.
-        TrendGraph.YMax_TXTBX.Text = TrendGraph.Ymax.ToString(System.Globalization.CultureInfo.InvariantCulture)
-        EnergyFitChart.YMax_TXTBX.Text = EnergyFitChart.Ymax.ToString(System.Globalization.CultureInfo.InvariantCulture)
+        TrendGraph.YMax_TXTBX.Text = TrendGraph(_RangesMulFact).ToString(System.Globalization.CultureInfo.InvariantCulture)
+        EnergyFitChart.YMax_TXTBX.Text = EnergyFitChart(_RangesMulFact).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
 
     End Sub

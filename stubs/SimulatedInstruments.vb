@@ -530,7 +530,15 @@ Namespace GALILEO
                     If command.StartsWith("SETX1", StringComparison.Ordinal) Then
                         Dim code As Integer = DigitsAfter(command, 5)
                         If code >= 0 AndAlso code <= 3 Then board.GainCode = code
-                        Answer(openHandle, board, "OK")
+                        If code < 0 Then
+                            ' *SETX1: without a value asks the range: 0-2 fixed, 3 auto (Plus2:
+                            ' 3, 4, 5 = auto now at x1, x10, x100).
+                            Dim range As Integer = board.GainCode
+                            If range = 3 AndAlso device.Description = "Plus2" Then range += GainInUse(device, board, CountsX1(device, board, Elapsed()))
+                            Answer(openHandle, board, range.ToString(CultureInfo.InvariantCulture))
+                        Else
+                            Answer(openHandle, board, "OK")
+                        End If
                     ElseIf command.StartsWith("SETLAM", StringComparison.Ordinal) Then
                         Dim index As Integer = DigitsAfter(command, 6)
                         If index >= 1 Then board.LambdaIndex = index
@@ -773,31 +781,42 @@ Namespace GALILEO
         ''' <summary>
         ''' One frame of 15 bytes plus '#': 'A', sign x1, x1 hi, x1 lo, sign x10, x10 hi, x10 lo,
         ''' gain in use ('0' x1, '1' x10, '2' x100), two digits of whole degrees, one of tenths,
-        ''' '0', three status digits, '#'.
+        ''' '0', three status digits, '#'. At x100 (Plus2) the second channel carries the x100
+        ''' count; the Plus2's status digits are its status bits 0-7 (6 overload, 7 overflow).
         ''' </summary>
         Private Shared Function Frame(ByVal device As DeviceLine, ByVal board As BoardState, ByVal atTime As Double) As Byte()
             Dim x1 As Double = CountsX1(device, board, atTime)
+            Dim secondGain As Integer = GainInUse(device, board, x1)
             Dim count1 As Integer = ClampCount(x1)
-            Dim count10 As Integer = ClampCount(x1 * 10)
+            Dim count10 As Integer = ClampCount(x1 * If(secondGain = 2, 100, 10))
             Dim frameBytes(15) As Byte
             frameBytes(0) = AsciiByte("A"c)
             PutCount(frameBytes, 1, count1)
             PutCount(frameBytes, 4, count10)
-            Dim gainInUse As Integer = board.GainCode
-            If gainInUse = 3 Then gainInUse = If(Math.Abs(x1 * 10) <= MaxCount, 1, 0)
-            frameBytes(7) = CByte(48 + gainInUse)
+            frameBytes(7) = CByte(48 + secondGain)
             Dim tenths As Integer = FrameTenths(device)
             Dim whole As Integer = tenths \ 10
             frameBytes(8) = CByte(48 + whole \ 10)
             frameBytes(9) = CByte(48 + whole Mod 10)
             frameBytes(10) = CByte(48 + tenths Mod 10)
             frameBytes(11) = AsciiByte("0"c)
-            Dim status As String = StreamStatus(device, board).ToString("000", CultureInfo.InvariantCulture)
+            Dim statusBits As Integer = If(device.Description = "Plus2", Plus2Status(device, board) And 255, StreamStatus(device, board))
+            Dim status As String = statusBits.ToString("000", CultureInfo.InvariantCulture)
             frameBytes(12) = AsciiByte(status(0))
             frameBytes(13) = AsciiByte(status(1))
             frameBytes(14) = AsciiByte(status(2))
             frameBytes(15) = AsciiByte("#"c)
             Return frameBytes
+        End Function
+
+        ''' <summary>
+        ''' Gain of the frame's second channel: 0 x1, 1 x10, 2 x100 as set by *SETX1; in auto range
+        ''' (3) the highest gain whose count fits (the PCPlug_V2 goes up to x10 only).
+        ''' </summary>
+        Private Shared Function GainInUse(ByVal device As DeviceLine, ByVal board As BoardState, ByVal x1 As Double) As Integer
+            If board.GainCode <> 3 Then Return board.GainCode
+            If device.Description = "Plus2" AndAlso Math.Abs(x1 * 100) <= MaxCount Then Return 2
+            Return If(Math.Abs(x1 * 10) <= MaxCount, 1, 0)
         End Function
 
         Private Shared Function AsciiByte(ByVal c As Char) As Byte
