@@ -371,8 +371,8 @@ Public Class PcPlugV2SAMPLES
         If ReadDataThread.ThreadState = Threading.ThreadState.Unstarted Then
             ReadDataThread.Start()
         End If
-        'restart thread if being aborted
-        If ReadDataThread.ThreadState = Threading.ThreadState.Stopped Or ReadDataThread.ThreadState = Threading.ThreadState.Aborted Then
+        'restart thread if being aborted (ThreadState holds flags: Mono reports "Stopped, AbortRequested")
+        If (ReadDataThread.ThreadState And (Threading.ThreadState.Stopped Or Threading.ThreadState.Aborted)) <> 0 Then
             ReadDataThread = New System.Threading.Thread(AddressOf ReadData)
             ReadDataThread.Start()
         End If
