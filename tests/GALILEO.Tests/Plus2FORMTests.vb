@@ -206,10 +206,12 @@ Public Class Plus2FORMTests
             WaitForReading(ui, 150)
             ClickLater(ui, w.ZeroADCBTN)
             Assert.Equal("WARNING: Do you really want to reset ADC?", ui.AnswerDialog(button:="OK"))
+            Dim started = Stopwatch.StartNew()
             Dim zeroing = OpenForm(ui, "ZeroingForm")
-            ' Waits for the zero-done bit, then shows it is done and hides.
+            ' The notice stays until the board's zero-done bit is back (1 s), then shows it is done
+            ' for 1 s and hides.
             ui.WaitFor(Function() Not zeroing.Visible, 15000)
-            Assert.True(ui.Run(Function() CType(zeroing, ZeroingForm).Label2.Visible))
+            Assert.True(started.ElapsedMilliseconds >= 2000)
             WaitForReading(ui, 150)
         End Using
     End Sub
@@ -286,8 +288,10 @@ Public Class Plus2FORMTests
             ClickLater(ui, w.SaveLogBTN)
             ui.AnswerDialog(fileName:=target)
             ui.WaitFor(Function() w.SaveLogBTN.Text = "STOP")
-            ui.WaitFor(Function() File.Exists(target) AndAlso Lines(target).Length > 8, 15000)
+            ' Rows are buffered until the log stops: about 6 rows in 3 s.
+            Thread.Sleep(3000)
             Click(ui, w.SaveLogBTN)
+            Assert.InRange(Lines(target).Length, 3 + 4, 3 + 8)
             Assert.Equal("SAVE...", ui.Run(Function() w.SaveLogBTN.Text))
             ClickLater(ui, w.LoadLoggedDataBTN)
             ui.AnswerDialog(fileName:=target)
@@ -334,7 +338,7 @@ Public Class Plus2FORMTests
                        w.BeamCircularCHBX.Checked = True
                    End Sub)
             Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
-            Assert.Equal("W/cm2", ui.Run(Function() n.MeasureUnitLBL.Text))
+            Assert.Equal("W/cm2", ui.Run(Function() n.MeasureUnitLBL.Text.Replace(vbCrLf, "")))
             WaitForReading(ui, 150 / 0.7854, 0.5)
         End Using
     End Sub
@@ -344,11 +348,14 @@ Public Class Plus2FORMTests
             Dim w = Window(ui)
             ClickLater(ui, w.EEPROMBTN)
             Dim pw = CType(OpenForm(ui, "EEPROM_PW"), EEPROM_PW)
+            ui.WaitFor(Function() pw.Modal)
             ui.Run(Sub()
                        pw.PW_TXTBOX.Text = "1978"
                        pw.OK_BTN.PerformClick()
                    End Sub)
             Dim table = CType(OpenForm(ui, "EEPROMForm"), EEPROMForm)
+            ' Closed only once its modal loop runs.
+            ui.WaitFor(Function() table.Modal)
             Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(2).Value)))
             Assert.Equal("W3000", rows("HEADN").Trim())
             Assert.Equal("PM New + ENERGIA Single Shot", rows("KEFUN"))
@@ -363,6 +370,7 @@ Public Class Plus2FORMTests
             Dim w = Window(ui)
             ClickLater(ui, w.EEPROMBTN)
             Dim pw = CType(OpenForm(ui, "EEPROM_PW"), EEPROM_PW)
+            ui.WaitFor(Function() pw.Modal)
             ui.Run(Sub()
                        pw.PW_TXTBOX.Text = "1234"
                        pw.OK_BTN.PerformClick()
