@@ -65,7 +65,7 @@ Partial Public Class Plus2FORMOLD
         If Ledcolor = 3 Then
             ' BeginInvoke queues the timer restart on the UI thread, so it runs after this call
             ' returns.
-            Me.BeginInvoke(New MyDelegate(AddressOf TimerFitLedEnable))
+            Me.BeginInvoke(New MethodInvoker(AddressOf TimerFitLedEnable))
 
             ' Grey text marks the shown value as the offset placeholder while a new fit result is
             ' awaited.

@@ -74,32 +74,7 @@ Partial Public Class Plus2FORMOLD
     End Sub
 
 
-    Public Property HeadSerial As String
-    Public Property HeadName As String
-    Public Property Termi As Boolean
-
-
 #Region "Statistics"
-
-    Public Property StatMode() As Integer
-        Get
-            Return Me._StatMode
-        End Get
-        Set(ByVal Value As Integer)
-            Me._StatMode = Value
-
-        End Set
-
-    End Property
-
-    Public Property StatDuration() As Integer
-        Get
-            Return Me._StatDuration
-        End Get
-        Set(ByVal value As Integer)
-            Me._StatDuration = value
-        End Set
-    End Property
 
     Private Sub StatDuration_CTRLS_Array_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles StatHoursTXT.KeyPress, StatMinTXT.KeyPress, StatSecTXT.KeyPress
 
@@ -292,21 +267,6 @@ Partial Public Class Plus2FORMOLD
 #End Region
 
 #Region "EEPROM"
-
-    ''' <summary>
-    ''' SaveStatDir and SaveFileStatDir write the same field.
-    ''' </summary>
-    Public Property SaveStatDir() As String
-        Get
-            Return Me._SaveStatDir
-
-        End Get
-
-        Set(ByVal Value As String)
-            Me._SaveStatDir = Value
-
-        End Set
-    End Property
 
     Public Function SendSerialCommand(ByVal Command As String) As String
 
@@ -680,7 +640,7 @@ Partial Public Class Plus2FORMOLD
         Plus2Samples1OLD.EnergySensibility = Plus2EEPROMOLD1.JSENS
         Plus2Samples1OLD.EnergyThreshold = Plus2EEPROMOLD1.STHEJ
         Plus2Samples1OLD.KDERP = Plus2EEPROMOLD1.KDERP
-        Plus2Samples1OLD.HRAP = Plus2EEPROMOLD1.HRAPP
+        Plus2Samples1OLD.HRAPP = Plus2EEPROMOLD1.HRAPP
         Plus2Samples1OLD.KDERE = Plus2EEPROMOLD1.KDERE
         Plus2Samples1OLD.HRAPE = Plus2EEPROMOLD1.HRAPE
         Plus2Samples1OLD.FSSCH = Plus2EEPROMOLD1.FSSCH
