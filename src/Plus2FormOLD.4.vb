@@ -190,6 +190,7 @@ Partial Public Class Plus2FORMOLD
         EditLambdaFormOLD = New LambdaEditOLD
         NeedleGraph1 = New NeedleGraph
         Plus2Samples1OLD.StatCTRL = StatisticsCTRL1
+        Plus2Samples1OLD.DataLoggingClass = DataLogging1
         ' The timer interval is copied once here. Later changes to TimerAcquisition.Interval do
         ' not reach the graph through this line.
         TrendGraph.AcquisitionRate = TimerAcquisition.Interval

@@ -204,6 +204,7 @@ Namespace GALILEO
                 Dim nowSeconds As Double = Elapsed()
                 ' A board comes up zeroed.
                 board = New BoardState With {.ZeroReadyAt = nowSeconds, .PluggedAt = nowSeconds}
+                If OldPlus2(device) Then board.GainCode = 1
                 Boards(device.Serial) = board
             End If
             Return board
@@ -282,6 +283,15 @@ Namespace GALILEO
 
         Private Shared Function HasThermistor(ByVal device As DeviceLine) As Boolean
             Return Text(device, "TERMI").Trim() <> "0"
+        End Function
+
+        ''' <summary>
+        ''' A Plus2 board with the older firmware (heads with KEFUN 0 to 4): it has no x1 range, so
+        ''' it comes up at x10 and its auto range moves between x10 and x100 only (*SETX1: then
+        ''' answers 1, 2, 4 or 5).
+        ''' </summary>
+        Private Shared Function OldPlus2(ByVal device As DeviceLine) As Boolean
+            Return device.Description = "Plus2" AndAlso WholeNumber(device, "KEFUN") <= 4
         End Function
 
         Private Shared Function Is38400Board(ByVal device As DeviceLine) As Boolean
@@ -811,12 +821,13 @@ Namespace GALILEO
 
         ''' <summary>
         ''' Gain of the frame's second channel: 0 x1, 1 x10, 2 x100 as set by *SETX1; in auto range
-        ''' (3) the highest gain whose count fits (the PCPlug_V2 goes up to x10 only).
+        ''' (3) the highest gain whose count fits (the PCPlug_V2 goes up to x10 only, the older Plus2
+        ''' down to x10 only).
         ''' </summary>
         Private Shared Function GainInUse(ByVal device As DeviceLine, ByVal board As BoardState, ByVal x1 As Double) As Integer
             If board.GainCode <> 3 Then Return board.GainCode
             If device.Description = "Plus2" AndAlso Math.Abs(x1 * 100) <= MaxCount Then Return 2
-            Return If(Math.Abs(x1 * 10) <= MaxCount, 1, 0)
+            Return If(Math.Abs(x1 * 10) <= MaxCount OrElse OldPlus2(device), 1, 0)
         End Function
 
         Private Shared Function AsciiByte(ByVal c As Char) As Byte
