@@ -372,7 +372,7 @@ Public Class PcPlugV2SAMPLES
             ReadDataThread.Start()
         End If
         'restart thread if being aborted
-        If ReadDataThread.ThreadState = Threading.ThreadState.Stopped Or ReadDataThread.ThreadState = Threading.ThreadState.Aborted Then
+        If (ReadDataThread.ThreadState And (Threading.ThreadState.Stopped Or Threading.ThreadState.Aborted)) <> 0 Then
             ReadDataThread = New System.Threading.Thread(AddressOf ReadData)
             ReadDataThread.Start()
         End If
