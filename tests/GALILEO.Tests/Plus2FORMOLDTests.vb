@@ -39,12 +39,14 @@ Public Class Plus2FORMOLDTests
         Thread.Sleep(300)
     End Sub
 
-    Private Function Open(Optional extra As String = "") As UiThread
+    ''' <summary>Opens the window as StartForm does; watch subscribes to its events first.</summary>
+    Private Function Open(Optional extra As String = "", Optional watch As Action(Of Plus2FORMOLD) = Nothing) As UiThread
         Plug(extra)
         Return New UiThread(Function()
                                 Dim f As New Plus2FORMOLD
                                 f.DeviceSerial = Serial
                                 f.DeviceNumber = 1
+                                If watch IsNot Nothing Then watch(f)
                                 Return f
                             End Function, 60000)
     End Function
@@ -172,6 +174,22 @@ Public Class Plus2FORMOLDTests
         End Using
     End Sub
 
+    <Fact> Public Sub RangeLeftInAutoIsReadBackOnOpen()
+        Using ui = Open()
+            Dim w = Window(ui)
+            WaitForReading(ui, 30)
+            Click(ui, w.RangeAuto)
+            ui.WaitFor(Function() w.Gain = 100)
+        End Using
+        ' The board stays in auto range; now at x10 (code 4) for 300 W.
+        Using ui = Open(";POWER=300")
+            Dim w = Window(ui)
+            Assert.True(ui.Run(Function() w.RangeAuto.Checked AndAlso Not w.Range1.Checked AndAlso w.SelectedGain = 2))
+            WaitForReading(ui, 300)
+            Assert.Equal(10, ui.Run(Function() w.Gain))
+        End Using
+    End Sub
+
     <Fact> Public Sub D4_ZeroShowsNoticeThenDone()
         Using ui = Open()
             Dim w = Window(ui)
@@ -278,11 +296,13 @@ Public Class Plus2FORMOLDTests
             Dim file = Path.Combine(Folder, "log.txt")
             ClickLater(ui, w.SaveLogBTN)
             ui.AnswerDialog(fileName:=file)
-            ui.WaitFor(Function() w.SaveLogBTN.Text = "STOP" AndAlso IO.File.Exists(file) AndAlso Lines(file).Length >= 5, 8000)
+            ui.WaitFor(Function() w.SaveLogBTN.Text = "STOP" AndAlso w.LogSavingLBL.Visible)
+            Thread.Sleep(2500)
             Click(ui, w.SaveLogBTN)
             Assert.Equal("SAVE...", ui.Run(Function() w.SaveLogBTN.Text))
             Dim text = Lines(file)
             Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Power (W)", text(2))
+            Assert.True(text.Length >= 5)
             Assert.Equal("30.0", text(3).Split(ControlChars.Tab)(2).Replace(",", "."))
 
             ClickLater(ui, w.LoadLoggedDataBTN)
@@ -377,16 +397,21 @@ Public Class Plus2FORMOLDTests
                    End Sub)
             Assert.True(ui.Run(Function() pw.WrongPW_LBL.Visible AndAlso pw.Visible))
             ui.Run(Sub()
+                       pw.PW_TXTBOX.Text = "1607"
+                       pw.OK_BTN.PerformClick()
+                   End Sub)
+            Assert.True(ui.Run(Function() pw.EnableTempGraphCHBX.Visible AndAlso pw.Visible))
+            ui.Run(Sub()
                        pw.PW_TXTBOX.Text = "1978"
                        pw.OK_BTN.PerformClick()
                    End Sub)
             Dim table = OpenForm(Of EEPROMForm)(ui)
-            Dim values = ui.Run(Function() DirectCast(table.DataGridView1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToDictionary(Function(r) CStr(r(0)), Function(r) CStr(r(2)).Replace(",", ".")))
-            Assert.Equal("P-30    ", values("HEADN"))
-            Assert.Equal("PM+ENERGIA", values("KEFUN"))
-            Assert.Equal({"1.0", "1.0", "1.0", "1.0", "1.0", "1.1"}, {values("CFCO2"), values("CFERB"), values("CFYAG"), values("CFLD"), values("CFVIS"), values("CFEXC")})
-            Assert.False(values.ContainsKey("CALDU"))
+            Dim values = ui.Run(Function() DirectCast(table.DataGridView1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToLookup(Function(r) CStr(r(0)), Function(r) CStr(r(2)).Replace(",", ".")))
             ui.Run(Sub() table.Close())
+            Assert.Equal("P-30    ", values("HEADN").Single())
+            Assert.Equal("PM+ENERGIA", values("KEFUN").Single())
+            Assert.Equal({"1.0", "1.0", "1.0", "1.0", "1.0", "1.1"}, {"CFCO2", "CFERB", "CFYAG", "CFLD", "CFVIS", "CFEXC"}.Select(Function(k) values(k).Single()))
+            Assert.False(values.Contains("CALDU"))
         End Using
     End Sub
 
@@ -422,14 +447,7 @@ Public Class Plus2FORMOLDTests
 
     <Fact> Public Sub D19_BoardUnpluggedClosesTheWindow()
         Dim lost As String = Nothing
-        Plug("")
-        Using ui = New UiThread(Function()
-                                    Dim f As New Plus2FORMOLD
-                                    f.DeviceSerial = Serial
-                                    f.DeviceNumber = 1
-                                    AddHandler f.Device_Disconnected, Sub(s) lost = s
-                                    Return f
-                                End Function, 60000)
+        Using ui = Open(watch:=Sub(f) AddHandler f.Device_Disconnected, Sub(s) lost = s)
             Dim w = Window(ui)
             WaitForReading(ui, 30)
             Plug(Nothing)
@@ -449,14 +467,7 @@ Public Class Plus2FORMOLDTests
 
     <Fact> Public Sub HeadRemovedRaisesHeadDisconnected()
         Dim removed As String = Nothing
-        Plug("")
-        Using ui = New UiThread(Function()
-                                    Dim f As New Plus2FORMOLD
-                                    f.DeviceSerial = Serial
-                                    f.DeviceNumber = 1
-                                    AddHandler f.Head_Disconnected, Sub(s) removed = s
-                                    Return f
-                                End Function, 60000)
+        Using ui = Open(watch:=Sub(f) AddHandler f.Head_Disconnected, Sub(s) removed = s)
             Dim w = Window(ui)
             WaitForReading(ui, 30)
             Plug(";HEAD=0")
