@@ -123,6 +123,9 @@ Public Class Plus2FORMOLDTests
             Assert.Equal("COOL HEAD!!", ui.Run(Function() stats.OverflowLBL.Text))
             Plug(";OVERFLOW=1")
             ui.WaitFor(Function() stats.OverflowLBL.Text = "OVERFLOW ADC")
+            Plug("")
+            ui.WaitFor(Function() Not stats.OverflowLBL.Visible)
+            WaitForReading(ui, 30)
         End Using
     End Sub
 
