@@ -9,8 +9,37 @@ Public NotInheritable Class UiThread
     Private ReadOnly _shown As New ManualResetEventSlim()
     Private _error As Exception
 
+    ' Mono's WinForms posts async completions (WebClient, BackgroundWorker ...) to the process's first
+    ' UI thread, as the program's start form is. That thread stays for the whole test run; a form that
+    ' needs those completions runs on it (onFirstThread).
+    Private Shared First As Control
+
+    Private Shared Sub StartFirstThread()
+        SyncLock GetType(UiThread)
+            If First IsNot Nothing Then Return
+            Dim ready As New ManualResetEventSlim()
+            Dim t As New Thread(Sub()
+                                    First = New Control()
+                                    First.CreateControl()
+                                    ready.Set()
+                                    Application.Run()
+                                End Sub) With {.IsBackground = True, .Name = "FirstUiThread"}
+            t.SetApartmentState(ApartmentState.STA)
+            t.Start()
+            ready.Wait()
+        End SyncLock
+    End Sub
+
     ''' <summary>create runs on the UI thread; returns once the form is shown.</summary>
-    Public Sub New(create As Func(Of Form), Optional timeoutMs As Integer = 20000)
+    Public Sub New(create As Func(Of Form), Optional timeoutMs As Integer = 20000, Optional onFirstThread As Boolean = False)
+        StartFirstThread()
+        If onFirstThread Then
+            First.Invoke(New Action(Sub()
+                                        Form = create()
+                                        Form.Show()
+                                    End Sub))
+            Return
+        End If
         _thread = New Thread(
             Sub()
                 Try
@@ -58,7 +87,57 @@ Public NotInheritable Class UiThread
         Loop
     End Sub
 
+    ''' <summary>Waits for a modal dialog on the form's thread (MessageBox, SaveFileDialog ...) and answers
+    ''' it: types fileName into a file dialog and accepts it, or clicks the button whose text starts with
+    ''' button, or closes it. Returns the dialog's title and the texts of its labels.</summary>
+    Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000) As String
+        Dim found As Form = Nothing
+        WaitFor(Function()
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired)
+                    Return found IsNot Nothing
+                End Function, timeoutMs)
+        Return Run(Function()
+                       Dim all As New List(Of Control)
+                       Dim walk As Action(Of Control) = Nothing
+                       walk = Sub(c)
+                                  all.Add(c)
+                                  For Each k As Control In c.Controls : walk(k) : Next
+                              End Sub
+                       walk(found)
+                       Dim message = found.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                       Dim text = found.Text & ": " & If(message IsNot Nothing, CStr(message.GetValue(found)), String.Join(" ", all.Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text)))
+                       If fileName IsNot Nothing Then
+                           all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                           button = If(button, If(all.OfType(Of Button)().Any(Function(b) b.Text = "Save"), "Save", "Open"))
+                       End If
+                       If button IsNot Nothing Then
+                           all.OfType(Of Button)().First(Function(b) b.Text.StartsWith(button)).PerformClick()
+                       Else
+                           found.Close()
+                       End If
+                       Return text
+                   End Function)
+    End Function
+
+    ''' <summary>Raises a control's protected On... method as the user's input would (e.g. "OnDoubleClick",
+    ''' "OnLostFocus", or "OnKeyPress" with a KeyPressEventArgs). Call it on the form's thread.</summary>
+    Public Shared Sub Fire(control As Control, method As String, Optional args As EventArgs = Nothing)
+        Dim m = GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        m.Invoke(control, {If(args, EventArgs.Empty)})
+    End Sub
+
+    ''' <summary>Types text into a text box and presses Enter, as the user does.</summary>
+    Public Shared Sub TypeEnter(box As TextBox, text As String)
+        box.Text = text
+        Fire(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If _thread Is Nothing Then
+            If Not Form.IsDisposed Then Run(Sub() Form.Close())
+            Check()
+            Return
+        End If
         If Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso Not Form.IsDisposed Then
             Try
                 Form.BeginInvoke(New Action(Sub()
