@@ -534,10 +534,10 @@ Partial Public Class PLUSForm
                 Number.SlideMax = Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0)
 
                 TrendGraph.YMaxRealD = Math.Round((PLUSEEPROM1.PNOMW * MultiplyFactor) / _area, 0)
-                TrendGraph.YMaxVisual = Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0)
+                TrendGraph(_RangesMulFact) = Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0)
 
                 EnergyFitChart.YMaxRealD = Math.Round((PLUSEEPROM1.PNOMW * MultiplyFactor) / _area, 0)
-                EnergyFitChart.YMaxVisual = Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0)
+                EnergyFitChart(_RangesMulFact) = Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0)
 
                 NeedleGraph1.Max = (Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0))
 
@@ -545,12 +545,12 @@ Partial Public Class PLUSForm
 
                 Number.SlideMaxlabel = CStr(Math.Round(((PLUSEEPROM1.ENOMJ * _RangesMulFact * MultiplyFactor) / _area), 0)) & ""
                 EnergyFitChart.YMaxRealD = Math.Round((PLUSEEPROM1.ENOMJ * MultiplyFactor / _area), 0)
-                EnergyFitChart.YMaxVisual = Math.Round((PLUSEEPROM1.ENOMJ * _RangesMulFact * MultiplyFactor) / _area, 0)
+                EnergyFitChart(_RangesMulFact) = Math.Round((PLUSEEPROM1.ENOMJ * _RangesMulFact * MultiplyFactor) / _area, 0)
                 Number.SlideMax = Math.Round(((PLUSEEPROM1.ENOMJ * _RangesMulFact * MultiplyFactor) / _area), 0)
                 NeedleGraph1.Max = Math.Round((PLUSEEPROM1.PNOMW * _RangesMulFact * MultiplyFactor) / _area, 0)
         End Select
-        TrendGraph.YMax_TXTBX.Text = CStr(TrendGraph.YMaxVisual)
-        EnergyFitChart.YMax_TXTBX.Text = CStr(EnergyFitChart.YMaxVisual)
+        TrendGraph.YMax_TXTBX.Text = CStr(TrendGraph(_RangesMulFact))
+        EnergyFitChart.YMax_TXTBX.Text = CStr(EnergyFitChart(_RangesMulFact))
         EnergyFitChart.YMinRealD = 0
         EnergyFitChart.YMinVisualD = 0
         EnergyFitChart.YMin_TXTBX.Text = "0"

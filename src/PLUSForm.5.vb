@@ -775,13 +775,13 @@ Partial Public Class PLUSForm
         ' Item texts must match these strings exactly; any other text leaves the mode unchanged.
         Select Case StatModeCMB.SelectedItem.ToString
             Case "Off"
-                ChangeStatMode(StatMode.Off)
+                ChangeStatMode(StatisticsCTRL.STATMODE.OFF)
             Case "Continuos"
-                ChangeStatMode(StatMode.Continuos)
+                ChangeStatMode(StatisticsCTRL.STATMODE.CONTINUOS)
             Case "Repeated"
-                ChangeStatMode(StatMode.Repeated)
+                ChangeStatMode(StatisticsCTRL.STATMODE.REPEATED)
             Case "Single"
-                ChangeStatMode(StatMode.Single)
+                ChangeStatMode(StatisticsCTRL.STATMODE.SINGOLO)
         End Select
         CalcStatDuration()
         ' Every mode change re-reads the duration and resets the statistics.
