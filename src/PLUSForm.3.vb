@@ -384,6 +384,8 @@ Partial Public Class PLUSForm
     End Sub
 
     Public Sub Run()
+        ' User settings are applied first: the steps below read plus2formSettings.
+        ApplySettingsPlus2Form()
         'Reads EEPROM and LAMBDA Values From PLUS
         ReadEEPROM()
         System.Threading.Thread.Sleep(500)
@@ -424,8 +426,6 @@ Partial Public Class PLUSForm
             NeedleCHKBX.Enabled = False
         End If
 
-        ' This relies on plus2formSettings having been filled by ApplySettingsPlus2Form before
-        ' Run.
         LambdaLBL.Text = plus2formSettings.SelectedLambda
 
         LambdaSelected(plus2formSettings.SelectedLambda)
