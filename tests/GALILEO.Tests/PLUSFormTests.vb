@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports System.Windows.Forms.DataVisualization.Charting
 
 ''' <summary>The PLUS ("USB &lt;-&gt; Serial") window against the simulated PLUS, opened as Miniature
 ''' opens it: the board opened by description at 9600 baud, the window handed HeadSerial and
@@ -54,8 +55,13 @@ Public Class PLUSFormTests
 
     ''' <summary>Opens the board as Miniature.OpenCommunicationPlusUSB does and the window as
     ''' Miniature.LaunchPLUSForm does (a top-level window here, not an MDI child); returns once Run
-    ''' has started reading.</summary>
+    ''' has run.</summary>
     Private Function OpenPlus() As UiThread
+        ' MainWindow's scan comes first (it makes the Miniature); the stand-in takes a devices
+        ' file once it is 100 ms old.
+        Thread.Sleep(150)
+        Dim count As Integer
+        FT_GetNumberOfDevices(count, vbNullChar, &H80000000)
         Dim handle As Integer
         Assert.Equal(0, FT_OpenByDescription("USB <-> Serial", 2, handle))
         FT_SetBaudRate(handle, 9600)
@@ -74,7 +80,8 @@ Public Class PLUSFormTests
                                    f.CommunicationHandle = handle
                                    Return f
                                End Function)
-        ui.WaitFor(Function() Plus(ui).MainTabCTRL.Enabled AndAlso Plus(ui).TimerAcquisition.Enabled, 20000)
+        ' Run ends by showing the scale factor.
+        ui.WaitFor(Function() Plus(ui).MulFactorLBL.Text.StartsWith("Scale Factor ="), 20000)
         Return ui
     End Function
 
@@ -86,6 +93,17 @@ Public Class PLUSFormTests
     Private Shared Function Part(Of T)(ui As UiThread, name As String) As T
         Return CType(GetType(PLUSForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ui.Form), T)
     End Function
+
+    ''' <summary>Stops the acquisition tick before the window is closed. A tick pumps messages in
+    ''' the middle of its work (DoEvents), and a close that lands in there leaves Mono's
+    ''' Application.Run hanging. In energy/FIT a running tick (blocking up to 2 s) may restart the
+    ''' tick, so then it is stopped a second time once that tick is over.</summary>
+    Private Shared Sub StopTicks(ui As UiThread, Optional cycles As Boolean = False)
+        For i = 1 To If(cycles, 2, 1)
+            ui.Run(Sub() Plus(ui).TimerAcquisition.Enabled = False)
+            Thread.Sleep(If(cycles, 2200, 300))
+        Next
+    End Sub
 
     Private Shared Function Shown(ui As UiThread) As String
         Return ui.Run(Function() Part(Of DisplayNumber)(ui, "Number").NumericValueLBL.Text)
@@ -107,6 +125,271 @@ Public Class PLUSFormTests
             ui.Run(Sub() UiThread.Fire(Plus(ui).NeedleCHKBX, "OnClick"))
             Dim needle = Part(Of NeedleGraph)(ui, "NeedleGraph1")
             ui.WaitFor(Function() needle.Visible AndAlso Not trend.Visible)
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D2_EnergyShotIsMeasuredAndLatchedWithRedLed_PowerComesBack()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            ' KEFUN 3: power and energy offered, no FIT.
+            Assert.True(ui.Run(Function() Plus(ui).EnergyCHBX.Visible AndAlso Not Plus(ui).FitCHBX.Visible))
+            ui.Run(Sub() UiThread.Fire(Plus(ui).EnergyCHBX, "OnClick"))
+            Assert.Equal("J", ui.Run(Function() number.MeasureUnitLBL.Text))
+            ' The instrument runs the shot: the result (ENERGY=12 J) is shown once it is over.
+            ui.WaitFor(Function() Shown(ui) = "12" AndAlso number.EnergyLed1.LedColor = Color.Red, 15000)
+            Dim chart = Part(Of EnergyFitGraph)(ui, "EnergyFitChart")
+            Assert.Equal(12.0, ui.Run(Function() chart.Chart1.Series.Cast(Of Series).First(Function(x) x.Points.Count > 0).Points.Last().YValues(0)))
+            ui.Run(Sub() UiThread.Fire(Plus(ui).PowerCHBX, "OnClick"))
+            ui.WaitFor(Function() Shown(ui) = "45" AndAlso number.MeasureUnitLBL.Text = "W")
+            StopTicks(ui, cycles:=True)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D2_FitHeadStartsInFitAndShowsThePowerOfTheShot()
+        Plug("KEFUN=4")
+        Using ui = OpenPlus()
+            Assert.True(ui.Run(Function() Plus(ui).FitCHBX.Checked AndAlso Plus(ui).EnergyCHBX.Visible AndAlso Not Plus(ui).PowerCHBX.Visible))
+            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            ui.WaitFor(Function() Shown(ui) = "45" AndAlso number.EnergyLed1.LedColor = Color.Red, 15000)
+            Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
+            StopTicks(ui, cycles:=True)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D3_TheOneRangeIsTheHeadsNominalPower()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Plus(ui).Range1.Text = "0 - 200 W")
+            Assert.Equal(200.0, ui.Run(Function() Part(Of Graph)(ui, "TrendGraph")(1)))
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D4_ZeroAdcShowsTheNoticeThenDoneAndClearsTheOffset()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            Dim notice = False, done = False
+            Dim zf As ZeroingForm = Nothing
+            ui.Run(Sub()
+                       Plus(ui).OffSetCHKBX.Checked = True
+                       zf = GALILEO.My.MyProject.Forms.ZeroingForm
+                       AddHandler zf.Shown, Sub() notice = zf.Label1.Visible
+                       AddHandler zf.Label2.VisibleChanged, Sub() done = done OrElse zf.Label2.Visible
+                   End Sub)
+            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).ZeroADCBTN.PerformClick()))
+            Assert.Equal("WARNING: Do you really want to reset ADC?", ui.AnswerDialog(button:="OK"))
+            ui.WaitFor(Function() zf.IsDisposed)
+            Assert.True(notice AndAlso done)
+            Assert.False(ui.Run(Function() Plus(ui).OffSetCHKBX.Checked))
+            ui.WaitFor(Function() Shown(ui) = "45")
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D1_AlarmsCoolHeadAndOverflow()
+        Plug("COOL=1")
+        Using ui = OpenPlus()
+            Dim stat = Part(Of StatisticsCTRL)(ui, "StatisticsCTRL1")
+            ui.WaitFor(Function() stat.OverflowLBL.Visible AndAlso stat.OverflowLBL.Text = "COOL HEAD!!" AndAlso Shown(ui) = "-----")
+            Plug()
+            ui.WaitFor(Function() Not stat.OverflowLBL.Visible AndAlso Shown(ui) = "45")
+            Plug("OVERFLOW=1")
+            ui.WaitFor(Function() stat.OverflowLBL.Visible AndAlso Shown(ui) = "-----")
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D6_OffsetFromTheCurrentReading()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            ui.Run(Sub() Plus(ui).OffSetCHKBX.Checked = True)
+            Assert.True(ui.Run(Function() Part(Of DisplayNumber)(ui, "Number").OffsetLBL.Visible))
+            ui.WaitFor(Function() Shown(ui) = "0")
+            Plug("POWER=50")
+            ui.WaitFor(Function() Shown(ui) = "5")
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D7_ProcessLimitsMarkersAndAlarmColour()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            ui.Run(Sub()
+                       Plus(ui).LimitsMaxTXT.Text = "40"
+                       Plus(ui).LimitsMINTXT.Text = "10"
+                       Plus(ui).SetLimitsCHBX.Checked = True
+                   End Sub)
+            Assert.True(ui.Run(Function() number.ProcessMaxLine.Visible AndAlso number.ProcessMinLine.Visible))
+            ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.Red)
+            ui.Run(Sub() UiThread.TypeEnter(Plus(ui).LimitsMaxTXT, "50"))
+            ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D8_StatisticsContinuousResetAndSavedToFile()
+        Dim file = IO.Path.Combine(Folder, "stat.txt")
+        Using ui = OpenPlus()
+            Dim stat = Part(Of StatisticsCTRL)(ui, "StatisticsCTRL1")
+            ui.Run(Sub()
+                       Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).StatLogTab
+                       Plus(ui).StatMinTXT.Text = "0"
+                       UiThread.TypeEnter(Plus(ui).StatSecTXT, "2")
+                       Plus(ui).StatModeCMB.SelectedItem = "Continuos"
+                   End Sub)
+            ui.WaitFor(Function() stat.MaxLBL.Text = "45" AndAlso stat.MinLBL.Text = "45" AndAlso CInt(stat.SamplesLBL.Text) > 1)
+            ui.Run(Sub() Plus(ui).ResetStatBTN.PerformClick())
+            Assert.Equal("-----", ui.Run(Function() stat.MaxLBL.Text))
+            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).StatSaveBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() Plus(ui).StatSaveBTN.Text = "STOP")
+            Thread.Sleep(4500)
+            ui.Run(Sub() Plus(ui).StatSaveBTN.PerformClick())
+            Dim lines = IO.File.ReadAllLines(file)
+            Assert.Contains(lines, Function(l) l.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (W)"))
+            Assert.Contains(lines, Function(l) l.Split(ControlChars.Tab).Length > 4 AndAlso l.Split(ControlChars.Tab)(2) = "45")
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D9_LogToFileThenViewIt()
+        Dim file = IO.Path.Combine(Folder, "log.txt")
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            ui.Run(Sub()
+                       Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).StatLogTab
+                       UiThread.TypeEnter(Plus(ui).LogSecondsTXT, "0.5")
+                   End Sub)
+            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).SaveLogBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() Plus(ui).SaveLogBTN.Text = "STOP" AndAlso Plus(ui).LogSavingLBL.Visible)
+            Thread.Sleep(2000)
+            ui.Run(Sub() Plus(ui).SaveLogBTN.PerformClick())
+            Assert.Equal("SAVE...", ui.Run(Function() Plus(ui).SaveLogBTN.Text))
+            Dim lines = IO.File.ReadAllLines(file)
+            Assert.Equal("W200" & vbTab & "180042" & vbTab & "YAG", lines(1).Trim())
+            Assert.True(lines.Count(Function(l) l.Split(ControlChars.Tab).Length > 2 AndAlso l.Split(ControlChars.Tab)(2) = "45") >= 2)
+            ' View it.
+            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).LoadLoggedDataBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() Application.OpenForms.OfType(Of LoadDataLogForm)().Any(Function(f) f.Visible))
+            ui.Run(Sub() Application.OpenForms.OfType(Of LoadDataLogForm)().First().Close())
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D11_MoreAndFewerDecimals()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            ui.Run(Sub()
+                       Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).AdvancedTab
+                       Plus(ui).MoreDecimalsBTN.PerformClick()
+                   End Sub)
+            ui.WaitFor(Function() Shown(ui) = "45.0")
+            ui.Run(Sub() Plus(ui).MoreDecimalsBTN.PerformClick())
+            ui.WaitFor(Function() Shown(ui) = "45.00")
+            ui.Run(Sub() Plus(ui).LessDecimalBTN.PerformClick())
+            ui.WaitFor(Function() Shown(ui) = "45.0")
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D12_AveragingOverATime()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            ui.Run(Sub() UiThread.TypeEnter(Plus(ui).AverageTXT, "1"))
+            Assert.True(ui.Run(Function() Plus(ui).AverageLBL.Visible AndAlso Plus(ui).AverageLBL.Text = "Average: 1 s"))
+            Plug("POWER=55")
+            ' Averages of 45 and 55 first, then 55.
+            ui.WaitFor(Function() Shown(ui) = "55")
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D13_MultiplyFactor()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            ui.Run(Sub() UiThread.TypeEnter(Plus(ui).MulFactorTXT, "2"))
+            ui.WaitFor(Function() Shown(ui) = "90")
+            Assert.Equal("Scale Factor = 2", ui.Run(Function() Plus(ui).MulFactorLBL.Text))
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D14_BeamAreaGivesWattsPerSquareCentimetre()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            ui.Run(Sub()
+                       Plus(ui).BeamCircularCHBX.Checked = True
+                       Plus(ui).BeamCircDiamTXT.Text = "20"
+                   End Sub)
+            Assert.Equal("3.1416", ui.Run(Function() Plus(ui).BeamAreaTXT.Text))
+            ' 45 W over pi cm2.
+            ui.WaitFor(Function() Shown(ui) = "14")
+            Assert.Equal("W/cm2", ui.Run(Function() Part(Of DisplayNumber)(ui, "Number").MeasureUnitLBL.Text.Replace(vbCrLf, "")))
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D15_EepromTableBehindThePassword()
+        Using ui = OpenPlus()
+            ui.Run(Sub() Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).ExtrasTab)
+            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).EEPROMBTN.PerformClick()))
+            ui.WaitFor(Function() GALILEO.My.MyProject.Forms.EEPROM_PW.Visible)
+            ui.Run(Sub()
+                       Dim pw = GALILEO.My.MyProject.Forms.EEPROM_PW
+                       pw.PW_TXTBOX.Text = "1978"
+                       pw.OK_BTN.PerformClick()
+                   End Sub)
+            Dim table = Part(Of EEPROMForm)(ui, "EEPROMForm")
+            ui.WaitFor(Function() table.Visible)
+            Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CStr(r.Cells(2).Value)))
+            Assert.Equal("W200", rows("HEADN"))
+            Assert.Equal("180042", rows("SERNU"))
+            Assert.Equal("200.0", rows("PNOMW"))
+            ui.Run(Sub() table.Close())
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D17_ScreenshotToBmp()
+        Dim file = IO.Path.Combine(Folder, "shot.bmp")
+        Using ui = OpenPlus()
+            ui.Run(Sub() Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).StatLogTab)
+            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).ScreenShotBTN.PerformClick()))
+            ui.AnswerDialog(fileName:=file)
+            ui.WaitFor(Function() IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0)
+            Using bmp As New Bitmap(file)
+                Assert.Equal(ui.Run(Function() ui.Form.Width), bmp.Width)
+            End Using
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D18_SettingsKeptForTheHeadAndRestored()
+        Using ui = OpenPlus()
+            ui.Run(Sub()
+                       UiThread.TypeEnter(Plus(ui).MulFactorTXT, "2")
+                       UiThread.Fire(Plus(ui).NeedleCHKBX, "OnClick")
+                       Plus(ui).LimitsMaxTXT.Text = "77"
+                   End Sub)
+            StopTicks(ui)
+        End Using
+        Using ui = OpenPlus()
+            Assert.Equal("Scale Factor = 2", ui.Run(Function() Plus(ui).MulFactorLBL.Text))
+            Assert.True(ui.Run(Function() Plus(ui).NeedleCHKBX.Checked AndAlso Part(Of NeedleGraph)(ui, "NeedleGraph1").Visible))
+            Assert.Equal("77", ui.Run(Function() Plus(ui).LimitsMaxTXT.Text))
+            StopTicks(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub D19_BoardUnpluggedClosesTheWindowAndTellsMiniature()
+        Using ui = OpenPlus()
+            ui.WaitFor(Function() Shown(ui) = "45")
+            Plug(Nothing)
+            ui.WaitFor(Function() Disconnected > 0 AndAlso Not ui.Form.Visible)
         End Using
     End Sub
 
