@@ -121,6 +121,7 @@ Public Class LoadDataLogFormTests
         Dim path = IO.Path.GetTempFileName()
         File.WriteAllText(path, "Head Name" & vbCrLf & "no tabs here" & vbCrLf)
         Dim message As String = Nothing
+        Dim before = Application.OpenForms.Cast(Of Form)().ToList()
         Dim t = Threading.Tasks.Task.Run(Sub()
                                              Using ui = Open(path)
                                              End Using
@@ -128,7 +129,7 @@ Public Class LoadDataLogFormTests
         ' The message box opens while the form loads, before it is shown.
         Dim sw = Stopwatch.StartNew()
         Do
-            Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
+            Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso Not before.Contains(f))
             If box IsNot Nothing Then
                 message = box.Text
                 box.Invoke(New Action(Sub() box.Close()))

@@ -8,6 +8,8 @@ Public NotInheritable Class UiThread
     Private ReadOnly _thread As Thread
     Private ReadOnly _shown As New ManualResetEventSlim()
     Private _error As Exception
+    ' Windows already open when this one started (e.g. left behind by an earlier test) are not its dialogs.
+    Private ReadOnly _before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
 
     ' Mono's WinForms posts async completions (WebClient, BackgroundWorker ...) to the process's first
     ' UI thread, as the program's start form is. That thread stays for the whole test run; a form that
@@ -90,10 +92,10 @@ Public NotInheritable Class UiThread
     ''' <summary>Waits for a modal dialog on the form's thread (MessageBox, SaveFileDialog ...) and answers
     ''' it: types fileName into a file dialog and accepts it, or clicks the button whose text starts with
     ''' button, or closes it. Returns the dialog's title and the texts of its labels.</summary>
-    Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000) As String
+    Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000, Optional title As String = Nothing) As String
         Dim found As Form = Nothing
         WaitFor(Function()
-                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not _before.Contains(f) AndAlso (title Is Nothing OrElse f.Text = title))
                     Return found IsNot Nothing
                 End Function, timeoutMs)
         Return Run(Function()
@@ -122,7 +124,7 @@ Public NotInheritable Class UiThread
     ''' <summary>Raises a control's protected On... method as the user's input would (e.g. "OnDoubleClick",
     ''' "OnLostFocus", or "OnKeyPress" with a KeyPressEventArgs). Call it on the form's thread.</summary>
     Public Shared Sub Fire(control As Control, method As String, Optional args As EventArgs = Nothing)
-        Dim m = GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim m = control.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         m.Invoke(control, {If(args, EventArgs.Empty)})
     End Sub
 

@@ -76,4 +76,68 @@ Public Class UpdateTests
             Assert.Equal(1, completed)
         End Using
     End Sub
+    ''' <summary>StartForm on the process's first UI thread, as the program runs it.</summary>
+    Private Shared Function OpenStart(dontCheck As Boolean) As UiThread
+        Dim devices = Path.GetTempFileName()
+        File.WriteAllText(devices, StartFormTests.Sample("PC-Plug", "PPU00001") & vbLf & StartFormTests.Sample("PC-Link", "PLU00001"))
+        Environment.SetEnvironmentVariable("GALILEO_DEVICES", devices)
+        GALILEO.My.MySettings.Default.DontCheckUpdateCHBX = dontCheck
+        Return New UiThread(Function()
+                                ' A fresh About box reads the setting, as at a new start.
+                                GALILEO.My.MyProject.Forms.INFOForm = Nothing
+                                Return New StartForm()
+                            End Function, onFirstThread:=True)
+    End Function
+
+    <Fact> Public Sub S8_AutomaticCheckShowsTheNewerVersion()
+        Dim server = StartServer(Files)
+        Try
+            Using ui = OpenStart(dontCheck:=False)
+                ui.WaitFor(Function() Application.OpenForms.OfType(Of SWUpdaterForm)().Any(Function(f) f.Visible), 20000)
+                Dim updater = ui.Run(Function() Application.OpenForms.OfType(Of SWUpdaterForm)().Single())
+                Assert.Equal(ui.Run(Function() ui.Form.ProductVersion), ui.Run(Function() updater.ActualVersionLBL.Text))
+                Assert.Equal("1.0.1", ui.Run(Function() updater.Label3.Text))
+                ui.Run(Sub() updater.CancelBTN.PerformClick())
+            End Using
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact> Public Sub S8_CheckNowSaysNoUpdateForTheSameVersionOrNoServer()
+        Dim same = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim server = StartServer(same)
+        Try
+            Using ui = OpenStart(dontCheck:=True)
+                File.WriteAllText(Path.Combine(same, "Version.txt"), ui.Run(Function() ui.Form.ProductVersion))
+                Dim s = CType(ui.Form, StartForm)
+                Dim about = ui.Run(Function() s.Controls.OfType(Of TheCodeKing.ActiveButtons.Controls.ActiveButton)().Single(Function(b) b.Text = "About"))
+                ui.Form.BeginInvoke(New Action(Sub() about.PerformClick()))
+                ui.WaitFor(Function() Application.OpenForms.OfType(Of INFOForm)().Any(Function(f) f.Visible))
+                Dim info = ui.Run(Function() Application.OpenForms.OfType(Of INFOForm)().Single())
+                ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                Assert.Contains("No updates available", ui.AnswerDialog(button:="OK", title:="UPDATES INFORMATION"))
+                ' With no server to ask, the check finds no update either.
+                GALILEO.My.MySettings.Default.UpdateServer = "http://127.0.0.1:" & FreePort()
+                ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                Assert.Contains("No updates available", ui.AnswerDialog(button:="OK", title:="UPDATES INFORMATION"))
+                ui.Run(Sub() info.Close())
+            End Using
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact> Public Sub S8_NoAutomaticCheckWhenSwitchedOff()
+        Dim server = StartServer(Files)
+        Try
+            Dim before = Application.OpenForms.OfType(Of SWUpdaterForm)().Where(Function(f) f.Visible).ToList()
+            Using ui = OpenStart(dontCheck:=True)
+                Threading.Thread.Sleep(12000)
+                Assert.False(ui.Run(Function() Application.OpenForms.OfType(Of SWUpdaterForm)().Any(Function(f) f.Visible AndAlso Not before.Contains(f))))
+            End Using
+        Finally
+            server.Stop()
+        End Try
+    End Sub
 End Class
