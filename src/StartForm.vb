@@ -220,9 +220,9 @@ Public Class StartForm
 
                     Generic_FTDI_serialnumber = GetFTDISerial(index)
 
-                    LpSensorList(index) = New LP_Sensor_Class
-                    LpSensorList(index).SerialNumber = Generic_FTDI_serialnumber
-                    LpSensorList(index).PositionAvailable = False
+                    LpSensorList(SymedorDevices - 1) = New LP_Sensor_Class
+                    LpSensorList(SymedorDevices - 1).SerialNumber = Generic_FTDI_serialnumber
+                    LpSensorList(SymedorDevices - 1).PositionAvailable = False
 
                     SerialsPresent.Add(Generic_FTDI_serialnumber)
                     SerialsAvailable.Add(Generic_FTDI_serialnumber)

@@ -32,7 +32,8 @@ Public Class StartFormTests
         Environment.SetEnvironmentVariable("GALILEO_SETTINGS", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")))
         GALILEO.My.MySettings.Default.DontCheckUpdateCHBX = True
         Dim ui As New UiThread(Function() New StartForm())
-        ui.WaitFor(Function() CType(ui.Form, StartForm).SensorFoundLBL.Text.EndsWith(CStr(lines.Length)), 20000)
+        Dim sensors = lines.Count(Function(l) Not l.StartsWith("USB <-> Serial"))
+        ui.WaitFor(Function() CType(ui.Form, StartForm).SensorFoundLBL.Text.EndsWith(CStr(sensors)), 20000)
         Return ui
     End Function
 
@@ -68,7 +69,8 @@ Public Class StartFormTests
     End Sub
 
     <Fact> Public Sub S3_S4_ConnectOpensEachWindowOnItsOwnThreadAndFramesTheActiveOne()
-        Using ui = Open(Sample("PC-Plug", "PPT00002"), Sample("PC-Link", "PLT00002"))
+        ' A board that is no sensor, listed first, takes no panel.
+        Using ui = Open(Sample("USB <-> Serial", "PLST0002"), Sample("PC-Plug", "PPT00002"), Sample("PC-Link", "PLT00002"))
             Dim s = CType(ui.Form, StartForm)
             ui.Run(Sub()
                        UiThread.Fire(s.Connect1CHBX, "OnClick")
