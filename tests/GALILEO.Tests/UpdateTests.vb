@@ -32,8 +32,8 @@ Public Class UpdateTests
                 ui.Form.BeginInvoke(New Action(Sub() f.UpdateBTN.PerformClick()))
                 ui.AnswerDialog(fileName:=target)
                 Assert.Contains("Download Complete", ui.AnswerDialog(button:="OK"))
+                Assert.True(Threading.SpinWait.SpinUntil(Function() completed = 1, 10000))
                 Assert.Equal(File.ReadAllBytes(Path.Combine(Files, "latest", "GALILEO.zip")), File.ReadAllBytes(target))
-                Assert.Equal(1, completed)
             End Using
         Finally
             server.Stop()
