@@ -153,8 +153,8 @@ Public NotInheritable Class UiThread
             End Try
         End If
         ' Under Mono, Application.Run sometimes never returns after a window that pumps DoEvents or
-        ' answered a modal dialog has closed; the background thread is then left behind.
-        _thread.Join(10000)
+        ' answered a modal dialog has closed; such a thread is then stopped.
+        If Not _thread.Join(10000) Then _thread.Abort()
         Check()
     End Sub
 End Class
