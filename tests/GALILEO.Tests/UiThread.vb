@@ -49,6 +49,7 @@ Public NotInheritable Class UiThread
                     Form = create()
                     AddHandler Form.Shown, Sub() _shown.Set()
                     Application.Run(Form)
+                Catch ex As ThreadAbortException
                 Catch ex As Exception
                     _error = If(_error, ex)
                 Finally
@@ -154,7 +155,10 @@ Public NotInheritable Class UiThread
         End If
         ' Under Mono, Application.Run sometimes never returns after a window that pumps DoEvents or
         ' answered a modal dialog has closed; such a thread is then stopped.
-        If Not _thread.Join(10000) Then _thread.Abort()
+        If Not _thread.Join(10000) Then
+            _thread.Abort()
+            _thread.Join(2000)
+        End If
         Check()
     End Sub
 End Class
