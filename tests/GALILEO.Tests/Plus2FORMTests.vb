@@ -356,7 +356,12 @@ Public Class Plus2FORMTests
             Dim table = CType(OpenForm(ui, "EEPROMForm"), EEPROMForm)
             ' Closed only once its modal loop runs.
             ui.WaitFor(Function() table.Modal)
-            Dim rows = ui.Run(Function() table.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToDictionary(Function(r) CStr(r.Cells("PARAMETRO").Value), Function(r) CStr(r.Cells("VALORE").Value)))
+            Dim rows As New Dictionary(Of String, String)
+            ui.Run(Sub()
+                       For Each r In table.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow)
+                           rows(CStr(r.Cells("PARAMETRO").Value)) = CStr(r.Cells("VALORE").Value)
+                       Next
+                   End Sub)
             Assert.Equal("W3000", rows("HEADN").Trim())
             Assert.Equal("PM New + ENERGIA Single Shot", rows("KEFUN"))
             Assert.Equal("0.200", rows("KDER2"))
