@@ -123,6 +123,21 @@ Public Class StartFormTests
         ui.WaitFor(Function() box.Enabled AndAlso Windows(Of T).Count = 0, 20000)
     End Sub
 
+    <Fact> Public Sub S4_UnpluggingAConnectedBoardClosesItsWindowAndClearsItsPanel()
+        Dim link = Sample("PC-Link", "PLT00007")
+        Using ui = Open(Sample("PC-Plug", "PPT00007"), link)
+            Dim s = CType(ui.Form, StartForm)
+            ui.Run(Sub()
+                       UiThread.Fire(s.Connect1CHBX, "OnClick")
+                       s.ConnectBTN.PerformClick()
+                   End Sub)
+            ui.WaitFor(Function() Windows(Of PcPlugForm).Count = 1, 20000)
+            Plug(link)
+            Assert.Contains("Communication with device lost", ui.AnswerDialog(button:="OK", timeoutMs:=20000))
+            ui.WaitFor(Function() Windows(Of PcPlugForm).Count = 0 AndAlso s.Serial1Board.Text = "-------------" AndAlso Not s.Device1Panel.Visible, 20000)
+        End Using
+    End Sub
+
     <Fact> Public Sub S5_Plus2HeadRemovedShowsNoHeadAndANewHeadIsPickedUp()
         Dim board = Sample("Plus2", "P2T00005")
         Using ui = Open(board, Sample("PC-Plug", "PPT00005"))
