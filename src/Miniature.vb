@@ -369,6 +369,7 @@ Public Class Miniature
     Public Sub LaunchPlus2Form()
 
         Dim newform As New Plus2FORM
+        newform.DeviceSerial = SerialBoard
         AddHandler newform.Device_Disconnected, AddressOf Device_Disconnected
         AddHandler newform.Device_TurnedOff, AddressOf Device_TurnedOff
         newform.Text = "model: " + Model + "   s/n:" + SerialHead
@@ -390,6 +391,7 @@ Public Class Miniature
     Public Sub LaunchPlus2OLDForm()
 
         Dim newform As New Plus2FORMOLD
+        newform.DeviceSerial = SerialBoard
         AddHandler newform.Device_Disconnected, AddressOf Device_Disconnected
         newform.Text = "model: " + Model + "   s/n:" + SerialHead
         newform.HeadSerial = SerialHead
@@ -469,6 +471,7 @@ Public Class Miniature
 
     Public Sub LaunchPCPlugForm()
         Dim newform As New PcPlugForm
+        newform.DeviceSerial = SerialBoard
         AddHandler newform.Device_Disconnected, AddressOf Device_Disconnected
         AddHandler newform.FormClosedDeviceInserted, AddressOf FormClosedDeviceInserted
         newform.Text = "model: " + Model + "   s/n:" + SerialHead
@@ -486,6 +489,7 @@ Public Class Miniature
 
     Public Sub LaunchPCLinkForm()
         Dim newform As New PcLinkFORM
+        newform.DeviceSerial = SerialBoard
         AddHandler newform.SetMiniatureData, AddressOf SetHeadNotPresentPcPlug
         AddHandler newform.Device_Disconnected, AddressOf Device_Disconnected
         AddHandler newform.FormClosedDeviceInserted, AddressOf FormClosedDeviceInserted
@@ -525,6 +529,7 @@ Public Class Miniature
     Public Sub LaunchPCPlugV2Form()
 
         Dim newform As New PcPlugV2Form
+        newform.DeviceSerial = SerialBoard
         AddHandler newform.Device_Disconnected, AddressOf Device_Disconnected
 
         newform.Text = "model: " + Model + "   s/n:" + SerialHead

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace My
 
-    ' The program starts with StartForm and ends when it closes.
+    ' The program starts with StartForm (or, with the switch /mdi, with MainWindow) and ends when it closes.
     Partial Friend Class MyApplication
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
@@ -17,7 +17,11 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.GALILEO.StartForm
+            If Me.CommandLineArgs.Contains("/mdi") Then
+                Me.MainForm = Global.GALILEO.MainWindow
+            Else
+                Me.MainForm = Global.GALILEO.StartForm
+            End If
         End Sub
     End Class
 End Namespace
