@@ -76,7 +76,7 @@ Public Class UpdateTests
             Assert.Equal(1, completed)
         End Using
     End Sub
-    ''' <summary>StartForm on the process's first UI thread, as the program runs it.</summary>
+    ''' <summary>StartForm on a thread of its own, with the "don't check" setting given.</summary>
     Private Shared Function OpenStart(dontCheck As Boolean) As UiThread
         Dim devices = Path.GetTempFileName()
         File.WriteAllText(devices, StartFormTests.Sample("PC-Plug", "PPU00001") & vbLf & StartFormTests.Sample("PC-Link", "PLU00001"))
@@ -86,7 +86,7 @@ Public Class UpdateTests
                                 ' A fresh About box reads the setting, as at a new start.
                                 GALILEO.My.MyProject.Forms.INFOForm = Nothing
                                 Return New StartForm()
-                            End Function, onFirstThread:=True)
+                            End Function)
     End Function
 
     <Fact> Public Sub S8_AutomaticCheckShowsTheNewerVersion()
