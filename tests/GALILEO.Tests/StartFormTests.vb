@@ -99,6 +99,13 @@ Public Class StartFormTests
         End Using
     End Sub
 
+    <Fact> Public Sub S3_ASingleSensorIsTickedForYou()
+        Using ui = Open(Sample("PC-Plug", "PPT00008"))
+            Dim s = CType(ui.Form, StartForm)
+            ui.WaitFor(Function() s.Connect1CHBX.Checked AndAlso s.ConnectBTN.Enabled)
+        End Using
+    End Sub
+
     <Fact> Public Sub S3_Plus2WindowChosenByKefunAndOtherWindowsByDescription()
         Using ui = Open(Sample("Plus2", "P2T00003"), Sample("Plus2", "P2T00004", "KEFUN=2"),
                         Sample("PCPlug_V2", "V2T00003"), Sample("Calorimetro", "CAT00003"))
