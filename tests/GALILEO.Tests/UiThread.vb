@@ -45,7 +45,7 @@ Public NotInheritable Class UiThread
         _thread = New Thread(
             Sub()
                 Try
-                    AddHandler Application.ThreadException, Sub(s, e) _error = If(_error, e.Exception)
+                    AddHandler Application.ThreadException, Sub(s, e) If TypeOf e.Exception IsNot ThreadAbortException Then _error = If(_error, e.Exception)
                     Form = create()
                     AddHandler Form.Shown, Sub() _shown.Set()
                     Application.Run(Form)
