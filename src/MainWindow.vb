@@ -337,7 +337,8 @@ Public Class MainWindow
 
     ''' <summary>
     ''' Scans from index 0 and takes the first device whose description is read before LocalCounter
-    ''' reaches 50. Setting DeviceCounter past the end then stops the scan.
+    ''' reaches 50 and that has no Miniature yet. Setting DeviceCounter past the end then stops the
+    ''' scan.
     ''' </summary>
     Private Sub NewDevice()
 
@@ -371,6 +372,7 @@ Public Class MainWindow
                 Serial = Space(16)
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetDeviceString(DeviceCounter, Serial, &H40000001)
                 Serial = Microsoft.VisualBasic.Left(Serial, InStr(1, Serial, ControlChars.NullChar) - 1)
+                If TableMiniatures.Controls.OfType(Of Miniature).Any(Function(m) m.SerialBoard = Serial) Then Continue For
 
                 'Check if it is a Symedor device
                 If SymedorDevicesArray.IndexOf(Strname) <> -1 Then
