@@ -18,6 +18,8 @@ Public Class MainWindowTests
     Private Const Plus2Line As String = "Plus2;P2A00017;HEADN=W3000;SERNU=210417;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.02;JSENS=0.05;FSSCH=3000;FSSCJ=300;PNOMW=3000;PMSEW=300;ENOMJ=300;EMSEJ=30;STHEJ=1;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;T1=1;T2=2;T3=3;KDER1=0.1;KDER2=0.1;KDER3=0.1;L1064=1064;CF1064=1.000;WAVEL=1064;POWER=150;TEMP=27.4"
     Private Const PcPlugLine As String = "PC-Plug;PPC00815;HEADN=PD50;SERNU=190815;KEFUN=3;TERMI=1;VISCA=4;WSENS=1.2;JSENS=0.8;FSSCH=50;FSSCJ=20;PNOMW=50;PMSEW=5;ENOMJ=20;EMSEJ=2;STHEJ=50;STHFW=1;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;NOML1=1064;CFWL1=1;POWER=0.0125;TEMP=24.8"
     Private Const PlusLine As String = "USB <-> Serial;PLS00042;HEADN=W200;SERNU=180042;KEFUN=3;TERMI=1;VISCA=0;WSENS=0.1;JSENS=0.2;FSSCH=200;FSSCJ=50;PNOMW=200;PMSEW=20;ENOMJ=50;EMSEJ=5;STHEJ=250;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;LAMBDA=04;POWER=45;TEMP=28.0"
+    ' A second Plus2 whose head is not fitted yet.
+    Private Shared ReadOnly Headless As String = Plus2Line.Replace("P2A00017", "P2A00098").Replace("210417", "230098") & ";HEAD=0"
 
     ''' <summary>The running MainWindow and its devices file.</summary>
     Public NotInheritable Class Shell
@@ -30,11 +32,11 @@ Public Class MainWindowTests
             IO.Directory.CreateDirectory(Folder)
             Environment.SetEnvironmentVariable("GALILEO_DEVICES", DevicesFile)
             Environment.SetEnvironmentVariable("GALILEO_SETTINGS", IO.Path.Combine(Folder, "settings"))
-            Plug(Plus2Line, PcPlugLine, PlusLine)
+            Plug(Plus2Line, PcPlugLine, PlusLine, Headless)
             ' On the first UI thread, as the program's start form. Shown runs the scan, which makes
             ' the Miniatures, which open their windows.
             Ui = New UiThread(Function() Global.GALILEO.My.MyProject.Forms.MainWindow, onFirstThread:=True)
-            Ui.WaitFor(Function() CType(Ui.Form, MainWindow).TableMiniatures.Controls.Count = 3, 180000)
+            Ui.WaitFor(Function() CType(Ui.Form, MainWindow).TableMiniatures.Controls.Count = 4, 180000)
         End Sub
 
         ''' <summary>Writes the devices file (the stand-in takes it once it is 100 ms old).</summary>
@@ -49,9 +51,17 @@ Public Class MainWindowTests
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            ' A hot plug just taken in may still be returning to the poller, which waits in Invoke
-            ' for it while FormClosing would join the poller.
-            Thread.Sleep(1000)
+            ' Everything is unplugged first and the windows' "communication lost" boxes are answered,
+            ' so the windows close: under Mono their ticks keep the hot plug's DoEvents from
+            ' returning to the poller, which FormClosing joins.
+            Plug()
+            Dim sw = Stopwatch.StartNew()
+            Do While Ui.Run(Function() CType(Ui.Form, MainWindow).MdiChildren.Length) > 0 AndAlso sw.ElapsedMilliseconds < 60000
+                Try
+                    Ui.AnswerDialog(button:="OK", timeoutMs:=2000)
+                Catch ex As TimeoutException
+                End Try
+            Loop
             Ui.Dispose()
             Try
                 IO.Directory.Delete(Folder, True)
@@ -86,10 +96,10 @@ Public Class MainWindowTests
         Return Ui.Run(Function() number.NumericValueLBL.Text)
     End Function
 
-    <Fact(Skip:="MDI flow not yet reliable under Mono: nested DoEvents in the windows' ticks delay the scan for minutes (issue 11 report)")> Public Sub M1_OneMiniaturePerSensorWithPictureModelSerial_APluggedOneIsAdded()
+    <Fact> Public Sub M1_OneMiniaturePerSensorWithPictureModelSerial_APluggedOneIsAdded()
         Dim minis = Miniatures()
         Dim seen = Ui.Run(Function() minis.Select(Function(m) m.ModelLBL.Text.Trim() & " " & m.SerialHeadLBL.Text & " " & (m.HeadPicture.Image IsNot Nothing)).ToArray())
-        Assert.Equal({"W3000 210417 True", "PD50 190815 True", "W200 180042 True"}, seen.Take(3))
+        Assert.Equal({"W3000 210417 True", "PD50 190815 True", "W200 180042 True", "NO HEAD NO HEAD False"}, seen.Take(4))
         ' Hot plug: one more line in the devices file (a Plus2 without head, which opens no window
         ' yet), one more Miniature, for that board.
         S.PlugMore("Plus2;P2A00099;HEADN=A40;SERNU=230099;KEFUN=9;EPROM=66;POWER=12;HEAD=0")
@@ -97,7 +107,7 @@ Public Class MainWindowTests
         Assert.Equal("P2A00099 NO HEAD", Ui.Run(Function() Miniatures().Last().SerialBoard & " " & Miniatures().Last().ModelLBL.Text))
     End Sub
 
-    <Fact(Skip:="MDI flow not yet reliable under Mono: nested DoEvents in the windows' ticks delay the scan for minutes (issue 11 report)")> Public Sub M2_EachMiniatureOpensItsWindowAsMdiChild_PlusMeasures_Plus2WithoutHeadWaits()
+    <Fact> Public Sub M2_EachMiniatureOpensItsWindowAsMdiChild_PlusMeasures_Plus2WithoutHeadWaits()
         Dim windows = Children()
         Dim plus2 = windows.OfType(Of Plus2FORM)().Single(Function(f) f.Text.Contains("210417"))
         Dim pcPlug = windows.OfType(Of PcPlugForm)().Single()
@@ -110,18 +120,15 @@ Public Class MainWindowTests
         Catch ex As TimeoutException
         End Try
         Assert.Equal("45 150.0 12.5", readings())
-        ' A Plus2 plugged in without head: its Miniature says so and waits; a head fitted opens the window.
-        Dim headless = Plus2Line.Replace("P2A00017", "P2A00098").Replace("210417", "230098") & ";HEAD=0"
-        S.PlugMore(headless)
-        Ui.WaitFor(Function() Miniatures().Any(Function(m) m.SerialBoard = "P2A00098" AndAlso m.ModelLBL.Text = "NO HEAD"), 30000)
-        Thread.Sleep(1500)
+        ' A Plus2 without head: its Miniature says so and waits; a head fitted opens the window.
+        Assert.Equal("NO HEAD", Ui.Run(Function() Miniatures().Single(Function(m) m.SerialBoard = "P2A00098").ModelLBL.Text))
         Assert.DoesNotContain(Children(), Function(f) f.Text.Contains("230098"))
-        S.Plug(IO.File.ReadAllText(S.DevicesFile).Replace(headless, headless.Replace("HEAD=0", "HEAD=1")))
+        S.Plug(IO.File.ReadAllText(S.DevicesFile).Replace(Headless, Headless.Replace("HEAD=0", "HEAD=1")))
         Ui.WaitFor(Function() Children().OfType(Of Plus2FORM)().Any(Function(f) f.Text.Contains("230098")), 60000)
         Assert.Equal("W3000 230098", Ui.Run(Function() Miniatures().Where(Function(m) m.SerialBoard = "P2A00098").Select(Function(m) m.ModelLBL.Text.Trim() & " " & m.SerialHeadLBL.Text).Single()))
     End Sub
 
-    <Fact(Skip:="MDI flow not yet reliable under Mono: nested DoEvents in the windows' ticks delay the scan for minutes (issue 11 report)")> Public Sub M3_CascadeAndTileArrangeTheWindows_AboutOpensInfo()
+    <Fact> Public Sub M3_CascadeAndTileArrangeTheWindows_AboutOpensInfo()
         Dim click = Sub(text As String) Ui.Run(Sub() Main().Controls.OfType(Of Button)().Single(Function(x) x.Text = text).PerformClick())
         Dim bounds = Function() Ui.Run(Function() Main().MdiChildren.Where(Function(f) f.Visible).Select(Function(f) f.Bounds).ToArray())
         click("Tile Vertical")
