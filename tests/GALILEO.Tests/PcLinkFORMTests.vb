@@ -82,10 +82,6 @@ Public Class PcLinkFORMTests
         End Try
     End Sub
 
-    Private Shared Sub Click(ui As UiThread, c As Control)
-        ui.Run(Sub() UiThread.Fire(c, "OnClick"))
-    End Sub
-
     ''' <summary>Brings up the tab holding the button, as the user does, then clicks it. Call it on the
     ''' form's thread.</summary>
     Private Shared Sub Press(b As Button)

@@ -9,27 +9,11 @@ Imports GALILEO
 ''' Application.Run on an STA thread), against a simulated PCPlug_V2 (head A40, 12.5 W at 1064 nm).
 ''' </summary>
 Public Class PcPlugV2FormTests
-    Implements IDisposable
+    Inherits DevicesFolder
 
     ' Each test has its own board, so what a board remembers (a written WSENS) stays with its test.
     Private ReadOnly Serial As String = "V2" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpperInvariant()
     Private Const Head As String = ";HEADN=A40;SERNU=220342;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.25;JSENS=0.5;COTEB=0.008;CALDU=01/06/2026;FSSCH=40;FSSCJ=10;PNOMW=40;PMSEW=4;ENOMJ=10;EMSEJ=1;STHEJ=0.05;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;L200=200;L266=266;L355=355;L532=532;L625=625;L700=700;L835=835;L925=925;L1064=1064;L1310=1310;L1480=1480;L1550=1550;L1625=1625;L2100=2100;L2940=2940;L10600=10600;CF200=1.080;CF266=1.060;CF355=1.040;CF532=1.020;CF625=1.010;CF700=1.005;CF835=1.000;CF925=1.000;CF1064=1.000;CF1310=0.995;CF1480=0.990;CF1550=0.990;CF1625=0.985;CF2100=0.980;CF2940=0.975;CF10600=0.960;WAVEL=1064;POWER=12.5;TEMP=25.3"
-
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "pcplugv2-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly Devices As String = Path.Combine(Folder, "devices.txt")
-
-    Public Sub New()
-        Directory.CreateDirectory(Folder)
-        Environment.SetEnvironmentVariable("GALILEO_DEVICES", Devices)
-        Environment.SetEnvironmentVariable("GALILEO_SETTINGS", Folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            Directory.Delete(Folder, True)
-        Catch ex As IOException
-        End Try
-    End Sub
 
 #Region "Helpers"
 
@@ -55,16 +39,6 @@ Public Class PcPlugV2FormTests
         Return DirectCast(ui.Form, PcPlugV2Form)
     End Function
 
-    Private Shared Function Number(ui As UiThread) As DisplayNumber
-        Return ui.Find(Of DisplayNumber)("DisplayNumber")
-    End Function
-
-    Private Shared Function Parse(text As String) As Double
-        Dim value As Double
-        If Not Double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, value) Then Return Double.NaN
-        Return value
-    End Function
-
     ''' <summary>The big number of the number display.</summary>
     Private Shared Function Shown(ui As UiThread) As Double
         Dim n = Number(ui)
@@ -75,16 +49,6 @@ Public Class PcPlugV2FormTests
         ui.WaitFor(Function() Math.Abs(Parse(Number(ui).NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
     End Sub
 
-    ''' <summary>A user's click (CheckBox and Button alike): OnClick runs, so AutoCheck toggles first.</summary>
-    Private Shared Sub Click(ui As UiThread, c As Control)
-        ui.Run(Sub() UiThread.Fire(c, "OnClick"))
-    End Sub
-
-    ''' <summary>Clicks without waiting, for handlers that open a modal dialog.</summary>
-    Private Shared Sub ClickLater(ui As UiThread, c As Control)
-        ui.Form.BeginInvoke(New Action(Sub() UiThread.Fire(c, "OnClick")))
-    End Sub
-
     Private Shared Sub Enter(ui As UiThread, box As TextBox, text As String)
         ui.Run(Sub() UiThread.TypeEnter(box, text))
     End Sub
@@ -93,21 +57,6 @@ Public Class PcPlugV2FormTests
     Private Shared Sub EnterLater(ui As UiThread, box As TextBox, text As String)
         ui.Form.BeginInvoke(New Action(Sub() UiThread.TypeEnter(box, text)))
     End Sub
-
-    Private Shared Function OpenForm(ui As UiThread, match As Func(Of Form, Boolean), Optional timeoutMs As Integer = 10000) As Form
-        Dim found As Form = Nothing
-        ui.WaitFor(Function()
-                       found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso match(f))
-                       Return found IsNot Nothing
-                   End Function, timeoutMs)
-        Return found
-    End Function
-
-    Private Shared Function Lines(fileName As String) As String()
-        Using reader As New StreamReader(New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-            Return reader.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        End Using
-    End Function
 
 #End Region
 
@@ -171,23 +120,7 @@ Public Class PcPlugV2FormTests
             Assert.StartsWith("WARNING", ui.AnswerDialog(button:="OK"))
             ' The window waits for the board's "zero done" bit with the notice up (UI thread busy,
             ' so it is watched from here).
-            Dim notice As ZeroingForm = Nothing
-            Dim sawWorking = False, sawDone = False
-            Dim sw = Stopwatch.StartNew()
-            Do While Not sawDone AndAlso sw.ElapsedMilliseconds < 10000
-                Try
-                    If notice Is Nothing Then notice = Application.OpenForms.OfType(Of ZeroingForm)().FirstOrDefault()
-                    If notice IsNot Nothing AndAlso notice.Visible Then
-                        If notice.Label1.Visible Then sawWorking = True
-                        If sawWorking AndAlso notice.Label2.Visible AndAlso Not notice.Label1.Visible Then sawDone = True
-                    End If
-                Catch ex As InvalidOperationException
-                End Try
-                Thread.Sleep(10)
-            Loop
-            Assert.True(sawWorking, "zeroing notice")
-            Assert.True(sawDone, "zeroing done")
-            ui.WaitFor(Function() Not notice.Visible)
+            WatchZeroing(ui)
             WaitForReading(ui, 12.5)
         End Using
     End Sub

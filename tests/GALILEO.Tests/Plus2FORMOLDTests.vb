@@ -9,28 +9,12 @@ Imports GALILEO
 ''' (KEFUN 3: power and energy; six named correction factors; 30 W).
 ''' </summary>
 Public Class Plus2FORMOLDTests
-    Implements IDisposable
+    Inherits DevicesFolder
 
     Private Const Head As String = "HEADN=P-30;SERNU=130077;KEFUN=3;EPROM=56;TERMI=1;VISCA=1;WSENS=0.02;JSENS=0.05;COTEB=0.008;COTEA=0.1;FSSCH=500;FSSCJ=50;PNOMW=500;PMSEW=300;ENOMJ=50;EMSEJ=5;STHEJ=1;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;FSDAC=1;FSDAJ=1;CFCO2=0.96;CFERB=0.975;CFYAG=1;CFLD=1.01;CFVIS=1.02;CFEXC=1.06;POWER=30;TEMP=27.4"
 
     ' A board of its own for each test, so no range is left over from another test.
     Private ReadOnly Serial As String = "P2O" & Guid.NewGuid().ToString("N").Substring(0, 5).ToUpperInvariant()
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "plus2formold-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly Devices As String = Path.Combine(Folder, "devices.txt")
-
-    Public Sub New()
-        Directory.CreateDirectory(Folder)
-        Environment.SetEnvironmentVariable("GALILEO_DEVICES", Devices)
-        Environment.SetEnvironmentVariable("GALILEO_SETTINGS", Folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            Directory.Delete(Folder, True)
-        Catch ex As IOException
-        End Try
-    End Sub
-
 #Region "Helpers"
 
     ''' <summary>Plugs the board in with the head's keys (extra keys after them win), or unplugs it with Nothing.</summary>
@@ -55,38 +39,10 @@ Public Class Plus2FORMOLDTests
         Return DirectCast(ui.Form, Plus2FORMOLD)
     End Function
 
-    Private Shared Function Number(ui As UiThread) As DisplayNumber
-        Return ui.Find(Of DisplayNumber)("DisplayNumber")
-    End Function
-
-    Private Shared Function Parse(text As String) As Double
-        Dim value As Double
-        If Not Double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, value) Then Return Double.NaN
-        Return value
-    End Function
-
     Private Shared Sub WaitForReading(ui As UiThread, expected As Double, Optional tolerance As Double = 0.05, Optional timeoutMs As Integer = 15000)
         Dim n = Number(ui)
         ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
     End Sub
-
-    Private Shared Sub Click(ui As UiThread, c As Control)
-        ui.Run(Sub() UiThread.Fire(c, "OnClick"))
-    End Sub
-
-    ''' <summary>Clicks without waiting, for handlers that open a modal dialog.</summary>
-    Private Shared Sub ClickLater(ui As UiThread, c As Control)
-        ui.Form.BeginInvoke(New Action(Sub() UiThread.Fire(c, "OnClick")))
-    End Sub
-
-    Private Shared Function OpenForm(Of T As Form)(ui As UiThread, Optional timeoutMs As Integer = 10000) As T
-        Dim found As T = Nothing
-        ui.WaitFor(Function()
-                       found = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) f.Visible)
-                       Return found IsNot Nothing
-                   End Function, timeoutMs)
-        Return found
-    End Function
 
     ''' <summary>Waits until the window has closed by itself (it closes from the sampler's thread).</summary>
     Private Shared Sub WaitClosed(w As Form)
@@ -96,12 +52,6 @@ Public Class Plus2FORMOLDTests
             Thread.Sleep(50)
         Loop
     End Sub
-
-    Private Shared Function Lines(fileName As String) As String()
-        Using reader As New StreamReader(New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-            Return reader.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        End Using
-    End Function
 
 #End Region
 
@@ -201,23 +151,7 @@ Public Class Plus2FORMOLDTests
             Assert.Equal("WARNING: Do you really want to reset ADC?", ui.AnswerDialog(button:="OK"))
             ' The window waits for the board's "zero done" bit with the notice up; its thread is
             ' busy meanwhile, so the notice is watched from here.
-            Dim notice As ZeroingForm = Nothing
-            Dim sawWorking = False, sawDone = False
-            Dim sw = Stopwatch.StartNew()
-            Do While Not sawDone AndAlso sw.ElapsedMilliseconds < 10000
-                Try
-                    If notice Is Nothing Then notice = Application.OpenForms.OfType(Of ZeroingForm)().FirstOrDefault()
-                    If notice IsNot Nothing AndAlso notice.Visible Then
-                        If notice.Label1.Visible Then sawWorking = True
-                        If sawWorking AndAlso notice.Label2.Visible AndAlso Not notice.Label1.Visible Then sawDone = True
-                    End If
-                Catch ex As InvalidOperationException
-                End Try
-                Thread.Sleep(10)
-            Loop
-            Assert.True(sawWorking, "zeroing notice")
-            Assert.True(sawDone, "zeroing done")
-            ui.WaitFor(Function() Not notice.Visible)
+            WatchZeroing(ui)
             WaitForReading(ui, 30)
         End Using
     End Sub

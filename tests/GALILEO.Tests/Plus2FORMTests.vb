@@ -9,27 +9,11 @@ Imports GALILEO
 ''' unless a test says otherwise, 150 W at 1064 nm).
 ''' </summary>
 Public Class Plus2FORMTests
-    Implements IDisposable
+    Inherits DevicesFolder
 
     ' A board of its own for each test: a board keeps its range while it stays plugged.
     Private ReadOnly Serial As String = "P2" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpperInvariant()
     Private Const Head As String = "HEADN=W3000;SERNU=210417;KEFUN=6;EPROM=66;TERMI=1;VISCA=1;WSENS=0.02;JSENS=0.05;COTEB=0.008;CALDU=01/06/2026;FSSCH=3000;FSSCJ=300;PNOMW=3000;PMSEW=300;ENOMJ=300;EMSEJ=30;STHEJ=1;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;T1=1;T2=2;T3=3;KDER1=0.1;KDER2=0.2;KDER3=0.3;FSDAC=1;FSDAJ=1;L200=200;L266=266;L355=355;L532=532;L625=625;L700=700;L835=835;L925=925;L1064=1064;L1310=1310;L1480=1480;L1550=1550;L1625=1625;L2100=2100;L2940=2940;L10600=10600;CF200=1.080;CF266=1.060;CF355=1.040;CF532=1.020;CF625=1.010;CF700=1.005;CF835=1.000;CF925=1.000;CF1064=1.000;CF1310=0.995;CF1480=0.990;CF1550=0.990;CF1625=0.985;CF2100=0.980;CF2940=0.975;CF10600=0.960;WAVEL=1064;POWER=150;TEMP=27.4"
-
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "plus2form-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly Devices As String = Path.Combine(Folder, "devices.txt")
-
-    Public Sub New()
-        Directory.CreateDirectory(Folder)
-        Environment.SetEnvironmentVariable("GALILEO_DEVICES", Devices)
-        Environment.SetEnvironmentVariable("GALILEO_SETTINGS", Folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            Directory.Delete(Folder, True)
-        Catch ex As IOException
-        End Try
-    End Sub
 
 #Region "Helpers"
 
@@ -54,12 +38,6 @@ Public Class Plus2FORMTests
         Return DirectCast(ui.Form, Plus2FORM)
     End Function
 
-    Private Shared Function Parse(text As String) As Double
-        Dim value As Double
-        If Not Double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, value) Then Return Double.NaN
-        Return value
-    End Function
-
     ''' <summary>The big number of the number display.</summary>
     Private Shared Function Shown(ui As UiThread) As Double
         Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
@@ -74,32 +52,6 @@ Public Class Plus2FORMTests
             Throw New TimeoutException("reading " & ui.Run(Function() n.NumericValueLBL.Text) & ", expected " & expected, ex)
         End Try
     End Sub
-
-    ''' <summary>A user's click: OnClick runs, so a check box toggles first as under the mouse.</summary>
-    Private Shared Sub Click(ui As UiThread, c As Control)
-        ui.Run(Sub() UiThread.Fire(c, "OnClick"))
-    End Sub
-
-    ''' <summary>Clicks without waiting, for handlers that open a modal dialog.</summary>
-    Private Shared Sub ClickLater(ui As UiThread, c As Control)
-        ui.Form.BeginInvoke(New Action(Sub() UiThread.Fire(c, "OnClick")))
-    End Sub
-
-    ''' <summary>A form of the UI thread that is shown, found by its Name.</summary>
-    Private Shared Function OpenForm(ui As UiThread, name As String, Optional timeoutMs As Integer = 10000) As Form
-        Dim found As Form = Nothing
-        ui.WaitFor(Function()
-                       found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Name = name)
-                       Return found IsNot Nothing
-                   End Function, timeoutMs)
-        Return found
-    End Function
-
-    Private Shared Function Lines(fileName As String) As String()
-        Using reader As New StreamReader(New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-            Return reader.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        End Using
-    End Function
 
 #End Region
 
