@@ -133,7 +133,7 @@ Public Class PLUSFormTests
                           End Function)
         ui.Form.BeginInvoke(New Action(Sub() save.PerformClick()))
         ui.WaitFor(Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f IsNot dialog AndAlso f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired))
-        ui.AnswerDialog(button:="Yes")
+        ui.AnswerDialog(button:="OK")
     End Sub
 
     Private Shared Function Shown(ui As UiThread) As String
@@ -385,7 +385,7 @@ Public Class PLUSFormTests
         End Using
     End Sub
 
-    <Fact(Skip:="Under Mono the window's thread does not end after the save dialog's ""create the file?"" question (the BMP itself is written and checked here); see the report.")> Public Sub D17_ScreenshotToBmp()
+    <Fact> Public Sub D17_ScreenshotToBmp()
         Dim file = IO.Path.Combine(Folder, "shot.bmp")
         Using ui = OpenPlus()
             ui.Run(Sub() Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).StatLogTab)
