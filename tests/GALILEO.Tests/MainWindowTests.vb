@@ -1,7 +1,8 @@
 Imports System.Threading
 
 ''' <summary>MainWindow, the MDI start (/mdi), as the program joins it with its Miniatures: started
-''' with three simulated sensors (a Plus2, a PC-Plug and a PLUS), once for the class, as the default
+''' with three simulated sensors (a Plus2, a PC-Plug and a PLUS) and a Plus2 without head, once for
+''' the class, as the default
 ''' instance the Miniatures open their windows into. Jobs M1-M3 (JOBS.md).</summary>
 <TestCaseOrderer("GALILEO.Tests.MainWindowTests+ByName", "GALILEO.Tests")>
 Public Class MainWindowTests
@@ -18,25 +19,32 @@ Public Class MainWindowTests
     Private Const Plus2Line As String = "Plus2;P2A00017;HEADN=W3000;SERNU=210417;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.02;JSENS=0.05;FSSCH=3000;FSSCJ=300;PNOMW=3000;PMSEW=300;ENOMJ=300;EMSEJ=30;STHEJ=1;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;T1=1;T2=2;T3=3;KDER1=0.1;KDER2=0.1;KDER3=0.1;L1064=1064;CF1064=1.000;WAVEL=1064;POWER=150;TEMP=27.4"
     Private Const PcPlugLine As String = "PC-Plug;PPC00815;HEADN=PD50;SERNU=190815;KEFUN=3;TERMI=1;VISCA=4;WSENS=1.2;JSENS=0.8;FSSCH=50;FSSCJ=20;PNOMW=50;PMSEW=5;ENOMJ=20;EMSEJ=2;STHEJ=50;STHFW=1;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;NOML1=1064;CFWL1=1;POWER=0.0125;TEMP=24.8"
     Private Const PlusLine As String = "USB <-> Serial;PLS00042;HEADN=W200;SERNU=180042;KEFUN=3;TERMI=1;VISCA=0;WSENS=0.1;JSENS=0.2;FSSCH=200;FSSCJ=50;PNOMW=200;PMSEW=20;ENOMJ=50;EMSEJ=5;STHEJ=250;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;LAMBDA=04;POWER=45;TEMP=28.0"
+    Friend Const Plus2OldLine As String = "Plus2;P2O00077;HEADN=P-30;SERNU=130077;KEFUN=3;EPROM=56;TERMI=1;VISCA=1;WSENS=0.02;JSENS=0.05;COTEB=0.008;COTEA=0.1;FSSCH=500;FSSCJ=50;PNOMW=500;PMSEW=300;ENOMJ=50;EMSEJ=5;STHEJ=1;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=1;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;FSDAC=1;FSDAJ=1;CFCO2=0.96;CFERB=0.975;CFYAG=1;CFLD=1.01;CFVIS=1.02;CFEXC=1.06;POWER=30;TEMP=27.4"
+    Friend Const PcLinkLine As String = "PC-Link;PLK00123;HEADN=A10;SERNU=200123;KEFUN=3;TERMI=1;VISCA=1;WSENS=0.5;JSENS=0.6;FSSCH=10;FSSCJ=5;PNOMW=10;PMSEW=1;ENOMJ=5;EMSEJ=0.5;STHEJ=20;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;POWER=3.2;ENERGY=1.75;TEMP=26.1"
+    Friend Const PcPlugV2Line As String = "PCPlug_V2;V2B00342;HEADN=A40;SERNU=220342;KEFUN=5;EPROM=66;TERMI=1;VISCA=1;WSENS=0.25;JSENS=0.5;COTEB=0.008;COTEA=0;CALDU=01/06/2026;FSSCH=40;FSSCJ=10;PNOMW=40;PMSEW=4;ENOMJ=10;EMSEJ=1;STHEJ=0.05;STHFW=0.5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;KDERP=0.1;HRAPP=1;KDERE=0;HRAPE=1;L200=200;L266=266;L355=355;L532=532;L625=625;L700=700;L835=835;L925=925;L1064=1064;L1310=1310;L1480=1480;L1550=1550;L1625=1625;L2100=2100;L2940=2940;L10600=10600;CF200=1.080;CF266=1.060;CF355=1.040;CF532=1.020;CF625=1.010;CF700=1.005;CF835=1.000;CF925=1.000;CF1064=1.000;CF1310=0.995;CF1480=0.990;CF1550=0.990;CF1625=0.985;CF2100=0.980;CF2940=0.975;CF10600=0.960;WAVEL=1064;POWER=12.5;TEMP=25.3"
     ' A second Plus2 whose head is not fitted yet.
     Private Shared ReadOnly Headless As String = Plus2Line.Replace("P2A00017", "P2A00098").Replace("210417", "230098") & ";HEAD=0"
 
     ''' <summary>The running MainWindow and its devices file.</summary>
-    Public NotInheritable Class Shell
+    Public Class Shell
         Implements IDisposable
         Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "mdi-" & Guid.NewGuid().ToString("N"))
         Public ReadOnly DevicesFile As String = IO.Path.Combine(Folder, "devices.txt")
         Public ReadOnly Ui As UiThread
 
         Public Sub New()
+            Me.New(Plus2Line, PcPlugLine, PlusLine, Headless)
+        End Sub
+
+        Protected Sub New(ParamArray lines As String())
             IO.Directory.CreateDirectory(Folder)
             Environment.SetEnvironmentVariable("GALILEO_DEVICES", DevicesFile)
             Environment.SetEnvironmentVariable("GALILEO_SETTINGS", IO.Path.Combine(Folder, "settings"))
-            Plug(Plus2Line, PcPlugLine, PlusLine, Headless)
+            Plug(lines)
             ' On the first UI thread, as the program's start form. Shown runs the scan, which makes
             ' the Miniatures, which open their windows.
             Ui = New UiThread(Function() Global.GALILEO.My.MyProject.Forms.MainWindow, onFirstThread:=True)
-            Ui.WaitFor(Function() CType(Ui.Form, MainWindow).TableMiniatures.Controls.Count = 4, 180000)
+            Ui.WaitFor(Function() CType(Ui.Form, MainWindow).TableMiniatures.Controls.Count = lines.Length, 180000)
         End Sub
 
         ''' <summary>Writes the devices file (the stand-in takes it once it is 100 ms old).</summary>
@@ -91,15 +99,15 @@ Public Class MainWindowTests
     End Function
 
     ''' <summary>What a window's number display shows (its private field Number).</summary>
-    Private Function Shown(window As Form) As String
+    Friend Shared Function Shown(ui As UiThread, window As Form) As String
         Dim number = CType(window.GetType().GetField("Number", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(window), DisplayNumber)
-        Return Ui.Run(Function() number.NumericValueLBL.Text)
+        Return ui.Run(Function() number.NumericValueLBL.Text)
     End Function
 
     <Fact> Public Sub M1_OneMiniaturePerSensorWithPictureModelSerial_APluggedOneIsAdded()
         Dim minis = Miniatures()
         Dim seen = Ui.Run(Function() minis.Select(Function(m) m.ModelLBL.Text.Trim() & " " & m.SerialHeadLBL.Text & " " & (m.HeadPicture.Image IsNot Nothing)).ToArray())
-        Assert.Equal({"W3000 210417 True", "PD50 190815 True", "W200 180042 True", "NO HEAD NO HEAD False"}, seen.Take(4))
+        Assert.Equal({"W3000 210417 True", "PD50 190815 True", "W200 180042 True", "NO HEAD NO HEAD False"}, seen)
         ' Hot plug: one more line in the devices file (a Plus2 without head, which opens no window
         ' yet), one more Miniature, for that board.
         S.PlugMore("Plus2;P2A00099;HEADN=A40;SERNU=230099;KEFUN=9;EPROM=66;POWER=12;HEAD=0")
@@ -109,17 +117,16 @@ Public Class MainWindowTests
 
     <Fact> Public Sub M2_EachMiniatureOpensItsWindowAsMdiChild_PlusMeasures_Plus2WithoutHeadWaits()
         Dim windows = Children()
-        Dim plus2 = windows.OfType(Of Plus2FORM)().Single(Function(f) f.Text.Contains("210417"))
-        Dim pcPlug = windows.OfType(Of PcPlugForm)().Single()
-        Dim plus = windows.OfType(Of PLUSForm)().Single()
-        Assert.All({plus2, pcPlug, plus}, Sub(f) Assert.Same(Main(), f.MdiParent))
+        Dim all As Form() = {windows.OfType(Of Plus2FORM)().Single(Function(f) f.Text.Contains("210417")), windows.OfType(Of PcPlugForm)().Single(), windows.OfType(Of PLUSForm)().Single()}
+        Assert.All(all, Sub(f) Assert.Same(Main(), f.MdiParent))
         ' Each window measures its own sensor, opened from the board serial the Miniature handed on.
-        Dim readings = Function() Shown(plus) & " " & Shown(plus2) & " " & Shown(pcPlug)
+        Dim readings = Function() String.Join(" ", all.Select(Function(f) Shown(Ui, f)))
+        Const Expected As String = "150.0 12.5 45"
         Try
-            Ui.WaitFor(Function() readings() = "45 150.0 12.5", 30000)
+            Ui.WaitFor(Function() readings() = Expected, 30000)
         Catch ex As TimeoutException
         End Try
-        Assert.Equal("45 150.0 12.5", readings())
+        Assert.Equal(Expected, readings())
         ' A Plus2 without head: its Miniature says so and waits; a head fitted opens the window.
         Assert.Equal("NO HEAD", Ui.Run(Function() Miniatures().Single(Function(m) m.SerialBoard = "P2A00098").ModelLBL.Text))
         Assert.DoesNotContain(Children(), Function(f) f.Text.Contains("230098"))
@@ -153,5 +160,39 @@ Public Class MainWindowTests
                    End Function)
         Ui.Run(Sub() info.Close())
         Ui.WaitFor(Function() Not info.Visible)
+    End Sub
+End Class
+
+''' <summary>M2 for the Miniature's other launchers (Plus2 with older firmware, PC-Link, PCPlug_V2), in
+''' a MainWindow of their own: under Mono the one UI thread that runs all of a shell's windows gets
+''' slow with more than a few.</summary>
+Public Class MainWindowOtherFamiliesTests
+    Implements IClassFixture(Of MainWindowOtherFamiliesTests.OtherShell)
+
+    Public NotInheritable Class OtherShell
+        Inherits MainWindowTests.Shell
+        Public Sub New()
+            MyBase.New(MainWindowTests.Plus2OldLine, MainWindowTests.PcLinkLine, MainWindowTests.PcPlugV2Line)
+        End Sub
+    End Class
+
+    Private ReadOnly Ui As UiThread
+
+    Public Sub New(shell As OtherShell)
+        Ui = shell.Ui
+    End Sub
+
+    <Fact> Public Sub M2_OlderPlus2PcLinkAndPcPlugV2OpenAsMdiChildrenAndMeasure()
+        Dim main = CType(Ui.Form, MainWindow)
+        Dim windows = Ui.Run(Function() main.MdiChildren)
+        Dim all As Form() = {windows.OfType(Of Plus2FORMOLD)().Single(), windows.OfType(Of PcLinkFORM)().Single(), windows.OfType(Of PcPlugV2Form)().Single()}
+        Assert.All(all, Sub(f) Assert.Same(main, f.MdiParent))
+        Dim readings = Function() String.Join(" ", all.Select(Function(f) MainWindowTests.Shown(Ui, f)))
+        Const Expected As String = "30.0 3.2 12.50"
+        Try
+            Ui.WaitFor(Function() readings() = Expected, 30000)
+        Catch ex As TimeoutException
+        End Try
+        Assert.Equal(Expected, readings())
     End Sub
 End Class
