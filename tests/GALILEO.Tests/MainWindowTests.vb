@@ -98,11 +98,17 @@ Public Class MainWindowTests
         Return Ui.Run(Function() Main().MdiChildren)
     End Function
 
-    ''' <summary>What a window's number display shows (its private field Number).</summary>
-    Friend Shared Function Shown(ui As UiThread, window As Form) As String
-        Dim number = CType(window.GetType().GetField("Number", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(window), DisplayNumber)
-        Return ui.Run(Function() number.NumericValueLBL.Text)
-    End Function
+    ''' <summary>The windows are MDI children of the shell, and their number displays (each window's
+    ''' private field Number) come to show the readings, in order.</summary>
+    Friend Shared Sub AssertChildrenShow(ui As UiThread, windows As Form(), expected As String)
+        Assert.All(windows, Sub(f) Assert.Same(ui.Form, f.MdiParent))
+        Dim readings = Function() String.Join(" ", windows.Select(Function(f) CType(f.GetType().GetField("Number", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DisplayNumber)).Select(Function(n) ui.Run(Function() n.NumericValueLBL.Text)))
+        Try
+            ui.WaitFor(Function() readings() = expected, 30000)
+        Catch ex As TimeoutException
+        End Try
+        Assert.Equal(expected, readings())
+    End Sub
 
     <Fact> Public Sub M1_OneMiniaturePerSensorWithPictureModelSerial_APluggedOneIsAdded()
         Dim minis = Miniatures()
@@ -118,15 +124,8 @@ Public Class MainWindowTests
     <Fact> Public Sub M2_EachMiniatureOpensItsWindowAsMdiChild_PlusMeasures_Plus2WithoutHeadWaits()
         Dim windows = Children()
         Dim all As Form() = {windows.OfType(Of Plus2FORM)().Single(Function(f) f.Text.Contains("210417")), windows.OfType(Of PcPlugForm)().Single(), windows.OfType(Of PLUSForm)().Single()}
-        Assert.All(all, Sub(f) Assert.Same(Main(), f.MdiParent))
         ' Each window measures its own sensor, opened from the board serial the Miniature handed on.
-        Dim readings = Function() String.Join(" ", all.Select(Function(f) Shown(Ui, f)))
-        Const Expected As String = "150.0 12.5 45"
-        Try
-            Ui.WaitFor(Function() readings() = Expected, 30000)
-        Catch ex As TimeoutException
-        End Try
-        Assert.Equal(Expected, readings())
+        AssertChildrenShow(Ui, all, "150.0 12.5 45")
         ' A Plus2 without head: its Miniature says so and waits; a head fitted opens the window.
         Assert.Equal("NO HEAD", Ui.Run(Function() Miniatures().Single(Function(m) m.SerialBoard = "P2A00098").ModelLBL.Text))
         Assert.DoesNotContain(Children(), Function(f) f.Text.Contains("230098"))
@@ -183,16 +182,8 @@ Public Class MainWindowOtherFamiliesTests
     End Sub
 
     <Fact> Public Sub M2_OlderPlus2PcLinkAndPcPlugV2OpenAsMdiChildrenAndMeasure()
-        Dim main = CType(Ui.Form, MainWindow)
-        Dim windows = Ui.Run(Function() main.MdiChildren)
+        Dim windows = Ui.Run(Function() CType(Ui.Form, MainWindow).MdiChildren)
         Dim all As Form() = {windows.OfType(Of Plus2FORMOLD)().Single(), windows.OfType(Of PcLinkFORM)().Single(), windows.OfType(Of PcPlugV2Form)().Single()}
-        Assert.All(all, Sub(f) Assert.Same(main, f.MdiParent))
-        Dim readings = Function() String.Join(" ", all.Select(Function(f) MainWindowTests.Shown(Ui, f)))
-        Const Expected As String = "30.0 3.2 12.50"
-        Try
-            Ui.WaitFor(Function() readings() = Expected, 30000)
-        Catch ex As TimeoutException
-        End Try
-        Assert.Equal(Expected, readings())
+        MainWindowTests.AssertChildrenShow(Ui, all, "30.0 3.2 12.50")
     End Sub
 End Class
