@@ -39,16 +39,6 @@ Public Class PcPlugV2FormTests
         Return DirectCast(ui.Form, PcPlugV2Form)
     End Function
 
-    ''' <summary>The big number of the number display.</summary>
-    Private Shared Function Shown(ui As UiThread) As Double
-        Dim n = Number(ui)
-        Return ui.Run(Function() Parse(n.NumericValueLBL.Text))
-    End Function
-
-    Private Shared Sub WaitForReading(ui As UiThread, expected As Double, Optional tolerance As Double = 0.05, Optional timeoutMs As Integer = 15000)
-        ui.WaitFor(Function() Math.Abs(Parse(Number(ui).NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
-    End Sub
-
     Private Shared Sub Enter(ui As UiThread, box As TextBox, text As String)
         ui.Run(Sub() UiThread.TypeEnter(box, text))
     End Sub

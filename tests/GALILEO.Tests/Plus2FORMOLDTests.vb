@@ -39,11 +39,6 @@ Public Class Plus2FORMOLDTests
         Return DirectCast(ui.Form, Plus2FORMOLD)
     End Function
 
-    Private Shared Sub WaitForReading(ui As UiThread, expected As Double, Optional tolerance As Double = 0.05, Optional timeoutMs As Integer = 15000)
-        Dim n = Number(ui)
-        ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
-    End Sub
-
     ''' <summary>Waits until the window has closed by itself (it closes from the sampler's thread).</summary>
     Private Shared Sub WaitClosed(w As Form)
         Dim sw = Stopwatch.StartNew()

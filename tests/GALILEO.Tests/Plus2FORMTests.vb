@@ -38,19 +38,9 @@ Public Class Plus2FORMTests
         Return DirectCast(ui.Form, Plus2FORM)
     End Function
 
-    ''' <summary>The big number of the number display.</summary>
-    Private Shared Function Shown(ui As UiThread) As Double
-        Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
-        Return ui.Run(Function() Parse(n.NumericValueLBL.Text))
-    End Function
-
+    ''' <summary>As WindowHelpers.WaitForReading, within 0.5 unless a test says otherwise.</summary>
     Private Shared Sub WaitForReading(ui As UiThread, expected As Double, Optional tolerance As Double = 0.5, Optional timeoutMs As Integer = 15000)
-        Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
-        Try
-            ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
-        Catch ex As TimeoutException
-            Throw New TimeoutException("reading " & ui.Run(Function() n.NumericValueLBL.Text) & ", expected " & expected, ex)
-        End Try
+        WindowHelpers.WaitForReading(ui, expected, tolerance, timeoutMs)
     End Sub
 
 #End Region
@@ -59,7 +49,7 @@ Public Class Plus2FORMTests
         Using ui = Open()
             Dim w = Window(ui)
             WaitForReading(ui, 150)
-            Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
+            Dim n = Number(ui)
             Assert.Equal("W", ui.Run(Function() n.MeasureUnitLBL.Text))
             Assert.Contains("W3000", ui.Run(Function() w.Text))
             Dim thermo = ui.Find(Of Thermometer2)("Thermometer2")
@@ -85,7 +75,7 @@ Public Class Plus2FORMTests
             WaitForReading(ui, 0)
             Click(ui, w.EnergyCHBX)
             Assert.Equal(2, ui.Run(Function() w.MeasureMode))
-            Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
+            Dim n = Number(ui)
             ' The shot's result is latched with the LED red.
             ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - 50) <= 1 AndAlso n.EnergyLed1.LedColor = Color.Red, 20000)
             Assert.Equal("J", ui.Run(Function() n.MeasureUnitLBL.Text))
@@ -107,7 +97,7 @@ Public Class Plus2FORMTests
             Dim w = Window(ui)
             Assert.Equal(3, ui.Run(Function() w.MeasureMode))
             Assert.False(ui.Run(Function() w.PowerCHBX.Visible))
-            Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
+            Dim n = Number(ui)
             ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - 150) <= 1 AndAlso n.EnergyLed1.LedColor = Color.Red, 20000)
         End Using
     End Sub
@@ -188,7 +178,7 @@ Public Class Plus2FORMTests
             Dim w = Window(ui)
             WaitForReading(ui, 150)
             ui.Run(Sub() w.OffSetCHKBX.Checked = True)
-            Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
+            Dim n = Number(ui)
             Assert.True(ui.Run(Function() n.OffSetValLBL.Visible))
             WaitForReading(ui, 0, 0.5)
             ui.Run(Sub() w.OffSetCHKBX.Checked = False)
@@ -264,7 +254,7 @@ Public Class Plus2FORMTests
             Assert.Equal("#0.0", ui.Run(Function() w.Decimals))
             Click(ui, w.MoreDecimalsBTN)
             Assert.Equal("#0.00", ui.Run(Function() w.Decimals))
-            Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
+            Dim n = Number(ui)
             ui.WaitFor(Function() n.NumericValueLBL.Text.Length - n.NumericValueLBL.Text.IndexOfAny({"."c, ","c}) = 3)
             Click(ui, w.LessDecimalBTN)
             Assert.Equal("#0.0", ui.Run(Function() w.Decimals))
@@ -289,7 +279,7 @@ Public Class Plus2FORMTests
                        w.BeamCircDiamTXT.Text = "10"
                        w.BeamCircularCHBX.Checked = True
                    End Sub)
-            Dim n = ui.Find(Of DisplayNumber)("DisplayNumber")
+            Dim n = Number(ui)
             Assert.Equal("W/cm2", ui.Run(Function() n.MeasureUnitLBL.Text.Replace(vbCrLf, "")))
             WaitForReading(ui, 150 / 0.7854, 0.5)
         End Using

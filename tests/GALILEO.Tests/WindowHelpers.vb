@@ -16,6 +16,16 @@ Friend Module WindowHelpers
         Return ui.Find(Of DisplayNumber)("DisplayNumber")
     End Function
 
+    ''' <summary>Waits until the number display shows expected, within tolerance.</summary>
+    Sub WaitForReading(ui As UiThread, expected As Double, Optional tolerance As Double = 0.05, Optional timeoutMs As Integer = 15000)
+        Dim n = Number(ui)
+        Try
+            ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - expected) <= tolerance, timeoutMs)
+        Catch ex As TimeoutException
+            Throw New TimeoutException("reading " & ui.Run(Function() n.NumericValueLBL.Text) & ", expected " & expected, ex)
+        End Try
+    End Sub
+
     ''' <summary>A user's click (CheckBox and Button alike): OnClick runs, so AutoCheck toggles first.</summary>
     Sub Click(ui As UiThread, c As Control)
         ui.Run(Sub() UiThread.Fire(c, "OnClick"))
