@@ -111,28 +111,10 @@ Public Class PLUSFormTests
         Assert.True(ui.Form.IsDisposed)
     End Sub
 
-    ''' <summary>Types a file name into the open save dialog and clicks Save without waiting for the
-    ''' click (UiThread.AnswerDialog waits for it, and here the click opens the dialog's own
-    ''' "create the file?" question, which is answered next).</summary>
+    ''' <summary>Saves to a new file: the Save click opens the dialog's own "create the file?" question.</summary>
     Private Shared Sub SaveAsNewFile(ui As UiThread, file As String)
-        Dim dialog As Form = Nothing
-        ui.WaitFor(Function()
-                       dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired)
-                       Return dialog IsNot Nothing
-                   End Function)
-        Dim save = ui.Run(Function()
-                              Dim all = New List(Of Control)
-                              Dim walk As Action(Of Control) = Nothing
-                              walk = Sub(c)
-                                         all.Add(c)
-                                         For Each k As Control In c.Controls : walk(k) : Next
-                                     End Sub
-                              walk(dialog)
-                              all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                              Return all.OfType(Of Button)().First(Function(b) b.Text = "Save")
-                          End Function)
-        ui.Form.BeginInvoke(New Action(Sub() save.PerformClick()))
-        ui.WaitFor(Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f IsNot dialog AndAlso f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired))
+        ui.AnswerDialog(file, clickLater:=True)
+        ui.WaitFor(Function() Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired) > 1)
         ui.AnswerDialog(button:="OK")
     End Sub
 

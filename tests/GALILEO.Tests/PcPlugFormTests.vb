@@ -8,10 +8,9 @@ Imports System.Threading
 ''' </summary>
 Public Class PcPlugFormTests
 
-    ''' <summary>A devices file holding one PC-Plug, and a settings folder, in a temp folder.</summary>
+    ''' <summary>A devices file holding one PC-Plug, in a temp folder that is also the settings folder.</summary>
     Private NotInheritable Class Bench
-        Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "pcplug" & Guid.NewGuid().ToString("N"))
+        Inherits DevicesFolder
         Public ReadOnly Serial As String = "PPT" & Guid.NewGuid().ToString("N").Substring(0, 5).ToUpperInvariant()
         ' A PD50 head read in mW (VISCA 4: one decimal at x1) measuring 12.5 mW, at 24.8 C.
         Public ReadOnly Keys As New Dictionary(Of String, String) From {
@@ -27,16 +26,13 @@ Public Class PcPlugFormTests
             For Each pair In changes.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
                 Keys(pair.Split("="c)(0)) = pair.Split("="c)(1)
             Next
-            Directory.CreateDirectory(Path.Combine(Folder, "settings"))
-            Environment.SetEnvironmentVariable("GALILEO_DEVICES", Path.Combine(Folder, "devices.txt"))
-            Environment.SetEnvironmentVariable("GALILEO_SETTINGS", Path.Combine(Folder, "settings"))
             Write()
         End Sub
 
         ''' <summary>Rewrites the devices file; the simulation reads it again when it changes.</summary>
         Public Sub Write()
             Dim line = "PC-Plug;" & Serial & ";" & String.Join(";", Keys.Select(Function(k) k.Key & "=" & k.Value))
-            File.WriteAllText(Path.Combine(Folder, "devices.txt"), If(Plugged, line, "# unplugged") & Environment.NewLine)
+            File.WriteAllText(Devices, If(Plugged, line, "# unplugged") & Environment.NewLine)
             Thread.Sleep(300)
         End Sub
 
@@ -58,13 +54,6 @@ Public Class PcPlugFormTests
         Public Function FilePath(name As String) As String
             Return Path.Combine(Folder, name)
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Try
-                Directory.Delete(Folder, True)
-            Catch ex As IOException
-            End Try
-        End Sub
     End Class
 
     ' ---- helpers: what a user sees and does ----
@@ -91,22 +80,9 @@ Public Class PcPlugFormTests
         ui.WaitFor(Function() number.NumericValueLBL.Text = text, timeoutMs)
     End Sub
 
-    ''' <summary>A mouse click: the control's own OnClick (a check box toggles, then Click is raised).</summary>
-    Private Shared Sub UserClick(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Clicks without waiting for the handler: it may open a modal dialog.</summary>
     Private Shared Sub ClickLater(ui As UiThread, c As Control)
-        ui.Form.BeginInvoke(New Action(Sub() UserClick(c)))
-    End Sub
-
-    ''' <summary>Types text into a box and presses Enter.</summary>
-    Private Shared Sub TypeEnter(ui As UiThread, box As TextBox, text As String)
-        ui.Run(Sub()
-                   box.Text = text
-                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
-               End Sub)
+        ui.Form.BeginInvoke(New Action(Sub() UiThread.Fire(c, "OnClick")))
     End Sub
 
     ''' <summary>Waits for an open window with this title (message boxes and dialogs).</summary>
@@ -118,24 +94,6 @@ Public Class PcPlugFormTests
                    End Function, timeoutMs)
         Return found
     End Function
-
-    Private Shared Sub Press(dialogForm As Form, buttonText As String)
-        dialogForm.Invoke(New Action(Sub() All(dialogForm).OfType(Of Button)().First(Function(b) b.Text = buttonText).PerformClick()))
-    End Sub
-
-    ''' <summary>Fills the file name of the open Save/Open dialog and accepts it.</summary>
-    Private Shared Sub ChooseFile(ui As UiThread, title As String, fileName As String, buttonText As String)
-        Dim d As Form
-        Try
-            d = Dialog(ui, title)
-        Catch ex As TimeoutException
-            Throw New TimeoutException(String.Join(", ", ui.Run(Function() Application.OpenForms.Cast(Of Form)().Select(Function(f) f.Text & "/" & f.Visible).ToArray())), ex)
-        End Try
-        d.Invoke(New Action(Sub()
-                                d.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = fileName
-                                d.Controls.OfType(Of Button)().First(Function(b) b.Text = buttonText).PerformClick()
-                            End Sub))
-    End Sub
 
     ''' <summary>
     ''' Opens the window, runs the test on it and closes it. A failure may leave a dialog open, so
@@ -167,12 +125,12 @@ Public Class PcPlugFormTests
                 b.SetKey("POWER", "0.02")
                 WaitShown(ui, "20.0")
 
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("TrendCHKBX")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("TrendCHKBX"), "OnClick"))
                 Dim trend = Part(Of Graph)(ui)
                 ui.WaitFor(Function() trend.Visible AndAlso trend.Chart1.Series("SerieDati").Points.Count > 2)
                 Assert.Equal("20.0", ui.Run(Function() Part(Of NumberForGraph)(ui).NumValueLBL.Text))
 
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("NeedleCHKBX")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("NeedleCHKBX"), "OnClick"))
                 Dim needle = Part(Of NeedleGraph)(ui)
                 b.SetKey("POWER", "0.03")
                 ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 30)
@@ -210,13 +168,13 @@ Public Class PcPlugFormTests
                 ' FIT: the power over the shot, 12.5 mW; the LED turns red on the result.
                 ui.WaitFor(Function() number.NumericValueLBL.Text = "12.5" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
 
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("EnergyCHBX")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("EnergyCHBX"), "OnClick"))
                 ui.WaitFor(Function() number.NumericValueLBL.Text = "0.0")
                 ' Energy: the shot's 8 mJ, in mJ.
                 ui.WaitFor(Function() number.NumericValueLBL.Text = "8.0" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
                 Assert.Equal("mJ", ui.Run(Function() number.MeasureUnitLBL.Text))
                 ' Back to power, where no shot is running, before closing.
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("PowerCHBX")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("PowerCHBX"), "OnClick"))
                 WaitShown(ui, "12.5")
                           End Sub)
         End Using
@@ -227,7 +185,7 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
                 Dim x10 = ui.Find(Of CheckBox)("Range100")
-                ui.Run(Sub() UserClick(x10))
+                ui.Run(Sub() UiThread.Fire(x10, "OnClick"))
                 ' The board now answers ten times the reading; the window shows it with one more decimal.
                 WaitShown(ui, "12.50")
                 Assert.True(ui.Run(Function() x10.Checked AndAlso Not ui.Find(Of CheckBox)("Range1").Checked))
@@ -241,7 +199,7 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
                 ClickLater(ui, ui.Find(Of Button)("ZeroADCBTN"))
-                Press(Dialog(ui, "WARNING"), "OK")
+                ui.AnswerDialog(button:="OK", title:="WARNING")
                 Dim zeroing = Dialog(ui, "ZERO")
                 ui.WaitFor(Function() Not zeroing.Visible)
                 b.SetKey("POWER", "0.013")
@@ -258,7 +216,7 @@ Public Class PcPlugFormTests
                 Dim choice = DirectCast(Dialog(ui, "Wavelength Selection"), LambdaEditSTRUCT)
                 Assert.Equal({"1064", "532", "808"}, ui.Run(Function() {choice.L1_BTN.Text, choice.L2_BTN.Text, choice.L3_BTN.Text}))
                 Assert.False(ui.Run(Function() choice.L4_BTN.Enabled))
-                choice.Invoke(New Action(Sub() UserClick(choice.L2_BTN)))
+                choice.Invoke(New Action(Sub() UiThread.Fire(choice.L2_BTN, "OnClick")))
                 ui.WaitFor(Function() ui.Find(Of Label)("LambdaLBL").Text = "532")
                 Assert.Equal(Color.LightSteelBlue, ui.Run(Function() ui.Find(Of Control)("CustomPanel4").BackColor))
                           End Sub)
@@ -270,12 +228,12 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
                 Dim offset = ui.Find(Of CheckBox)("OffSetCHKBX")
-                ui.Run(Sub() UserClick(offset))
+                ui.Run(Sub() UiThread.Fire(offset, "OnClick"))
                 WaitShown(ui, "0.0")
                 Assert.Equal("12.5", ui.Run(Function() Part(Of DisplayNumber)(ui).OffSetValLBL.Text))
                 b.SetKey("POWER", "0.015")
                 WaitShown(ui, "2.5")
-                ui.Run(Sub() UserClick(offset))
+                ui.Run(Sub() UiThread.Fire(offset, "OnClick"))
                 WaitShown(ui, "15.0")
                           End Sub)
         End Using
@@ -288,7 +246,7 @@ Public Class PcPlugFormTests
                 ui.Run(Sub()
                            ui.Find(Of TextBox)("LimitsMaxTXT").Text = "10"
                            ui.Find(Of TextBox)("LimitsMINTXT").Text = "2"
-                           UserClick(ui.Find(Of CheckBox)("SetLimitsCHBX"))
+                           UiThread.Fire(ui.Find(Of CheckBox)("SetLimitsCHBX"), "OnClick")
                        End Sub)
                 Dim number = Part(Of DisplayNumber)(ui)
                 ui.WaitFor(Function() number.ProcessMaxLine.Visible AndAlso number.NumericSlide.ProgressBarColor = Color.Red)
@@ -309,10 +267,10 @@ Public Class PcPlugFormTests
                        End Sub)
                 Dim save = ui.Find(Of Button)("StatSaveBTN")
                 ClickLater(ui, save)
-                ChooseFile(ui, "Statistics Save", b.FilePath("stat.txt"), "Save")
+                ui.AnswerDialog(b.FilePath("stat.txt"), title:="Statistics Save")
                 ui.WaitFor(Function() save.Text = "STOP")
                 Thread.Sleep(3000)
-                ui.Run(Sub() UserClick(save))
+                ui.Run(Sub() UiThread.Fire(save, "OnClick"))
                 Dim lines = File.ReadAllLines(b.FilePath("stat.txt"))
                 Assert.Equal("PD50" & vbTab & "190815" & vbTab & "1064", lines(1))
                 Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (mW)", lines(2))
@@ -326,19 +284,19 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
-                TypeEnter(ui, ui.Find(Of TextBox)("LogSecondsTXT"), "1")
+                ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("LogSecondsTXT"), "1"))
                 Dim save = ui.Find(Of Button)("SaveLogBTN")
                 ClickLater(ui, save)
-                ChooseFile(ui, "Save As", b.FilePath("log.txt"), "Save")
+                ui.AnswerDialog(b.FilePath("log.txt"), title:="Save As")
                 ui.WaitFor(Function() save.Text = "STOP")
                 Thread.Sleep(3500)
-                ui.Run(Sub() UserClick(save))
+                ui.Run(Sub() UiThread.Fire(save, "OnClick"))
                 Dim lines = File.ReadAllLines(b.FilePath("log.txt"))
                 Assert.True(lines.Length >= 5, String.Join(vbLf, lines))
                 Assert.Contains(vbTab & "12.5" & vbTab, lines(3))
 
                 ClickLater(ui, ui.Find(Of Button)("LoadLoggedDataBTN"))
-                ChooseFile(ui, "Open logged data file", b.FilePath("log.txt"), "Open")
+                ui.AnswerDialog(b.FilePath("log.txt"), title:="Open logged data file")
                 Dim viewer = DirectCast(Dialog(ui, "Logged data visualization"), LoadDataLogForm)
                 Assert.Equal("PD50", ui.Run(Function() viewer.HeadLBL.Text))
                           End Sub)
@@ -350,10 +308,10 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 Dim status = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AccStatusLBL)
                 Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("AccAccCHBX")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("AccAccCHBX"), "OnClick"))
                 Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() status.Text))
                 Assert.False(ui.Run(Function() ui.Find(Of CheckBox)("AccNaturalCHBX").Checked))
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("AccNaturalCHBX")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("AccNaturalCHBX"), "OnClick"))
                 Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
                           End Sub)
         End Using
@@ -363,11 +321,11 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
-                ui.Run(Sub() UserClick(ui.Find(Of Button)("MoreDecimalsBTN")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of Button)("MoreDecimalsBTN"), "OnClick"))
                 WaitShown(ui, "12.50")
-                ui.Run(Sub() UserClick(ui.Find(Of Button)("LessDecimalBTN")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of Button)("LessDecimalBTN"), "OnClick"))
                 WaitShown(ui, "12.5")
-                ui.Run(Sub() UserClick(ui.Find(Of Button)("LessDecimalBTN")))
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of Button)("LessDecimalBTN"), "OnClick"))
                 WaitShown(ui, "13")
                           End Sub)
         End Using
@@ -377,7 +335,7 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
-                TypeEnter(ui, ui.Find(Of TextBox)("AverageTXT"), "1")
+                ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("AverageTXT"), "1"))
                 Dim label = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AverageLBL)
                 Assert.Equal("Average: 1 s", ui.Run(Function() label.Text))
                 b.SetKey("POWER", "0.02")
@@ -390,7 +348,7 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
-                TypeEnter(ui, ui.Find(Of TextBox)("MulFactorTXT"), "2")
+                ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("MulFactorTXT"), "2"))
                 WaitShown(ui, "25.0")
                 Assert.Equal("Scale Factor = 2", ui.Run(Function() DirectCast(ui.Form, PcPlugForm).MulFactorLBL.Text))
                           End Sub)
@@ -453,7 +411,7 @@ Public Class PcPlugFormTests
                 ' The shot copies the window from the screen: it must lie on the screen (Xvfb's is 1280 wide).
                 ui.Run(Sub() ui.Form.Bounds = New Rectangle(0, 0, 1200, 700))
                 ClickLater(ui, ui.Run(Function() DirectCast(ui.Form, PcPlugForm).ScreenShotBTN))
-                ChooseFile(ui, "Save As", b.FilePath("shot.bmp"), "Save")
+                ui.AnswerDialog(b.FilePath("shot.bmp"), title:="Save As")
                 ui.WaitFor(Function() File.Exists(b.FilePath("shot.bmp")))
                 Thread.Sleep(300)
                 Dim size = ui.Run(Function() ui.Form.Size)
@@ -468,8 +426,8 @@ Public Class PcPlugFormTests
         Using b As New Bench
             Using ui = b.Open()
                 WaitShown(ui, "12.5")
-                ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("TrendCHKBX")))
-                TypeEnter(ui, ui.Find(Of TextBox)("MulFactorTXT"), "2")
+                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("TrendCHKBX"), "OnClick"))
+                ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("MulFactorTXT"), "2"))
             End Using
             Using ui = b.Open()
                 Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("TrendCHKBX").Checked), "trend restored")
@@ -491,7 +449,7 @@ Public Class PcPlugFormTests
                 WaitShown(ui, "12.5")
                 b.Plugged = False
                 b.Write()
-                Press(Dialog(ui, "CRTICAL ERROR"), "OK")
+                ui.AnswerDialog(button:="OK", timeoutMs:=15000, title:="CRTICAL ERROR")
                 ui.WaitFor(Function() b.Disconnected IsNot Nothing)
                 Assert.Equal(b.Serial, b.Disconnected)
                 Dim sw = Stopwatch.StartNew()
@@ -509,7 +467,7 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                               WaitShown(ui, "12.5")
-                              ui.Run(Sub() UserClick(ui.Find(Of CheckBox)("Range100")))
+                              ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("Range100"), "OnClick"))
                               WaitShown(ui, "12.50")
                           End Sub)
             ' The board still sends x10 readings: the window must read them as such.
@@ -525,7 +483,7 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                               WaitShown(ui, "12.5")
                               ClickLater(ui, ui.Find(Of CheckBox)("EnergyCHBX"))
-                              Press(Dialog(ui, "ERROR"), "OK")
+                              ui.AnswerDialog(button:="OK", title:="ERROR")
                               ui.WaitFor(Function() ui.Find(Of CheckBox)("PowerCHBX").Checked AndAlso Not ui.Find(Of CheckBox)("EnergyCHBX").Checked)
                               b.SetKey("POWER", "0.014")
                               WaitShown(ui, "14.0")

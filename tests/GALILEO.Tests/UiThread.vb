@@ -92,8 +92,9 @@ Public NotInheritable Class UiThread
 
     ''' <summary>Waits for a modal dialog on the form's thread (MessageBox, SaveFileDialog ...) and answers
     ''' it: types fileName into a file dialog and accepts it, or clicks the button whose text starts with
-    ''' button, or closes it. Returns the dialog's title and the texts of its labels.</summary>
-    Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000, Optional title As String = Nothing) As String
+    ''' button, or closes it. Returns the dialog's title and the texts of its labels. With clickLater the
+    ''' click is queued, not waited for: it may open a dialog of its own.</summary>
+    Public Function AnswerDialog(Optional fileName As String = Nothing, Optional button As String = Nothing, Optional timeoutMs As Integer = 10000, Optional title As String = Nothing, Optional clickLater As Boolean = False) As String
         Dim found As Form = Nothing
         WaitFor(Function()
                     found = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not _before.Contains(f) AndAlso (title Is Nothing OrElse f.Text = title))
@@ -114,7 +115,8 @@ Public NotInheritable Class UiThread
                            button = If(button, If(all.OfType(Of Button)().Any(Function(b) b.Text = "Save"), "Save", "Open"))
                        End If
                        If button IsNot Nothing Then
-                           all.OfType(Of Button)().First(Function(b) b.Text.StartsWith(button)).PerformClick()
+                           Dim target = all.OfType(Of Button)().First(Function(b) b.Text.StartsWith(button))
+                           If clickLater Then found.BeginInvoke(New Action(AddressOf target.PerformClick)) Else target.PerformClick()
                        Else
                            found.Close()
                        End If
