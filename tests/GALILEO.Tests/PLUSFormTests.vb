@@ -252,7 +252,7 @@ Public Class PLUSFormTests
                        UiThread.TypeEnter(Plus(ui).StatSecTXT, "2")
                        Plus(ui).StatModeCMB.SelectedItem = "Continuos"
                    End Sub)
-            ui.WaitFor(Function() stat.MaxLBL.Text = "45" AndAlso stat.MinLBL.Text = "45" AndAlso CInt(stat.SamplesLBL.Text) > 1)
+            ui.WaitFor(Function() stat.MaxLBL.Text = "45" AndAlso stat.MinLBL.Text = "45" AndAlso Val(stat.SamplesLBL.Text) > 1)
             ui.Run(Sub() Plus(ui).ResetStatBTN.PerformClick())
             Assert.Equal("-----", ui.Run(Function() stat.MaxLBL.Text))
             ui.Form.BeginInvoke(New Action(Sub() Plus(ui).StatSaveBTN.PerformClick()))
