@@ -80,19 +80,9 @@ Public Class PcPlugFormTests
         ui.WaitFor(Function() number.NumericValueLBL.Text = text, timeoutMs)
     End Sub
 
-    ''' <summary>Clicks without waiting for the handler: it may open a modal dialog.</summary>
-    Private Shared Sub ClickLater(ui As UiThread, c As Control)
-        ui.Form.BeginInvoke(New Action(Sub() UiThread.Fire(c, "OnClick")))
-    End Sub
-
     ''' <summary>Waits for an open window with this title (message boxes and dialogs).</summary>
     Private Shared Function Dialog(ui As UiThread, title As String, Optional timeoutMs As Integer = 15000) As Form
-        Dim found As Form = Nothing
-        ui.WaitFor(Function()
-                       found = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = title AndAlso f.Visible)
-                       Return found IsNot Nothing
-                   End Function, timeoutMs)
-        Return found
+        Return OpenForm(ui, Function(f) f.Text = title, timeoutMs)
     End Function
 
     ''' <summary>
@@ -125,12 +115,12 @@ Public Class PcPlugFormTests
                 b.SetKey("POWER", "0.02")
                 WaitShown(ui, "20.0")
 
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("TrendCHKBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("TrendCHKBX"))
                 Dim trend = Part(Of Graph)(ui)
                 ui.WaitFor(Function() trend.Visible AndAlso trend.Chart1.Series("SerieDati").Points.Count > 2)
                 Assert.Equal("20.0", ui.Run(Function() Part(Of NumberForGraph)(ui).NumValueLBL.Text))
 
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("NeedleCHKBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("NeedleCHKBX"))
                 Dim needle = Part(Of NeedleGraph)(ui)
                 b.SetKey("POWER", "0.03")
                 ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 30)
@@ -168,13 +158,13 @@ Public Class PcPlugFormTests
                 ' FIT: the power over the shot, 12.5 mW; the LED turns red on the result.
                 ui.WaitFor(Function() number.NumericValueLBL.Text = "12.5" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
 
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("EnergyCHBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("EnergyCHBX"))
                 ui.WaitFor(Function() number.NumericValueLBL.Text = "0.0")
                 ' Energy: the shot's 8 mJ, in mJ.
                 ui.WaitFor(Function() number.NumericValueLBL.Text = "8.0" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
                 Assert.Equal("mJ", ui.Run(Function() number.MeasureUnitLBL.Text))
                 ' Back to power, where no shot is running, before closing.
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("PowerCHBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("PowerCHBX"))
                 WaitShown(ui, "12.5")
                           End Sub)
         End Using
@@ -185,7 +175,7 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
                 Dim x10 = ui.Find(Of CheckBox)("Range100")
-                ui.Run(Sub() UiThread.Fire(x10, "OnClick"))
+                Click(ui, x10)
                 ' The board now answers ten times the reading; the window shows it with one more decimal.
                 WaitShown(ui, "12.50")
                 Assert.True(ui.Run(Function() x10.Checked AndAlso Not ui.Find(Of CheckBox)("Range1").Checked))
@@ -228,12 +218,12 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
                 Dim offset = ui.Find(Of CheckBox)("OffSetCHKBX")
-                ui.Run(Sub() UiThread.Fire(offset, "OnClick"))
+                Click(ui, offset)
                 WaitShown(ui, "0.0")
                 Assert.Equal("12.5", ui.Run(Function() Part(Of DisplayNumber)(ui).OffSetValLBL.Text))
                 b.SetKey("POWER", "0.015")
                 WaitShown(ui, "2.5")
-                ui.Run(Sub() UiThread.Fire(offset, "OnClick"))
+                Click(ui, offset)
                 WaitShown(ui, "15.0")
                           End Sub)
         End Using
@@ -270,7 +260,7 @@ Public Class PcPlugFormTests
                 ui.AnswerDialog(b.FilePath("stat.txt"), title:="Statistics Save")
                 ui.WaitFor(Function() save.Text = "STOP")
                 Thread.Sleep(3000)
-                ui.Run(Sub() UiThread.Fire(save, "OnClick"))
+                Click(ui, save)
                 Dim lines = File.ReadAllLines(b.FilePath("stat.txt"))
                 Assert.Equal("PD50" & vbTab & "190815" & vbTab & "1064", lines(1))
                 Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (mW)", lines(2))
@@ -290,7 +280,7 @@ Public Class PcPlugFormTests
                 ui.AnswerDialog(b.FilePath("log.txt"), title:="Save As")
                 ui.WaitFor(Function() save.Text = "STOP")
                 Thread.Sleep(3500)
-                ui.Run(Sub() UiThread.Fire(save, "OnClick"))
+                Click(ui, save)
                 Dim lines = File.ReadAllLines(b.FilePath("log.txt"))
                 Assert.True(lines.Length >= 5, String.Join(vbLf, lines))
                 Assert.Contains(vbTab & "12.5" & vbTab, lines(3))
@@ -308,10 +298,10 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 Dim status = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AccStatusLBL)
                 Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("AccAccCHBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("AccAccCHBX"))
                 Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() status.Text))
                 Assert.False(ui.Run(Function() ui.Find(Of CheckBox)("AccNaturalCHBX").Checked))
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("AccNaturalCHBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("AccNaturalCHBX"))
                 Assert.Equal("Response Time: NATURAL", ui.Run(Function() status.Text))
                           End Sub)
         End Using
@@ -321,11 +311,11 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of Button)("MoreDecimalsBTN"), "OnClick"))
+                Click(ui, ui.Find(Of Button)("MoreDecimalsBTN"))
                 WaitShown(ui, "12.50")
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of Button)("LessDecimalBTN"), "OnClick"))
+                Click(ui, ui.Find(Of Button)("LessDecimalBTN"))
                 WaitShown(ui, "12.5")
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of Button)("LessDecimalBTN"), "OnClick"))
+                Click(ui, ui.Find(Of Button)("LessDecimalBTN"))
                 WaitShown(ui, "13")
                           End Sub)
         End Using
@@ -426,7 +416,7 @@ Public Class PcPlugFormTests
         Using b As New Bench
             Using ui = b.Open()
                 WaitShown(ui, "12.5")
-                ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("TrendCHKBX"), "OnClick"))
+                Click(ui, ui.Find(Of CheckBox)("TrendCHKBX"))
                 ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("MulFactorTXT"), "2"))
             End Using
             Using ui = b.Open()
@@ -467,7 +457,7 @@ Public Class PcPlugFormTests
         Using b As New Bench
             WithWindow(b, Sub(ui)
                               WaitShown(ui, "12.5")
-                              ui.Run(Sub() UiThread.Fire(ui.Find(Of CheckBox)("Range100"), "OnClick"))
+                              Click(ui, ui.Find(Of CheckBox)("Range100"))
                               WaitShown(ui, "12.50")
                           End Sub)
             ' The board still sends x10 readings: the window must read them as such.
