@@ -110,7 +110,9 @@ Public Class PcPlugFormTests
             WithWindow(b, Sub(ui)
                 WaitShown(ui, "12.5")
                 Assert.Equal("mW", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
-                Assert.Equal("24.8°C", ui.Run(Function() Part(Of Thermometer2)(ui).Val_NumberLBL.Text))
+                ' The sampler reads the temperature after the power, so the first tick may still show 0.
+                Dim thermo = Part(Of Thermometer2)(ui)
+                ui.WaitFor(Function() thermo.Val_NumberLBL.Text = "24.8°C")
 
                 b.SetKey("POWER", "0.02")
                 WaitShown(ui, "20.0")
