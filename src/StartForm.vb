@@ -138,7 +138,6 @@ Public Class StartForm
         ' INFOForm is used through its default instance, so this handler stays bound to the same
         ' form that AboutButtonClick shows.
         AddHandler INFOForm.CheckNowForUpdates, AddressOf CheckForSWUpdateInfoFormBTN
-        AddHandler SWUpdaterForm.DownloadComplete, AddressOf DownloadComplete
 
         'Enabling timers when form is completely loaded (that means when handles have been created)
         Timer1.Enabled = True
@@ -1444,6 +1443,7 @@ Public Class StartForm
         INFOForm.CheckNowUpdatesBTN.Enabled = False
         Application.DoEvents()
 
+        AddHandler SWUpdaterForm.DownloadComplete, AddressOf DownloadComplete
         SWUpdaterForm.Show()
 
 

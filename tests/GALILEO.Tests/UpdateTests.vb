@@ -89,7 +89,15 @@ Public Class UpdateTests
                             End Function)
     End Function
 
-    <Fact> Public Sub S8_AutomaticCheckShowsTheNewerVersion()
+    ''' <summary>Opens the About box from StartForm's title-bar button.</summary>
+    Private Shared Function OpenAbout(ui As UiThread) As INFOForm
+        Dim about = ui.Run(Function() ui.Form.Controls.OfType(Of TheCodeKing.ActiveButtons.Controls.ActiveButton)().Single(Function(b) b.Text = "About"))
+        ui.Form.BeginInvoke(New Action(Sub() about.PerformClick()))
+        ui.WaitFor(Function() Application.OpenForms.OfType(Of INFOForm)().Any(Function(f) f.Visible))
+        Return ui.Run(Function() Application.OpenForms.OfType(Of INFOForm)().Single())
+    End Function
+
+    <Fact> Public Sub S8_AutomaticCheckAndLaterChecksShowTheNewerVersion()
         Dim server = StartServer(Files)
         Try
             Using ui = OpenStart(dontCheck:=False)
@@ -98,6 +106,14 @@ Public Class UpdateTests
                 Assert.Equal(ui.Run(Function() ui.Form.ProductVersion), ui.Run(Function() updater.ActualVersionLBL.Text))
                 Assert.Equal("1.0.1", ui.Run(Function() updater.Label3.Text))
                 ui.Run(Sub() updater.CancelBTN.PerformClick())
+                ' Each closed updater lets a later check from the About box open a new one.
+                Dim info = OpenAbout(ui)
+                For check = 2 To 3
+                    ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                    ui.WaitFor(Function() Application.OpenForms.OfType(Of SWUpdaterForm)().Any(Function(f) f.Visible), 20000)
+                    ui.Run(Sub() Application.OpenForms.OfType(Of SWUpdaterForm)().Single().CancelBTN.PerformClick())
+                Next
+                ui.Run(Sub() info.Close())
             End Using
         Finally
             server.Stop()
@@ -110,11 +126,7 @@ Public Class UpdateTests
         Try
             Using ui = OpenStart(dontCheck:=True)
                 File.WriteAllText(Path.Combine(same, "Version.txt"), ui.Run(Function() ui.Form.ProductVersion))
-                Dim s = CType(ui.Form, StartForm)
-                Dim about = ui.Run(Function() s.Controls.OfType(Of TheCodeKing.ActiveButtons.Controls.ActiveButton)().Single(Function(b) b.Text = "About"))
-                ui.Form.BeginInvoke(New Action(Sub() about.PerformClick()))
-                ui.WaitFor(Function() Application.OpenForms.OfType(Of INFOForm)().Any(Function(f) f.Visible))
-                Dim info = ui.Run(Function() Application.OpenForms.OfType(Of INFOForm)().Single())
+                Dim info = OpenAbout(ui)
                 ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
                 Assert.Contains("No updates available", ui.AnswerDialog(button:="OK", title:="UPDATES INFORMATION"))
                 ' With no server to ask, the check finds no update either.
