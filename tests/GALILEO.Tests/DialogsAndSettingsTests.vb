@@ -46,7 +46,8 @@ Public Class DialogsAndSettingsTests
             Dim asked = 0
             AddHandler info.CheckNowForUpdates, Sub() asked += 1
             ui.Run(Sub()
-                       Assert.Contains(Application.ProductVersion, info.Label1.Text)
+                       ' The plain version, with no "+<commit hash>" that makes the text wrap and hide the number.
+                       Assert.Matches("^GALILEO  version \d+(\.\d+)+$", info.Label1.Text)
                        Assert.False(info.Label2.Visible)
                        info.CheckNowUpdatesBTN.PerformClick()
                    End Sub)
