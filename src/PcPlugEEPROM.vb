@@ -81,7 +81,7 @@ Public Class PcPlugEEPROM
     ''' Sends *NAME: and returns the reply without its terminator and the blanks around it; empty
     ''' when the board does not answer.
     ''' </summary>
-    Protected Overridable Function ReadParameter(ByVal Name As String) As String
+    Protected Function ReadParameter(ByVal Name As String) As String
         Dim Command As String = "*" & Name & ":"
         Dim l1 As Integer = 0
         Dim tempocoda As Integer = 0
@@ -309,7 +309,7 @@ Public Class PcPlugEEPROM
     End Property
 
     ''' <summary>The names of the lambda slots, in the same order as LambdaCoefficients.</summary>
-    Public Overridable ReadOnly Property Lambda_Names() As String()
+    Public ReadOnly Property Lambda_Names() As String()
         Get
             Return CType(_noml.Clone(), String())
         End Get

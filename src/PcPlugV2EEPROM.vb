@@ -5,8 +5,7 @@ Imports System.Threading
 ''' The parameters kept in the memory of the head plugged into a PC-Plug V2 board (38400 baud). Each
 ''' one is read with *NAME: (the reply is a 2-character prefix, the value and a terminator) the first
 ''' time it is used, and kept. Reading needs the board in command mode, so everything is read before
-''' the data stream starts. Setting EEPROMRead to False forgets the values, so the next uses read the
-''' head again.
+''' the data stream starts.
 ''' </summary>
 Public Class PcPlugV2EEPROM
     Protected COMHDL As Integer = 0
@@ -29,7 +28,6 @@ Public Class PcPlugV2EEPROM
         End Get
         Set(ByVal value As Boolean)
             _eepromread = value
-            If Not value Then Values.Clear()
         End Set
     End Property
 
@@ -54,7 +52,7 @@ Public Class PcPlugV2EEPROM
     ''' Asks the head for one parameter: write *NAME:, give the board 50 ms, then read what is
     ''' queued. Prefix and terminator are dropped; an empty or short reply gives an empty text.
     ''' </summary>
-    Protected Overridable Function ReadParameter(ByVal Name As String) As String
+    Protected Function ReadParameter(ByVal Name As String) As String
         Dim BytesWritten As Integer = 0
         Dim BytesToRead As Integer = 0
         Dim BytesReaded As Integer = 0
@@ -483,7 +481,7 @@ Public Class PcPlugV2EEPROM
     ''' coefficient in column 1. Rows 0 to 15 come from L200/CF200 to L10600/CF10600; row 16 stays 0,
     ''' the end mark for the window's scans of the table (0 To 16).
     ''' </summary>
-    Public Overridable ReadOnly Property LambdaCoefficients() As Double(,)
+    Public ReadOnly Property LambdaCoefficients() As Double(,)
         Get
             Dim Table(16, 1) As Double
             For Row As Integer = 0 To LambdaSuffixes.Length - 1
@@ -498,7 +496,7 @@ Public Class PcPlugV2EEPROM
     ''' Photodiode heads: the sensitivity table, one row per step from PDLIN to PDLFI (both
     ''' included), wavelength (nm) in column 0 and sensitivity (x 1000) in column 1.
     ''' </summary>
-    Public Overridable ReadOnly Property LambdaCoefficientsPD() As Integer(,)
+    Public ReadOnly Property LambdaCoefficientsPD() As Integer(,)
         Get
             Dim Steps As Integer = CInt((PDLFI - PDLIN) / PDLST)
             Dim Table(Steps, 1) As Integer
@@ -511,7 +509,7 @@ Public Class PcPlugV2EEPROM
     End Property
 
     ''' <summary>Photodiode heads: spectral sensitivity PDSnnn of the Index-th wavelength (x 1000).</summary>
-    Default Public Overridable ReadOnly Property PDS(ByVal Index As Integer) As Integer
+    Default Public ReadOnly Property PDS(ByVal Index As Integer) As Integer
         Get
             Return CInt(Number("PDS" & Index.ToString("000")))
         End Get

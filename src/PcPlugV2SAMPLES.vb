@@ -493,8 +493,9 @@ Public Class PcPlugV2SAMPLES
             End If
 
             If MeasureMode = 1 And Cool = False Then
-                ' Only gains 1 and 10 (100 also on the second channel) are handled. Any other value leaves CalcSensLED at the
+                ' Only gains 1 and 10 are handled. Any other value leaves CalcSensLED at the
                 ' previous frame's value, which is still added to the average.
+                ' Gain 100 reads the second channel as gain 10 does.
                 Select Case ConversionGain
                     Case 1
                         ' The PD path is fed the count × 16; the other power and energy paths get

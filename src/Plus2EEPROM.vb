@@ -34,7 +34,7 @@ Public Class Plus2EEPROM
     ''' The range the board is set to, asked with the range command without a value (*SETX1:):
     ''' 0, 1, 2 are x1, x10, x100; 3, 4, 5 are auto range, now at x1, x10, x100.
     ''' </summary>
-    Public Overridable ReadOnly Property PLUS2_Set_Gain() As Integer
+    Public ReadOnly Property PLUS2_Set_Gain() As Integer
         Get
             If _setgain < 0 Then
                 Dim value As Double = 0

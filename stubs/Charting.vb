@@ -450,19 +450,13 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     Public Class CursorEventArgs
         Inherits EventArgs
 
-        Public Sub New(area As ChartArea, ax As Axis, position As Double, selStart As Double, selEnd As Double)
+        Public Sub New(area As ChartArea, ax As Axis)
             ChartArea = area
             Axis = ax
-            NewPosition = position
-            NewSelectionStart = selStart
-            NewSelectionEnd = selEnd
         End Sub
 
         Public ReadOnly Property ChartArea As ChartArea
         Public ReadOnly Property Axis As Axis
-        Public ReadOnly Property NewPosition As Double
-        Public ReadOnly Property NewSelectionStart As Double
-        Public ReadOnly Property NewSelectionEnd As Double
     End Class
 
     Public Class ChartArea
@@ -788,13 +782,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                             g.FillRectangle(b, xs(i) - w / 2, Math.Min(ys(i), baseY), w, Math.Max(1, Math.Abs(ys(i) - baseY)))
                         End Using
                     Next
-                Case SeriesChartType.Point
-                    For i = 0 To n - 1
-                        If Single.IsNaN(xs(i)) OrElse Single.IsNaN(ys(i)) Then Continue For
-                        Using b As New SolidBrush(cs(i))
-                            g.FillEllipse(b, xs(i) - 3, ys(i) - 3, 6, 6)
-                        End Using
-                    Next
                 Case Else
                     DrawLines(g, s, xs, ys, cs)
             End Select
@@ -827,7 +814,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                     run.Add(last)
                 End If
                 runColor = cs(i)
-                If s.ChartType = SeriesChartType.StepLine AndAlso run.Count > 0 Then run.Add(New PointF(xs(i), run(run.Count - 1).Y))
                 run.Add(New PointF(xs(i), ys(i)))
             Next
             Flush(g, s, run, runColor)
@@ -836,7 +822,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Private Shared Sub Flush(g As Graphics, s As Charting.Series, run As List(Of PointF), c As Color)
             If run.Count >= 2 Then
                 Using pen As New Pen(c, Math.Max(1, s.BorderWidth))
-                    If s.ChartType = SeriesChartType.Spline Then g.DrawCurve(pen, run.ToArray()) Else g.DrawLines(pen, run.ToArray())
+                    g.DrawLines(pen, run.ToArray())
                 End Using
             End If
             run.Clear()
@@ -964,7 +950,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             For Each pair In {Tuple.Create(a.CursorX, a.AxisX), Tuple.Create(a.CursorY, a.AxisY)}
                 Dim c = pair.Item1
                 If c.IsUserEnabled OrElse c.IsUserSelectionEnabled Then
-                    RaiseEvent CursorPositionChanged(Me, New CursorEventArgs(a, pair.Item2, c.Position, c.SelectionStart, c.SelectionEnd))
+                    RaiseEvent CursorPositionChanged(Me, New CursorEventArgs(a, pair.Item2))
                 End If
             Next
         End Sub

@@ -4,7 +4,7 @@
 ' devices file described in devices.txt (environment variable GALILEO_DEVICES, or devices.txt in
 ' the program's folder).
 '
-' Written from the program's own calls (src/*.vb) and /work/shared/PROTOCOL.md: the same names,
+' Written from the program's own calls (src/*.vb): the same names,
 ' argument order and status codes the callers use. Every function returns a status (0 = FT_OK);
 ' callers keep it in FT_Status. A board whose line was removed from the devices file is unplugged:
 ' its open handles then fail with FT_IO_ERROR, which is how the windows notice it.
@@ -44,21 +44,13 @@ Namespace GALILEO
         ' Flags of FT_GetNumberOfDevices / FT_GetDeviceString (Integer: &H80000000 is negative).
         Public Const FT_LIST_NUMBER_ONLY As Integer = &H80000000
         Public Const FT_LIST_BY_INDEX As Integer = &H40000000
-        Public Const FT_LIST_ALL As Integer = &H20000000
         Public Const FT_OPEN_BY_SERIAL_NUMBER As Integer = 1
         Public Const FT_OPEN_BY_DESCRIPTION As Integer = 2
 
-        Public Const FT_DATA_BITS_7 As Byte = 7
         Public Const FT_DATA_BITS_8 As Byte = 8
         Public Const FT_STOP_BITS_1 As Byte = 0
-        Public Const FT_STOP_BITS_2 As Byte = 2
         Public Const FT_PARITY_NONE As Byte = 0
-        Public Const FT_PARITY_ODD As Byte = 1
-        Public Const FT_PARITY_EVEN As Byte = 2
         Public Const FT_FLOW_NONE As Short = &H0
-        Public Const FT_FLOW_RTS_CTS As Short = &H100
-        Public Const FT_FLOW_DTR_DSR As Short = &H200
-        Public Const FT_FLOW_XON_XOFF As Short = &H400
         Public Const FT_PURGE_RX As Integer = 1
         Public Const FT_PURGE_TX As Integer = 2
 #End Region

@@ -53,10 +53,8 @@ Namespace GALILEO
             Public ZeroReadyAt As Double
             ' Time the board was plugged in; the stream's energy pulses are counted from it.
             Public PluggedAt As Double
-            Public Fast As Boolean = True
             ' *SETLAMn: / *SETLAM n: index, 0 while never set (then the LAMBDA key applies).
             Public LambdaIndex As Integer = 0
-            Public Backlight As Boolean = True
             ' Binary stream started by *DATA: and stopped by *COMMAND:.
             Public Streaming As Boolean = False
             Public NextFrameAt As Double
@@ -522,19 +520,7 @@ Namespace GALILEO
                 Case "FIT"
                     board.Mode = "FIT"
                     Answer(openHandle, board, "OK")
-                Case "FAST"
-                    board.Fast = True
-                    Answer(openHandle, board, "OK")
-                Case "SLOW"
-                    board.Fast = False
-                    Answer(openHandle, board, "OK")
-                Case "BLON"
-                    board.Backlight = True
-                    Answer(openHandle, board, "OK")
-                Case "BLOFF"
-                    board.Backlight = False
-                    Answer(openHandle, board, "OK")
-                Case "MEASURE"
+                Case "FAST", "SLOW", "BLON", "BLOFF"
                     Answer(openHandle, board, "OK")
                 Case Else
                     If command.StartsWith("SETX1", StringComparison.Ordinal) Then
