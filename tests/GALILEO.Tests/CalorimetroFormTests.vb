@@ -49,7 +49,7 @@ Public Class CalorimetroFormTests
                                    Return f
                                End Function, 30000)
         _opened.Add(ui)
-        ui.WaitFor(Function() Window(ui).MainTabCTRL.Enabled AndAlso Part(Of DisplayNumber)(ui).NumericValueLBL.Text <> "0.000", 20000)
+        ui.WaitFor(Function() Window(ui).MainTabCTRL.Enabled AndAlso Number(ui).NumericValueLBL.Text <> "0.000", 20000)
         Return ui
     End Function
 
@@ -98,10 +98,6 @@ Public Class CalorimetroFormTests
         Return done
     End Function
 
-    Private Shared Function Shown(ui As UiThread) As String
-        Return Part(Of DisplayNumber)(ui).NumericValueLBL.Text
-    End Function
-
     Private Shared Function CoverNotice(ui As UiThread) As OpenCoverSLide
         Return CType(GetType(CalorimetroForm).GetField("OpenCoverForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ui.Form), OpenCoverSLide)
     End Function
@@ -110,8 +106,8 @@ Public Class CalorimetroFormTests
         Dim ui = Open()
         Dim f = Window(ui)
         ui.Run(Sub()
-                   Assert.Equal("2.500", Shown(ui))
-                   Assert.Equal("kW", Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text)
+                   Assert.Equal("2.500", Number(ui).NumericValueLBL.Text)
+                   Assert.Equal("kW", Number(ui).MeasureUnitLBL.Text)
                    Assert.Equal("9.0", Part(Of Flussimetro)(ui).FluxLBL.Text)
                    Assert.False(Part(Of Flussimetro)(ui).FluxAlarm)
                    Assert.Equal(31.5, Part(Of Thermometer2)(ui).Value)
@@ -128,12 +124,12 @@ Public Class CalorimetroFormTests
     <Fact> Public Sub D1_OverflowAndCoolHeadAlarmsHideTheReading()
         Dim ui = Open()
         Plug(Normal & ";OVERFLOW=1")
-        ui.WaitFor(Function() Part(Of StatisticsCTRL)(ui).OverflowLBL.Visible AndAlso Shown(ui) = "-----")
+        ui.WaitFor(Function() Part(Of StatisticsCTRL)(ui).OverflowLBL.Visible AndAlso Number(ui).NumericValueLBL.Text = "-----")
         ' A head between 80 and 99 degC must be cooled.
         Plug("POWER=2500;FLOW=0.15;COVER=1;TEMP=85")
         ui.WaitFor(Function() Window(ui).COOL_LBL.Visible AndAlso Window(ui).PanelCOOL.Visible AndAlso Part(Of StatisticsCTRL)(ui).OverflowLBL.Text = "COOL HEAD!!")
         Plug(Normal)
-        ui.WaitFor(Function() Not Window(ui).PanelCOOL.Visible AndAlso Shown(ui) = "2.500")
+        ui.WaitFor(Function() Not Window(ui).PanelCOOL.Visible AndAlso Number(ui).NumericValueLBL.Text = "2.500")
     End Sub
 
     <Fact> Public Sub Flow_LowFlowAlarmFollowsThePowerBand()
@@ -149,7 +145,7 @@ Public Class CalorimetroFormTests
         Assert.Equal(Color.Red, ui.Run(Function() Part(Of Flussimetro)(ui).BackColor))
         ' Enough water again: the alarm clears and the reading comes back.
         Plug("POWER=7500;FLOW=0.15;COVER=1;TEMP=31.5")
-        ui.WaitFor(Function() Not Window(ui).PanelCOOL.Visible AndAlso Window(ui).MainTabCTRL.Enabled AndAlso Shown(ui) = "7.500")
+        ui.WaitFor(Function() Not Window(ui).PanelCOOL.Visible AndAlso Window(ui).MainTabCTRL.Enabled AndAlso Number(ui).NumericValueLBL.Text = "7.500")
     End Sub
 
     <Fact> Public Sub Cover_OpenCoverSlideWindowWhileTheCoverIsClosed()
@@ -173,7 +169,7 @@ Public Class CalorimetroFormTests
         Assert.False(ui.Run(Function() Application.OpenForms.OfType(Of ZeroingForm)().Any(Function(z) z.Visible)))
         ' Reading goes on after the zero.
         Plug("POWER=3000;FLOW=0.15;COVER=1;TEMP=31.5")
-        ui.WaitFor(Function() Shown(ui) = "3.000")
+        WaitForReading(ui, 3)
     End Sub
 
     <Fact> Public Sub D5_WavelengthPickedFromTheHeadsList()
@@ -197,12 +193,12 @@ Public Class CalorimetroFormTests
     <Fact> Public Sub D6_OffsetFromTheCurrentReading()
         Dim ui = Open()
         ui.Run(Sub() Window(ui).OffSetCHKBX.Checked = True)
-        ui.WaitFor(Function() Shown(ui) = "0.000")
-        Assert.True(ui.Run(Function() Part(Of DisplayNumber)(ui).OffSetValLBL.Visible AndAlso Part(Of DisplayNumber)(ui).OffSetValLBL.Text = "2.500"))
+        WaitForReading(ui, 0)
+        Assert.True(ui.Run(Function() Number(ui).OffSetValLBL.Visible AndAlso Number(ui).OffSetValLBL.Text = "2.500"))
         Plug("POWER=3000;FLOW=0.15;COVER=1;TEMP=31.5")
-        ui.WaitFor(Function() Shown(ui) = "0.500")
+        WaitForReading(ui, 0.5)
         ui.Run(Sub() Window(ui).OffSetCHKBX.Checked = False)
-        ui.WaitFor(Function() Shown(ui) = "3.000")
+        WaitForReading(ui, 3)
     End Sub
 
     <Fact> Public Sub D7_ProcessLimitsShowMarkersAndTheAlarmColour()
@@ -215,13 +211,13 @@ Public Class CalorimetroFormTests
                    UiThread.TypeEnter(f.LimitsMaxTXT, "2")
                End Sub)
         ui.Run(Sub()
-                   Dim n = Part(Of DisplayNumber)(ui)
+                   Dim n = Number(ui)
                    Assert.True(n.ProcessMaxLine.Visible AndAlso n.ProcessMinLine.Visible)
                End Sub)
         ' 2.5 kW is above the 2 kW limit: the bar turns red; inside the limits it is blue.
-        ui.WaitFor(Function() Part(Of DisplayNumber)(ui).NumericSlide.ProgressBarColor = Color.Red)
+        ui.WaitFor(Function() Number(ui).NumericSlide.ProgressBarColor = Color.Red)
         Plug("POWER=1500;FLOW=0.15;COVER=1;TEMP=31.5")
-        ui.WaitFor(Function() Part(Of DisplayNumber)(ui).NumericSlide.ProgressBarColor = Color.DodgerBlue)
+        ui.WaitFor(Function() Number(ui).NumericSlide.ProgressBarColor = Color.DodgerBlue)
     End Sub
 
     <Fact> Public Sub D8_StatisticsRunResetAndSaveToFile()
@@ -306,7 +302,7 @@ Public Class CalorimetroFormTests
         Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() f.AccStatusLBL.Text))
         ' Reading goes on after the command.
         Plug("POWER=3000;FLOW=0.15;COVER=1;TEMP=31.5")
-        ui.WaitFor(Function() Shown(ui) = "3.000")
+        WaitForReading(ui, 3)
     End Sub
 
     <Fact> Public Sub D11_MoreAndFewerDecimals()
@@ -316,12 +312,12 @@ Public Class CalorimetroFormTests
                    f.MainTabCTRL.SelectedTab = f.AdvancedTab
                    f.MoreDecimalsBTN.PerformClick()
                End Sub)
-        ui.WaitFor(Function() Shown(ui) = "2.5000")
+        ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "2.5000")
         ui.Run(Sub()
                    f.LessDecimalBTN.PerformClick()
                    f.LessDecimalBTN.PerformClick()
                End Sub)
-        ui.WaitFor(Function() Shown(ui) = "2.50")
+        ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "2.50")
     End Sub
 
     <Fact> Public Sub D12_AveragingOverATime()
@@ -334,7 +330,7 @@ Public Class CalorimetroFormTests
                End Sub)
         ' A change of power reaches the display through the average of the readings.
         Plug("POWER=3500;FLOW=0.15;COVER=1;TEMP=31.5")
-        ui.WaitFor(Function() Shown(ui) = "3.500")
+        WaitForReading(ui, 3.5)
         ' Out of range is refused and averaging stays as it was.
         Dim done = Begin(ui, f.AdvancedTab, Sub() UiThread.TypeEnter(f.AverageTXT, "100"))
         Assert.Contains("Average time must be between 0.2s and 99s", ui.AnswerDialog(button:="OK"))
@@ -348,7 +344,7 @@ Public Class CalorimetroFormTests
         Dim f = Window(ui)
         ui.Run(Sub() UiThread.TypeEnter(f.MulFactorTXT, "2"))
         Assert.Equal("Scale Factor = 2", ui.Run(Function() f.MulFactorLBL.Text))
-        ui.WaitFor(Function() Shown(ui) = "5.000")
+        WaitForReading(ui, 5)
         ' Zero is refused: the factor stays.
         Dim done = Begin(ui, f.AdvancedTab, Sub() UiThread.TypeEnter(f.MulFactorTXT, "0"))
         Assert.Contains("Multiply factor must be greater than 0", ui.AnswerDialog(button:="OK"))
@@ -367,18 +363,18 @@ Public Class CalorimetroFormTests
                End Sub)
         ui.Run(Sub()
                    Assert.Equal((3.1416).ToString("#0.0000"), f.BeamAreaTXT.Text)
-                   Assert.Equal("kW/cm2", Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text.Replace(vbCrLf, ""))
+                   Assert.Equal("kW/cm2", Number(ui).MeasureUnitLBL.Text.Replace(vbCrLf, ""))
                End Sub)
-        ui.WaitFor(Function() Shown(ui) = (2.5 / 3.1416).ToString("#0.000"))
+        WaitForReading(ui, 2.5 / 3.1416)
         ' A rectangle 10 x 20 mm is 2 cm2.
         ui.Run(Sub()
                    f.BeamRectCHBX.Checked = True
                    f.BeamRectWidthTXT.Text = "10"
                    f.BeamRectLengthTXT.Text = "20"
                End Sub)
-        ui.WaitFor(Function() Shown(ui) = (1.25).ToString("#0.000"))
+        WaitForReading(ui, 1.25)
         ui.Run(Sub() f.BeamRectCHBX.Checked = False)
-        ui.WaitFor(Function() Shown(ui) = "2.500" AndAlso Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text = "kW")
+        ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "2.500" AndAlso Number(ui).MeasureUnitLBL.Text = "kW")
     End Sub
 
     <Fact> Public Sub D15_EepromTableBehindThePasswordStartsTheWriterTool()

@@ -1,7 +1,8 @@
 Imports System.IO
 
-''' <summary>D1-D15, D17-D19: the PC-Link window, opened as StartForm.LaunchNewForm opens it (New,
-''' DeviceSerial, DeviceNumber, Application.Run on an STA thread), against a simulated PC-Link.</summary>
+''' <summary>D1-D15, D17-D19 and the graph controls G1-G4: the PC-Link window, opened as
+''' StartForm.LaunchNewForm opens it (New, DeviceSerial, DeviceNumber, Application.Run on an STA
+''' thread), against a simulated PC-Link.</summary>
 Public Class PcLinkFORMTests
 
     ' A board of its own for each test: the simulated board keeps its range while it stays plugged in.
@@ -69,19 +70,6 @@ Public Class PcLinkFORMTests
         Return CType(GetType(PcLinkFORM).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ui.Form), T)
     End Function
 
-    Private Shared Function Shown(ui As UiThread) As String
-        Dim number = Field(Of DisplayNumber)(ui, "Number")
-        Return ui.Run(Function() number.NumericValueLBL.Text)
-    End Function
-
-    Private Shared Sub WaitShown(ui As UiThread, text As String, Optional timeoutMs As Integer = 10000)
-        Try
-            ui.WaitFor(Function() Field(Of DisplayNumber)(ui, "Number").NumericValueLBL.Text = text, timeoutMs)
-        Catch ex As TimeoutException
-            Throw New TimeoutException("shown " & Shown(ui) & ", not " & text)
-        End Try
-    End Sub
-
     ''' <summary>Brings up the tab holding the button, as the user does, then clicks it. Call it on the
     ''' form's thread.</summary>
     Private Shared Sub Press(b As Button)
@@ -96,12 +84,12 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D1_OpensTheHeadAndMeasuresLive()
         Using ui = Open()
             Dim f = Window(ui)
-            Dim number = Field(Of DisplayNumber)(ui, "Number")
-            WaitShown(ui, "3.2")
+            Dim n = Number(ui)
+            WaitForReading(ui, 3.2)
             ui.Run(Sub()
                        Assert.Contains("A10", f.Text)
                        Assert.Contains("200777", f.Text)
-                       Assert.Equal("W", number.MeasureUnitLBL.Text)
+                       Assert.Equal("W", n.MeasureUnitLBL.Text)
                        Assert.Equal(26.1, Field(Of Thermometer2)(ui, "Thermo2").Value, 3)
                    End Sub)
             ' Trend graph: the readings become points.
@@ -121,12 +109,12 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D1_AlarmsOverflowAndCoolHead()
         Using ui = Open(Measuring & ";OVERFLOW=1")
             Dim stats = Field(Of StatisticsCTRL)(ui, "StatisticsCTRL1")
-            WaitShown(ui, "-----")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "-----")
             Assert.True(ui.Run(Function() stats.OverflowLBL.Visible))
             Plug(Measuring & ";COOL=1")
             ui.WaitFor(Function() Window(ui).PanelCOOL.Visible AndAlso stats.OverflowLBL.Text = "COOL HEAD!!")
             Plug(Measuring)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Assert.False(ui.Run(Function() Window(ui).PanelCOOL.Visible OrElse stats.OverflowLBL.Visible))
             Shut(ui)
         End Using
@@ -135,20 +123,20 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D2_EnergyShotIsLatchedThenBackToPower()
         Using ui = Open()
             Dim f = Window(ui)
-            Dim number = Field(Of DisplayNumber)(ui, "Number")
-            WaitShown(ui, "3.2")
+            Dim n = Number(ui)
+            WaitForReading(ui, 3.2)
             Assert.True(ui.Run(Function() f.PowerCHBX.Visible AndAlso f.EnergyCHBX.Visible AndAlso Not f.FitCHBX.Visible))
             Click(ui, f.EnergyCHBX)
-            Assert.Equal("J", ui.Run(Function() number.MeasureUnitLBL.Text))
+            Assert.Equal("J", ui.Run(Function() n.MeasureUnitLBL.Text))
             ' The instrument runs the shot; the window shows its result with a red LED and keeps it.
-            WaitShown(ui, "1.5", 15000)
+            WaitForReading(ui, 1.5)
             ui.Run(Sub()
-                       Assert.True(number.EnergyLed1.Visible)
-                       Assert.Equal(Color.Red, number.EnergyLed1.LedColor)
+                       Assert.True(n.EnergyLed1.Visible)
+                       Assert.Equal(Color.Red, n.EnergyLed1.LedColor)
                    End Sub)
             Click(ui, f.PowerCHBX)
-            WaitShown(ui, "3.2")
-            Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
+            WaitForReading(ui, 3.2)
+            Assert.Equal("W", ui.Run(Function() n.MeasureUnitLBL.Text))
             Shut(ui)
         End Using
     End Sub
@@ -156,15 +144,15 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D3_RangeX10AndBack()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Assert.Equal("0 - 10 W", ui.Run(Function() f.Range1.Text))
             Assert.Equal("0 - 1 W", ui.Run(Function() f.Range100.Text))
             Click(ui, f.Range100)
             ' At x10 the board answers ten times the reading; the window shows it with one more decimal.
-            WaitShown(ui, "3.20")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "3.20")
             Assert.True(ui.Run(Function() f.Range100.Checked AndAlso Not f.Range1.Checked))
             Click(ui, f.Range1)
-            WaitShown(ui, "3.2")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "3.2")
             Shut(ui)
         End Using
     End Sub
@@ -172,7 +160,7 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D4_ZeroShowsTheNoticeThenDone()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Dim seen As New List(Of String)
             ui.Run(Sub()
                        Dim z = GALILEO.My.MyProject.Forms.ZeroingForm
@@ -183,7 +171,7 @@ Public Class PcLinkFORMTests
             Assert.Contains("reset ADC", ui.AnswerDialog(button:="OK"))
             ui.WaitFor(Function() seen.Count = 2 AndAlso f.TimerAcquisition.Enabled)
             Assert.Equal({"Zeroing ADC, please wait...", "Zeroing done"}, seen.ToArray())
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Shut(ui)
         End Using
     End Sub
@@ -214,14 +202,14 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D6_OffsetFromTheCurrentReading()
         Using ui = Open()
             Dim f = Window(ui)
-            Dim number = Field(Of DisplayNumber)(ui, "Number")
-            WaitShown(ui, "3.2")
+            Dim n = Number(ui)
+            WaitForReading(ui, 3.2)
             Click(ui, f.OffSetCHKBX)
-            WaitShown(ui, "0.0")
-            Assert.True(ui.Run(Function() number.OffSetValLBL.Visible AndAlso number.OffSetValLBL.Text = "3.2"))
+            WaitForReading(ui, 0)
+            Assert.True(ui.Run(Function() n.OffSetValLBL.Visible AndAlso n.OffSetValLBL.Text = "3.2"))
             Click(ui, f.OffSetCHKBX)
-            WaitShown(ui, "3.2")
-            Assert.False(ui.Run(Function() number.OffSetValLBL.Visible))
+            WaitForReading(ui, 3.2)
+            Assert.False(ui.Run(Function() n.OffSetValLBL.Visible))
             Shut(ui)
         End Using
     End Sub
@@ -229,19 +217,19 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D7_ProcessLimitsMarkAndColourTheReading()
         Using ui = Open()
             Dim f = Window(ui)
-            Dim number = Field(Of DisplayNumber)(ui, "Number")
-            WaitShown(ui, "3.2")
+            Dim n = Number(ui)
+            WaitForReading(ui, 3.2)
             ui.Run(Sub()
                        f.LimitsMaxTXT.Text = "3"
                        f.LimitsMINTXT.Text = "1"
                    End Sub)
             Click(ui, f.SetLimitsCHBX)
-            ui.WaitFor(Function() number.ProcessMaxLine.Visible AndAlso number.NumericSlide.ProgressBarColor = Color.Red)
+            ui.WaitFor(Function() n.ProcessMaxLine.Visible AndAlso n.NumericSlide.ProgressBarColor = Color.Red)
             ' A new maximum typed with Enter: the reading is back inside.
             ui.Run(Sub() UiThread.TypeEnter(f.LimitsMaxTXT, "5"))
-            ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+            ui.WaitFor(Function() n.NumericSlide.ProgressBarColor = Color.DodgerBlue)
             Click(ui, f.SetLimitsCHBX)
-            ui.WaitFor(Function() Not number.ProcessMaxLine.Visible)
+            ui.WaitFor(Function() Not n.ProcessMaxLine.Visible)
             Shut(ui)
         End Using
     End Sub
@@ -250,7 +238,7 @@ Public Class PcLinkFORMTests
         Using ui = Open()
             Dim f = Window(ui)
             Dim stats = Field(Of StatisticsCTRL)(ui, "StatisticsCTRL1")
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Assert.False(ui.Run(Function() f.StatSaveBTN.Enabled))
             ui.Run(Sub() f.StatModeCMB.SelectedIndex = 1)
             ui.WaitFor(Function() stats.MaxLBL.Text = "3.2" AndAlso stats.AverageLBL.Text.StartsWith("3.2"))
@@ -277,7 +265,7 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D9_TimedLogWrittenAndViewed()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Dim file = Path.Combine(folder, "log.txt")
             Directory.CreateDirectory(folder)
             ui.Run(Sub()
@@ -320,13 +308,13 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D11_MoreAndFewerDecimals()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             ui.Run(Sub() Press(f.MoreDecimalsBTN))
-            WaitShown(ui, "3.20")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "3.20")
             ui.Run(Sub() Press(f.MoreDecimalsBTN))
-            WaitShown(ui, "3.200")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "3.200")
             ui.Run(Sub() Press(f.LessDecimalBTN))
-            WaitShown(ui, "3.20")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "3.20")
             Shut(ui)
         End Using
     End Sub
@@ -334,12 +322,12 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D12_AveragingOverTypedSeconds()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             ui.Run(Sub() UiThread.TypeEnter(f.AverageTXT, "1"))
             Assert.True(ui.Run(Function() f.AverageLBL.Visible AndAlso f.AverageLBL.Text = "Average: 1 s"))
             ' The mean of a second of readings, half at 3.2 W and half at 4.8 W at most, lands between.
             Plug("POWER=4.8;TEMP=26.1")
-            WaitShown(ui, "4.8")
+            WaitForReading(ui, 4.8)
             ' Out of range is refused and averaging stays as it was.
             f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.AverageTXT, "200")))
             Assert.Contains("between 0.2s and 99s", ui.AnswerDialog())
@@ -350,16 +338,16 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D13_MultiplyFactorScalesReadingAndRanges()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             ui.Run(Sub() UiThread.TypeEnter(f.MulFactorTXT, "2"))
-            WaitShown(ui, "6.4")
+            WaitForReading(ui, 6.4)
             ui.Run(Sub()
                        Assert.Equal("Scale Factor = 2", f.MulFactorLBL.Text)
                        Assert.Equal("0 - 20 W", f.Range1.Text)
                    End Sub)
             f.BeginInvoke(New Action(Sub() UiThread.TypeEnter(f.MulFactorTXT, "0")))
             Assert.Contains("greater than 0", ui.AnswerDialog())
-            WaitShown(ui, "6.4")
+            WaitForReading(ui, 6.4)
             Shut(ui)
         End Using
     End Sub
@@ -367,16 +355,16 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D14_BeamAreaGivesWattsPerCm2()
         Using ui = Open()
             Dim f = Window(ui)
-            Dim number = Field(Of DisplayNumber)(ui, "Number")
-            WaitShown(ui, "3.2")
+            Dim n = Number(ui)
+            WaitForReading(ui, 3.2)
             Click(ui, f.BeamCircularCHBX)
             ui.Run(Sub() f.BeamCircDiamTXT.Text = "10")
             Assert.Equal("0.7854", ui.Run(Function() f.BeamAreaTXT.Text))
-            Assert.Equal("W/cm2", ui.Run(Function() number.MeasureUnitLBL.Text.Replace(vbCrLf, "")))
-            WaitShown(ui, (3.2 / 0.7854).ToString("#0.0"))
+            Assert.Equal("W/cm2", ui.Run(Function() n.MeasureUnitLBL.Text.Replace(vbCrLf, "")))
+            WaitForReading(ui, 3.2 / 0.7854)
             Click(ui, f.BeamCircularCHBX)
-            WaitShown(ui, "3.2")
-            Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
+            WaitForReading(ui, 3.2)
+            Assert.Equal("W", ui.Run(Function() n.MeasureUnitLBL.Text))
             Shut(ui)
         End Using
     End Sub
@@ -441,7 +429,7 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D18_SettingsKeptPerHeadSerial()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             ui.Run(Sub() UiThread.TypeEnter(f.MulFactorTXT, "2"))
             Click(ui, f.TrendCHKBX)
             Click(ui, f.Range100)
@@ -449,7 +437,7 @@ Public Class PcLinkFORMTests
         End Using
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "6.40")
+            ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "6.40")
             ui.Run(Sub()
                        Assert.Equal("2", f.MulFactorTXT.Text)
                        Assert.True(f.TrendCHKBX.Checked)
@@ -472,7 +460,7 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub D19_UnpluggedBoardClosesTheWindow()
         Using ui = Open()
             Dim f = Window(ui)
-            WaitShown(ui, "3.2")
+            WaitForReading(ui, 3.2)
             Dim gone As String = Nothing
             Dim closed = False
             AddHandler f.Device_Disconnected, Sub(s) gone = s
@@ -486,6 +474,124 @@ Public Class PcLinkFORMTests
             Loop
             Assert.True(closed)
             Assert.Equal(Serial, gone)
+            Shut(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub G1_TrendGraphFreezeResetIntervalLimitsAndTemperatureAxis()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim g = Field(Of Graph)(ui, "TrendGraph")
+            Dim data = ui.Run(Function() g.Chart1.Series("SerieDati"))
+            Dim area = ui.Run(Function() g.Chart1.ChartAreas(0))
+            Click(ui, f.TrendCHKBX)
+            ui.WaitFor(Function() data.Points.Count >= 3)
+            ' Frozen, the trace takes no points; a reset leaves only the starting point.
+            ui.Run(Sub() g.Freeze_CHBX.Checked = True)
+            Dim frozen = ui.Run(Function() data.Points.Count)
+            Threading.Thread.Sleep(1000)
+            Assert.Equal(frozen, ui.Run(Function() data.Points.Count))
+            ui.Run(Sub()
+                       g.Freeze_CHBX.Checked = False
+                       g.ResetGraphBTN.PerformClick()
+                   End Sub)
+            Assert.True(ui.Run(Function() data.Points.Count) < frozen)
+            ' A fixed X interval of 10 s; Y limits typed.
+            ui.Run(Sub()
+                       g.XXIntervalCMBOX.SelectedIndex = 0
+                       UiThread.Fire(g.FIXED_CHBX, "OnClick")
+                       g.AutosizeCHBX.Checked = False
+                       g.YMin_TXTBX.Text = "2"
+                       UiThread.TypeEnter(g.YMax_TXTBX, "40")
+                   End Sub)
+            Assert.Equal(10.0, ui.Run(Function() (Date.FromOADate(area.AxisX.Maximum) - Date.FromOADate(area.AxisX.Minimum)).TotalSeconds), 3)
+            Assert.Equal(Tuple.Create(2.0, 40.0), ui.Run(Function() Tuple.Create(area.AxisY.Minimum, area.AxisY.Maximum)))
+            ' Password 1607 offers the temperature axis.
+            Dim pw = ui.Run(Function() GALILEO.My.MyProject.Forms.EEPROM_PW)
+            f.BeginInvoke(New Action(Sub() Press(f.EEPROMBTN)))
+            ui.WaitFor(Function() pw.Visible)
+            ui.Run(Sub()
+                       pw.PW_TXTBOX.Text = "1607"
+                       pw.OK_BTN.PerformClick()
+                       pw.EnableTempGraphCHBX.Checked = True
+                   End Sub)
+            Assert.Equal("Temperature [°C]", ui.Run(Function() area.AxisY2.Title))
+            ui.Run(Sub()
+                       pw.EnableTempGraphCHBX.Checked = False
+                       pw.EXIT_BTN.PerformClick()
+                   End Sub)
+            Assert.Equal("", ui.Run(Function() area.AxisY2.Title))
+            Shut(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub G2_EnergyColumnsLimitsAutosizeAndReset()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim g = Field(Of EnergyFitGraph)(ui, "EnergyFitChart")
+            Dim columns = ui.Run(Function() g.Chart1.Series("SerieDati"))
+            Dim area = ui.Run(Function() g.Chart1.ChartAreas(0))
+            Click(ui, f.EnergyCHBX)
+            Click(ui, f.TrendCHKBX)
+            ui.WaitFor(Function() g.Visible AndAlso columns.Points.Any(Function(p) Math.Abs(p.YValues(0) - 1.5) < 0.01), 20000)
+            ui.Run(Sub()
+                       g.AutosizeCHBX.Checked = False
+                       g.YMin_TXTBX.Text = "1"
+                       UiThread.TypeEnter(g.YMax_TXTBX, "8")
+                       g.XMin_TXT.Text = "2"
+                       g.XMax_TXT.Text = "30"
+                   End Sub)
+            Assert.Equal(Tuple.Create(1.0, 8.0, 2.0, 30.0), ui.Run(Function() Tuple.Create(area.AxisY.Minimum, area.AxisY.Maximum, area.AxisX.Minimum, area.AxisX.Maximum)))
+            ' Autosize: 20% above the highest column.
+            ui.Run(Sub() g.AutosizeCHBX.Checked = True)
+            Assert.Equal(1.8, ui.Run(Function() area.AxisY.Maximum), 2)
+            ' A reset leaves only the starting (0, 0) point.
+            ui.Run(Sub()
+                       g.ResetGraphBTN.PerformClick()
+                       Assert.Equal(0.0, columns.Points.Single().YValues(0))
+                   End Sub)
+            Shut(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub G3_NeedleTuningStartResetStop()
+        Using ui = Open()
+            Dim f = Window(ui)
+            Dim needle = Field(Of NeedleGraph)(ui, "NeedleGraph1")
+            Click(ui, f.NeedleCHKBX)
+            ui.WaitFor(Function() needle.Visible AndAlso needle(1) = 3.2)
+            ' Tuning makes the reading the needle's zero and tracks the extremes.
+            ui.Run(Sub() needle.StartBTN.PerformClick())
+            Assert.Equal("STOP TUNING", ui.Run(Function() needle.StartBTN.Text))
+            Plug("POWER=3.5;TEMP=26.1")
+            ui.WaitFor(Function() needle.MaxLBL.Text = "3.5" AndAlso Math.Abs(needle(1) - 0.3) < 0.001)
+            Plug("POWER=3.0;TEMP=26.1")
+            ui.WaitFor(Function() needle.MinLBL.Text = "3.0")
+            ' Reset forgets the extremes: below the zero, no new maximum.
+            ui.Run(Sub() needle.ResetBTN.PerformClick())
+            Threading.Thread.Sleep(500)
+            Assert.Equal("0.0", ui.Run(Function() needle.MaxLBL.Text))
+            ui.Run(Sub() needle.StartBTN.PerformClick())
+            Assert.Equal("------", ui.Run(Function() needle.MaxLBL.Text))
+            Shut(ui)
+        End Using
+    End Sub
+
+    <Fact> Public Sub G4_NumberScaleEndEditedByDoubleClick()
+        Using ui = Open()
+            Dim d = Number(ui)
+            ui.Run(Sub()
+                       UiThread.Fire(d.SlideMaxLBL, "OnDoubleClick")
+                       Assert.True(d.EditableMaxSlideLBL.Visible)
+                       UiThread.TypeEnter(d.EditableMaxSlideLBL, "25")
+                   End Sub)
+            Assert.Equal(Tuple.Create(25.0, "25", False), ui.Run(Function() Tuple.Create(d.SlideMax, d.SlideMaxLBL.Text, d.EditableMaxSlideLBL.Visible)))
+            ' A minus sign is refused with a message.
+            ui.Form.BeginInvoke(New Action(Sub()
+                                               UiThread.Fire(d.SlideMinLBL, "OnDoubleClick")
+                                               UiThread.Fire(d.EditableMinSlideLBL, "OnKeyPress", New KeyPressEventArgs("-"c))
+                                           End Sub))
+            Assert.Contains("not a number", ui.AnswerDialog(button:="OK"))
             Shut(ui)
         End Using
     End Sub

@@ -71,15 +71,6 @@ Public Class PcPlugFormTests
         Next
     End Function
 
-    Private Shared Function Shown(ui As UiThread) As String
-        Return ui.Run(Function() Part(Of DisplayNumber)(ui).NumericValueLBL.Text)
-    End Function
-
-    Private Shared Sub WaitShown(ui As UiThread, text As String, Optional timeoutMs As Integer = 10000)
-        Dim number = Part(Of DisplayNumber)(ui)
-        ui.WaitFor(Function() number.NumericValueLBL.Text = text, timeoutMs)
-    End Sub
-
     ''' <summary>Waits for an open window with this title (message boxes and dialogs).</summary>
     Private Shared Function Dialog(ui As UiThread, title As String, Optional timeoutMs As Integer = 15000) As Form
         Return OpenForm(ui, Function(f) f.Text = title, timeoutMs)
@@ -108,14 +99,14 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D1_LiveNumberTrendAndNeedleWithUnitAndTemperature()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
-                Assert.Equal("mW", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
+                WaitForReading(ui, 12.5)
+                Assert.Equal("mW", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
                 ' The sampler reads the temperature after the power, so the first tick may still show 0.
                 Dim thermo = Part(Of Thermometer2)(ui)
                 ui.WaitFor(Function() thermo.Val_NumberLBL.Text = "24.8°C")
 
                 b.SetKey("POWER", "0.02")
-                WaitShown(ui, "20.0")
+                WaitForReading(ui, 20)
 
                 Click(ui, ui.Find(Of CheckBox)("TrendCHKBX"))
                 Dim trend = Part(Of Graph)(ui)
@@ -133,7 +124,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D1_CoolHeadAndOverflowAlarms()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 Dim alarm = ui.Run(Function() Part(Of StatisticsCTRL)(ui).OverflowLBL)
                 Dim coolPanel = ui.Find(Of Panel)("PanelCOOL")
 
@@ -156,18 +147,18 @@ Public Class PcPlugFormTests
         Using b As New Bench("KEFUN=4")
             WithWindow(b, Sub(ui)
                 Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("FitCHBX").Checked))
-                Dim number = Part(Of DisplayNumber)(ui)
+                Dim n = Number(ui)
                 ' FIT: the power over the shot, 12.5 mW; the LED turns red on the result.
-                ui.WaitFor(Function() number.NumericValueLBL.Text = "12.5" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
+                ui.WaitFor(Function() n.NumericValueLBL.Text = "12.5" AndAlso n.EnergyLed1.LedColor = Color.Red, 20000)
 
                 Click(ui, ui.Find(Of CheckBox)("EnergyCHBX"))
-                ui.WaitFor(Function() number.NumericValueLBL.Text = "0.0")
+                ui.WaitFor(Function() n.NumericValueLBL.Text = "0.0")
                 ' Energy: the shot's 8 mJ, in mJ.
-                ui.WaitFor(Function() number.NumericValueLBL.Text = "8.0" AndAlso number.EnergyLed1.LedColor = Color.Red, 20000)
-                Assert.Equal("mJ", ui.Run(Function() number.MeasureUnitLBL.Text))
+                ui.WaitFor(Function() n.NumericValueLBL.Text = "8.0" AndAlso n.EnergyLed1.LedColor = Color.Red, 20000)
+                Assert.Equal("mJ", ui.Run(Function() n.MeasureUnitLBL.Text))
                 ' Back to power, where no shot is running, before closing.
                 Click(ui, ui.Find(Of CheckBox)("PowerCHBX"))
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                           End Sub)
         End Using
     End Sub
@@ -175,11 +166,11 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D3_RangeX10()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 Dim x10 = ui.Find(Of CheckBox)("Range100")
                 Click(ui, x10)
                 ' The board now answers ten times the reading; the window shows it with one more decimal.
-                WaitShown(ui, "12.50")
+                ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "12.50")
                 Assert.True(ui.Run(Function() x10.Checked AndAlso Not ui.Find(Of CheckBox)("Range1").Checked))
                 Assert.Equal("0 - 5 mW", ui.Run(Function() x10.Text))
                           End Sub)
@@ -189,13 +180,13 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D4_ZeroAdc()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ClickLater(ui, ui.Find(Of Button)("ZeroADCBTN"))
                 ui.AnswerDialog(button:="OK", title:="WARNING")
                 Dim zeroing = Dialog(ui, "ZERO")
                 ui.WaitFor(Function() Not zeroing.Visible)
                 b.SetKey("POWER", "0.013")
-                WaitShown(ui, "13.0")
+                WaitForReading(ui, 13)
                           End Sub)
         End Using
     End Sub
@@ -203,7 +194,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D5_WavelengthFromTheHeadsList()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ClickLater(ui, ui.Find(Of Button)("SelectLambdaBTN"))
                 Dim choice = DirectCast(Dialog(ui, "Wavelength Selection"), LambdaEditSTRUCT)
                 Assert.Equal({"1064", "532", "808"}, ui.Run(Function() {choice.L1_BTN.Text, choice.L2_BTN.Text, choice.L3_BTN.Text}))
@@ -218,15 +209,15 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D6_OffsetFromCurrentReading()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 Dim offset = ui.Find(Of CheckBox)("OffSetCHKBX")
                 Click(ui, offset)
-                WaitShown(ui, "0.0")
-                Assert.Equal("12.5", ui.Run(Function() Part(Of DisplayNumber)(ui).OffSetValLBL.Text))
+                WaitForReading(ui, 0)
+                Assert.Equal("12.5", ui.Run(Function() Number(ui).OffSetValLBL.Text))
                 b.SetKey("POWER", "0.015")
-                WaitShown(ui, "2.5")
+                WaitForReading(ui, 2.5)
                 Click(ui, offset)
-                WaitShown(ui, "15.0")
+                WaitForReading(ui, 15)
                           End Sub)
         End Using
     End Sub
@@ -234,16 +225,16 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D7_ProcessLimitsWithMarkersAndAlarmColour()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ui.Run(Sub()
                            ui.Find(Of TextBox)("LimitsMaxTXT").Text = "10"
                            ui.Find(Of TextBox)("LimitsMINTXT").Text = "2"
                            UiThread.Fire(ui.Find(Of CheckBox)("SetLimitsCHBX"), "OnClick")
                        End Sub)
-                Dim number = Part(Of DisplayNumber)(ui)
-                ui.WaitFor(Function() number.ProcessMaxLine.Visible AndAlso number.NumericSlide.ProgressBarColor = Color.Red)
+                Dim n = Number(ui)
+                ui.WaitFor(Function() n.ProcessMaxLine.Visible AndAlso n.NumericSlide.ProgressBarColor = Color.Red)
                 b.SetKey("POWER", "0.005")
-                ui.WaitFor(Function() number.NumericSlide.ProgressBarColor = Color.DodgerBlue)
+                ui.WaitFor(Function() n.NumericSlide.ProgressBarColor = Color.DodgerBlue)
                           End Sub)
         End Using
     End Sub
@@ -251,7 +242,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D8_StatisticsSavedToFile()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ui.Run(Sub()
                            ui.Find(Of TextBox)("StatMinTXT").Text = "0"
                            ui.Find(Of TextBox)("StatSecTXT").Text = "1"
@@ -275,7 +266,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D9_DataLogOpenedInTheLogViewer()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("LogSecondsTXT"), "1"))
                 Dim save = ui.Find(Of Button)("SaveLogBTN")
                 ClickLater(ui, save)
@@ -312,13 +303,13 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D11_MoreAndFewerDecimals()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 Click(ui, ui.Find(Of Button)("MoreDecimalsBTN"))
-                WaitShown(ui, "12.50")
+                ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "12.50")
                 Click(ui, ui.Find(Of Button)("LessDecimalBTN"))
-                WaitShown(ui, "12.5")
+                ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "12.5")
                 Click(ui, ui.Find(Of Button)("LessDecimalBTN"))
-                WaitShown(ui, "13")
+                ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "13")
                           End Sub)
         End Using
     End Sub
@@ -326,12 +317,12 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D12_Averaging()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("AverageTXT"), "1"))
                 Dim label = ui.Run(Function() DirectCast(ui.Form, PcPlugForm).AverageLBL)
                 Assert.Equal("Average: 1 s", ui.Run(Function() label.Text))
                 b.SetKey("POWER", "0.02")
-                WaitShown(ui, "20.0")
+                WaitForReading(ui, 20)
                           End Sub)
         End Using
     End Sub
@@ -339,9 +330,9 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D13_MultiplyFactor()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("MulFactorTXT"), "2"))
-                WaitShown(ui, "25.0")
+                WaitForReading(ui, 25)
                 Assert.Equal("Scale Factor = 2", ui.Run(Function() DirectCast(ui.Form, PcPlugForm).MulFactorLBL.Text))
                           End Sub)
         End Using
@@ -350,15 +341,15 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D14_BeamAreaGivesPowerDensity()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ui.Run(Sub()
                            ui.Find(Of CheckBox)("BeamCircularCHBX").Checked = True
                            ui.Find(Of TextBox)("BeamCircDiamTXT").Text = "10"
                        End Sub)
                 Assert.Equal("0.7854", ui.Run(Function() ui.Find(Of TextBox)("BeamAreaTXT").Text))
                 ' 12.5 mW over 0.7854 cm2.
-                WaitShown(ui, "15.9")
-                Assert.Equal("mW" & vbCrLf & "/cm2", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
+                WaitForReading(ui, 15.9)
+                Assert.Equal("mW" & vbCrLf & "/cm2", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
                           End Sub)
         End Using
     End Sub
@@ -366,7 +357,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D15_EepromTableBehindThePassword()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ClickLater(ui, ui.Find(Of Button)("EEPROMBTN"))
                 Dim pw = DirectCast(Dialog(ui, "PASSWORD REQUIRED"), EEPROM_PW)
                 pw.Invoke(New Action(Sub()
@@ -399,7 +390,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D17_ScreenshotToBmp()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 ' The shot copies the window from the screen: it must lie on the screen (Xvfb's is 1280 wide).
                 ui.Run(Sub() ui.Form.Bounds = New Rectangle(0, 0, 1200, 700))
                 ClickLater(ui, ui.Run(Function() DirectCast(ui.Form, PcPlugForm).ScreenShotBTN))
@@ -417,7 +408,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D18_SettingsRestoredPerHeadSerial()
         Using b As New Bench
             Using ui = b.Open()
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 Click(ui, ui.Find(Of CheckBox)("TrendCHKBX"))
                 ui.Run(Sub() UiThread.TypeEnter(ui.Find(Of TextBox)("MulFactorTXT"), "2"))
             End Using
@@ -430,7 +421,7 @@ Public Class PcPlugFormTests
             b.SetKey("SERNU", "190999")
             Using ui = b.Open()
                 Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("NumberCHKBX").Checked), "other head: number")
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
             End Using
         End Using
     End Sub
@@ -438,7 +429,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub D19_UnpluggedBoardClosesTheWindow()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                WaitShown(ui, "12.5")
+                WaitForReading(ui, 12.5)
                 b.Plugged = False
                 b.Write()
                 ui.AnswerDialog(button:="OK", timeoutMs:=15000, title:="CRTICAL ERROR")
@@ -458,14 +449,14 @@ Public Class PcPlugFormTests
     <Fact> Public Sub RangeLeftOnTheBoardIsTakenOverOnTheNextOpen()
         Using b As New Bench
             WithWindow(b, Sub(ui)
-                              WaitShown(ui, "12.5")
+                              WaitForReading(ui, 12.5)
                               Click(ui, ui.Find(Of CheckBox)("Range100"))
-                              WaitShown(ui, "12.50")
+                              ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "12.50")
                           End Sub)
             ' The board still sends x10 readings: the window must read them as such.
             WithWindow(b, Sub(ui)
                               Assert.True(ui.Run(Function() ui.Find(Of CheckBox)("Range100").Checked))
-                              WaitShown(ui, "12.50")
+                              ui.WaitFor(Function() Number(ui).NumericValueLBL.Text = "12.50")
                           End Sub)
         End Using
     End Sub
@@ -473,12 +464,12 @@ Public Class PcPlugFormTests
     <Fact> Public Sub EnergyIsRefusedWhileThePowerIsAboveTheStartThreshold()
         Using b As New Bench("STHEJ=5")
             WithWindow(b, Sub(ui)
-                              WaitShown(ui, "12.5")
+                              WaitForReading(ui, 12.5)
                               ClickLater(ui, ui.Find(Of CheckBox)("EnergyCHBX"))
                               ui.AnswerDialog(button:="OK", title:="ERROR")
                               ui.WaitFor(Function() ui.Find(Of CheckBox)("PowerCHBX").Checked AndAlso Not ui.Find(Of CheckBox)("EnergyCHBX").Checked)
                               b.SetKey("POWER", "0.014")
-                              WaitShown(ui, "14.0")
+                              WaitForReading(ui, 14)
                           End Sub)
         End Using
     End Sub
@@ -486,7 +477,7 @@ Public Class PcPlugFormTests
     <Fact> Public Sub HeadWithoutThermistorOrWithoutTheSavedWavelength()
         Using b As New Bench("TERMI=0;NOML1=633")
             WithWindow(b, Sub(ui)
-                              WaitShown(ui, "12.5")
+                              WaitForReading(ui, 12.5)
                               Assert.Equal(0F, ui.Run(Function() DirectCast(ui.Form, PcPlugForm).TableLayoutPanel1.ColumnStyles(2).Width))
                               ' The saved wavelength (1064) is not in this head's list: shown in red.
                               Assert.Equal(Color.Red, ui.Run(Function() ui.Find(Of Control)("CustomPanel4").BackColor))

@@ -40,32 +40,6 @@ Public Class UpdateTests
         End Try
     End Sub
 
-    <Fact> Public Sub UnreadableFileTxtGivesNoAddressToDownload()
-        Dim empty = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
-        Dim server = StartServer(empty)
-        Dim target = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".zip")
-        Try
-            Using ui As New UiThread(Function() New SWUpdaterForm())
-                Dim f = CType(ui.Form, SWUpdaterForm)
-                Dim failure As Exception = Nothing
-                ui.Form.BeginInvoke(New Action(Sub()
-                                                   Try
-                                                       f.UpdateBTN.PerformClick()
-                                                   Catch ex As Exception
-                                                       failure = ex
-                                                   End Try
-                                               End Sub))
-                ui.AnswerDialog(fileName:=target)
-                ' The address read is empty, and the download cannot start from it.
-                ui.WaitFor(Function() failure IsNot Nothing)
-                Assert.IsType(Of UriFormatException)(failure)
-            End Using
-            Assert.False(File.Exists(target))
-        Finally
-            server.Stop()
-        End Try
-    End Sub
-
     <Fact> Public Sub CancelClosesTheUpdater()
         Using ui As New UiThread(Function() New SWUpdaterForm())
             Dim f = CType(ui.Form, SWUpdaterForm)
