@@ -9,10 +9,7 @@ Imports System.Drawing.Drawing2D
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Enum SeriesChartType
-        Point
         Line
-        Spline
-        StepLine
         FastLine
         Column
     End Enum
