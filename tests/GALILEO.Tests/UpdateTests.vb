@@ -82,6 +82,8 @@ Public Class UpdateTests
                 ui.Run(Sub() updater.CancelBTN.PerformClick())
                 ' Each closed updater lets a later check from the About box open a new one.
                 Dim info = OpenAbout(ui)
+                ' About shows the plain version, with no "+<commit hash>" that makes the text wrap and hide the number.
+                Assert.Matches("^GALILEO  version \d+(\.\d+)+$", ui.Run(Function() info.Label1.Text))
                 For check = 2 To 3
                     ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
                     ui.WaitFor(Function() Application.OpenForms.OfType(Of SWUpdaterForm)().Any(Function(f) f.Visible), 20000)
