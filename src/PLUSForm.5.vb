@@ -262,7 +262,7 @@ Partial Public Class PLUSForm
             MeasureUnit = MeasureUnit + "/cm2"
             Exit Sub
         Else
-            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 5)
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
         End If
     End Sub
 

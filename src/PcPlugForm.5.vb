@@ -1046,8 +1046,8 @@ Partial Public Class PcPlugForm
     End Sub
 
     ''' <summary>
-    ''' True appends the density suffix, and False cuts the last five characters off MeasureUnit.
-    ''' Each False call must follow a True call, and a MeasureUnit shorter than five characters
+    ''' True appends the density suffix, and False cuts the four characters of "/cm2" off MeasureUnit.
+    ''' Each False call must follow a True call, and a MeasureUnit shorter than four characters
     ''' makes Remove throw.
     ''' </summary>
     Public Sub AreaDensity(ByVal Activate As Boolean)
@@ -1055,7 +1055,7 @@ Partial Public Class PcPlugForm
         If Activate = True Then
             MeasureUnit = MeasureUnit + "/cm2"
         Else
-            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 5)
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
 
         End If
     End Sub
