@@ -370,7 +370,7 @@ Partial Public Class PLUSForm
     ' --> ScreenShot Button Click
     Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
         'get the actual position on the screen
-        Dim Rect As Rectangle = Me.Bounds
+        Dim Rect As Rectangle = Me.Parent.RectangleToScreen(Me.Bounds)
         ' creating a new bitmap with actual width and height
         Dim Screen_Image As New Bitmap(Rect.Width, Rect.Height)
         ' Creating a New Graphic Surface
