@@ -359,6 +359,10 @@ Public Class PcPlugFormTests
                 ' 12.5 mW over 0.7854 cm2.
                 WaitShown(ui, "15.9")
                 Assert.Equal("mW" & vbCrLf & "/cm2", ui.Run(Function() Part(Of DisplayNumber)(ui).MeasureUnitLBL.Text))
+                ' Unticked, the reading is in mW again and the window stays.
+                Click(ui, ui.Find(Of CheckBox)("BeamCircularCHBX"))
+                WaitForReading(ui, 12.5)
+                Assert.Equal("mW", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
                           End Sub)
         End Using
     End Sub
