@@ -635,7 +635,6 @@ Partial Public Class PLUSForm
     Public Sub SetPowerMode()
 
         MeasureMode = 1
-        Dim pw As String = SendSerialCommand("*EPOWER:")
 
         'change graph label
         TrendGraph.Y_Title = "Power"
@@ -680,7 +679,6 @@ Partial Public Class PLUSForm
     Public Sub SetFitMode()
 
         MeasureMode = 3
-        Dim pw As String = SendSerialCommand("*EPOWER:")
 
         EnergyFitChart.Y_Title = "Power"
         MeasureUnit = "W"
@@ -829,7 +827,6 @@ Partial Public Class PLUSForm
             ZeroingFormhidden = False
             Application.DoEvents()
 
-            Dim en As String = SendSerialCommand("*ENERGY:")
             Dim fd As String = SendSerialCommand("*ZERO:")
 
             System.Threading.Thread.Sleep(3500)

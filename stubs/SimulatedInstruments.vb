@@ -8,6 +8,11 @@
 ' FT_GetNumberOfDevices), so adding or removing a line plugs or unplugs an instrument, and changing a
 ' value changes what the instrument measures.
 '
+' The PLUS ("USB <-> Serial") program never tells the instrument its mode: it sends *EPOWER: on FIT
+' and on closing, *ZERO: for a zero and to arm energy shots, *OUTPM:, *STATUS:, *TEMP:, *SETLAM n: and
+' *LAMBDA:. Its mode (power or energy) is set on the meter's own front panel, here the MODE key of its
+' line in the devices file.
+'
 ' Everything here is shared by all threads of the program and guarded by one lock (Gate).
 
 Imports System.Globalization
@@ -727,7 +732,9 @@ Namespace GALILEO
                 If device.Description = "Calorimetro" Then
                     value = power
                 Else
-                    If board.Mode = "ENERGY" Then
+                    ' The PLUS's mode is the MODE key (its front panel), not a command.
+                    Dim mode As String = If(device.Description = "USB <-> Serial", Text(device, "MODE").ToUpperInvariant(), board.Mode)
+                    If mode = "ENERGY" Then
                         ' The result of the last finished shot; nothing before the first one.
                         Dim shots As Long
                         ShotPhase(device, board, shots)

@@ -1,29 +1,16 @@
 Imports System.Threading
 Imports System.Windows.Forms.DataVisualization.Charting
 
-''' <summary>The PLUS ("USB &lt;-&gt; Serial") window against the simulated PLUS, opened as Miniature
-''' opens it: the board opened by description at 9600 baud, the window handed HeadSerial and
-''' CommunicationHandle. Jobs D1-D4, D6-D9, D11-D15, D17-D19 (JOBS.md).</summary>
+''' <summary>The PLUS ("USB &lt;-&gt; Serial") window against the simulated PLUS, opened as the program
+''' opens it: MainWindow (the /mdi start) finds the board and its Miniature opens the window as an
+''' MDI child, maximized as the only sensor. Jobs D1-D4, D6-D9, D11-D15, D17-D19 (JOBS.md).</summary>
 Public Class PLUSFormTests
-    Implements IDisposable
+    Inherits DevicesFolder
 
     Private Const PlusLine As String = "USB <-> Serial;PLS00042;HEADN=W200;SERNU=180042;KEFUN=3;TERMI=1;VISCA=0;WSENS=0.1;JSENS=0.2;FSSCH=200;FSSCJ=50;PNOMW=200;PMSEW=20;ENOMJ=50;EMSEJ=5;STHEJ=250;STHFW=5;HOFTE=2;HOFTF=2;WTFIT=1;MTFIT=2;FSADJ=1;LAMBDA=04;POWER=45;ENERGY=12;TEMP=28.0"
-    Private ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "plus-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly DevicesFile As String = IO.Path.Combine(Folder, "devices.txt")
-    Private Disconnected As Integer
 
     Public Sub New()
-        IO.Directory.CreateDirectory(Folder)
-        Environment.SetEnvironmentVariable("GALILEO_DEVICES", DevicesFile)
-        Environment.SetEnvironmentVariable("GALILEO_SETTINGS", IO.Path.Combine(Folder, "settings"))
         Plug()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            IO.Directory.Delete(Folder, True)
-        Catch ex As IO.IOException
-        End Try
     End Sub
 
     ''' <summary>Writes the devices file with the PLUS line, its keys changed or added as given
@@ -39,76 +26,46 @@ Public Class PLUSFormTests
                 line = If(found.Success, line.Replace(found.Value, ";" & kv), line & ";" & kv)
             Next
         End If
-        IO.File.WriteAllText(DevicesFile, line & vbLf)
+        IO.File.WriteAllText(Devices, line & vbLf)
     End Sub
 
-    ''' <summary>One exchange as Miniature makes it: write, 50 ms, read what is queued.</summary>
-    Private Shared Function Ask(handle As Integer, command As String) As String
-        Dim written, queued, read As Integer
-        FT_Write_String(handle, command, command.Length, written)
-        Thread.Sleep(50)
-        FT_GetQueueStatus(handle, queued)
-        Dim reply = Space(queued)
-        FT_Read_String(handle, reply, queued, read)
-        Return reply
-    End Function
-
-    ''' <summary>Opens the board as Miniature.OpenCommunicationPlusUSB does and the window as
-    ''' Miniature.LaunchPLUSForm does (a top-level window here, not an MDI child); returns once Run
-    ''' has run.</summary>
+    ''' <summary>Starts MainWindow as the /mdi start does, on the first UI thread as the program's
+    ''' start form; its scan makes the Miniature, which opens the window. Returns once Run has run.</summary>
     Private Function OpenPlus() As UiThread
-        ' MainWindow's scan comes first (it makes the Miniature); the stand-in takes a devices
-        ' file once it is 100 ms old.
+        ' The stand-in takes a devices file once it is 100 ms old.
         Thread.Sleep(150)
-        Dim count As Integer
-        FT_GetNumberOfDevices(count, vbNullChar, &H80000000)
-        Dim handle As Integer
-        Assert.Equal(0, FT_OpenByDescription("USB <-> Serial", 2, handle))
-        FT_SetBaudRate(handle, 9600)
-        FT_SetDataCharacteristics(handle, 8, 0, 0)
-        FT_SetFlowControl(handle, 0, 0, 0)
-        FT_SetTimeouts(handle, 500, 100)
-        FT_Purge(handle, 1 Or 2)
-        Assert.Equal("1", Convert.ToString(CInt(Ask(handle, "*STATUS:").Substring(0, 3)), 2).PadLeft(8, "0"c)(5))
-        Dim model = Ask(handle, "*HEADN:").Substring(0, 8)
-        Dim serial = Ask(handle, "*SERNU:").Substring(0, 6)
-        Dim ui As New UiThread(Function()
-                                   Dim f As New PLUSForm
-                                   AddHandler f.Device_Disconnected, Sub() Disconnected += 1
-                                   f.Text = "model: " + model + "   s/n:" + serial
-                                   f.HeadSerial = serial
-                                   f.CommunicationHandle = handle
-                                   Return f
-                               End Function)
+        Dim ui As New UiThread(Function() Global.GALILEO.My.MyProject.Forms.MainWindow, onFirstThread:=True)
         ' Run ends by showing the scale factor.
-        ui.WaitFor(Function() Plus(ui).MulFactorLBL.Text.StartsWith("Scale Factor ="), 20000)
+        ui.WaitFor(Function() CType(ui.Form, MainWindow).MdiChildren.OfType(Of PLUSForm)().Any(Function(f) f.MulFactorLBL.Text.StartsWith("Scale Factor =")), 60000)
         Return ui
     End Function
 
+    ''' <summary>The shell's PLUS window.</summary>
     Private Shared Function Plus(ui As UiThread) As PLUSForm
-        Return CType(ui.Form, PLUSForm)
+        Return ui.Run(Function() CType(ui.Form, MainWindow).MdiChildren.OfType(Of PLUSForm)().Single())
     End Function
 
     ''' <summary>A private part of the window (its display controls are private fields).</summary>
     Private Shared Function Part(Of T)(ui As UiThread, name As String) As T
-        Return CType(GetType(PLUSForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ui.Form), T)
+        Return CType(GetType(PLUSForm).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Plus(ui)), T)
     End Function
 
-    ''' <summary>Closes the window as its close box does and waits until it is gone. (UiThread's own
-    ''' close also ends the thread in the same step, which under Mono can hang.)</summary>
+    Private Shared Function Shown(ui As UiThread) As String
+        Return ui.Run(Function() Number(ui).NumericValueLBL.Text)
+    End Function
+
+    ''' <summary>Closes the window as its close box does and waits until it is gone; Using then
+    ''' closes the shell.</summary>
     Private Shared Sub CloseWindow(ui As UiThread)
+        Dim f = Plus(ui)
         ' First the acquisition tick is stopped, twice, since a running energy or FIT tick (up to
         ' 2 s) restarts it; a close from inside a tick leaves it restarted on the closed window.
         For i = 1 To 2
-            ui.Run(Sub() Plus(ui).TimerAcquisition.Enabled = False)
-            Thread.Sleep(If(Plus(ui).MeasureMode = 1, 300, 2200))
+            ui.Run(Sub() f.TimerAcquisition.Enabled = False)
+            Thread.Sleep(If(f.MeasureMode = 1, 300, 2200))
         Next
-        ui.Form.BeginInvoke(New Action(Sub() ui.Form.Close()))
-        Dim sw = Stopwatch.StartNew()
-        Do Until ui.Form.IsDisposed OrElse sw.ElapsedMilliseconds > 10000
-            Thread.Sleep(20)
-        Loop
-        Assert.True(ui.Form.IsDisposed)
+        ui.Form.BeginInvoke(New Action(Sub() f.Close()))
+        ui.WaitFor(Function() f.IsDisposed)
     End Sub
 
     ''' <summary>Saves to a new file: the Save click opens the dialog's own "create the file?" question.</summary>
@@ -118,24 +75,20 @@ Public Class PLUSFormTests
         ui.AnswerDialog(button:="OK")
     End Sub
 
-    Private Shared Function Shown(ui As UiThread) As String
-        Return ui.Run(Function() Part(Of DisplayNumber)(ui, "Number").NumericValueLBL.Text)
-    End Function
-
     <Fact> Public Sub D1_MeasuresLive_NumberTrendNeedleUnitTemperature()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
-            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            WaitForReading(ui, 45)
+            Dim number = WindowHelpers.Number(ui)
             Assert.True(ui.Run(Function() number.Visible AndAlso number.MeasureUnitLBL.Text = "W"))
             Assert.Equal("YAG", ui.Run(Function() Plus(ui).LambdaLBL.Text))
             ui.WaitFor(Function() Part(Of Thermometer2)(ui, "Thermo2").Value = 28.0)
             ' Trend graph: points come in.
-            ui.Run(Sub() UiThread.Fire(Plus(ui).TrendCHKBX, "OnClick"))
+            Click(ui, Plus(ui).TrendCHKBX)
             Dim trend = Part(Of Graph)(ui, "TrendGraph")
             ui.WaitFor(Function() trend.Visible AndAlso trend.Chart1.Series("SerieDati").Points.Count > 2)
             Assert.Equal(45.0, ui.Run(Function() trend.Chart1.Series("SerieDati").Points.Last().YValues(0)))
             ' Needle.
-            ui.Run(Sub() UiThread.Fire(Plus(ui).NeedleCHKBX, "OnClick"))
+            Click(ui, Plus(ui).NeedleCHKBX)
             Dim needle = Part(Of NeedleGraph)(ui, "NeedleGraph1")
             ui.WaitFor(Function() needle.Visible AndAlso Not trend.Visible)
             CloseWindow(ui)
@@ -144,17 +97,21 @@ Public Class PLUSFormTests
 
     <Fact> Public Sub D2_EnergyShotIsMeasuredAndLatchedWithRedLed_PowerComesBack()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
-            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            WaitForReading(ui, 45)
+            Dim number = WindowHelpers.Number(ui)
             ' KEFUN 3: power and energy offered, no FIT.
             Assert.True(ui.Run(Function() Plus(ui).EnergyCHBX.Visible AndAlso Not Plus(ui).FitCHBX.Visible))
-            ui.Run(Sub() UiThread.Fire(Plus(ui).EnergyCHBX, "OnClick"))
+            ' The program never tells the PLUS its mode: the user sets the meter to energy on its
+            ' front panel (its MODE key), then the window.
+            Plug("MODE=ENERGY")
+            Click(ui, Plus(ui).EnergyCHBX)
             Assert.Equal("J", ui.Run(Function() number.MeasureUnitLBL.Text))
             ' The instrument runs the shot: the result (ENERGY=12 J) is shown once it is over.
             ui.WaitFor(Function() Shown(ui) = "12" AndAlso number.EnergyLed1.LedColor = Color.Red, 15000)
             Dim chart = Part(Of EnergyFitGraph)(ui, "EnergyFitChart")
             Assert.Equal(12.0, ui.Run(Function() chart.Chart1.Series.Cast(Of Series).First(Function(x) x.Points.Count > 0).Points.Last().YValues(0)))
-            ui.Run(Sub() UiThread.Fire(Plus(ui).PowerCHBX, "OnClick"))
+            Plug()
+            Click(ui, Plus(ui).PowerCHBX)
             ui.WaitFor(Function() Shown(ui) = "45" AndAlso number.MeasureUnitLBL.Text = "W")
             CloseWindow(ui)
         End Using
@@ -164,7 +121,7 @@ Public Class PLUSFormTests
         Plug("KEFUN=4")
         Using ui = OpenPlus()
             Assert.True(ui.Run(Function() Plus(ui).FitCHBX.Checked AndAlso Plus(ui).EnergyCHBX.Visible AndAlso Not Plus(ui).PowerCHBX.Visible))
-            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            Dim number = WindowHelpers.Number(ui)
             ui.WaitFor(Function() Shown(ui) = "45" AndAlso number.EnergyLed1.LedColor = Color.Red, 15000)
             Assert.Equal("W", ui.Run(Function() number.MeasureUnitLBL.Text))
             CloseWindow(ui)
@@ -181,21 +138,13 @@ Public Class PLUSFormTests
 
     <Fact> Public Sub D4_ZeroAdcShowsTheNoticeThenDoneAndClearsTheOffset()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
-            Dim notice = False, done = False
-            Dim zf As ZeroingForm = Nothing
-            ui.Run(Sub()
-                       Plus(ui).OffSetCHKBX.Checked = True
-                       zf = GALILEO.My.MyProject.Forms.ZeroingForm
-                       AddHandler zf.Shown, Sub() notice = zf.Label1.Visible
-                       AddHandler zf.Label2.VisibleChanged, Sub() done = done OrElse zf.Label2.Visible
-                   End Sub)
-            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).ZeroADCBTN.PerformClick()))
+            WaitForReading(ui, 45)
+            ui.Run(Sub() Plus(ui).OffSetCHKBX.Checked = True)
+            ClickLater(ui, Plus(ui).ZeroADCBTN)
             Assert.Equal("WARNING: Do you really want to reset ADC?", ui.AnswerDialog(button:="OK"))
-            ui.WaitFor(Function() zf.IsDisposed)
-            Assert.True(notice AndAlso done)
+            WatchZeroing(ui)
             Assert.False(ui.Run(Function() Plus(ui).OffSetCHKBX.Checked))
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             CloseWindow(ui)
         End Using
     End Sub
@@ -215,20 +164,20 @@ Public Class PLUSFormTests
 
     <Fact> Public Sub D6_OffsetFromTheCurrentReading()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             ui.Run(Sub() Plus(ui).OffSetCHKBX.Checked = True)
-            Assert.True(ui.Run(Function() Part(Of DisplayNumber)(ui, "Number").OffsetLBL.Visible))
-            ui.WaitFor(Function() Shown(ui) = "0")
+            Assert.True(ui.Run(Function() WindowHelpers.Number(ui).OffsetLBL.Visible))
+            WaitForReading(ui, 0)
             Plug("POWER=50")
-            ui.WaitFor(Function() Shown(ui) = "5")
+            WaitForReading(ui, 5)
             CloseWindow(ui)
         End Using
     End Sub
 
     <Fact> Public Sub D7_ProcessLimitsMarkersAndAlarmColour()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
-            Dim number = Part(Of DisplayNumber)(ui, "Number")
+            WaitForReading(ui, 45)
+            Dim number = WindowHelpers.Number(ui)
             ui.Run(Sub()
                        Plus(ui).LimitsMaxTXT.Text = "40"
                        Plus(ui).LimitsMINTXT.Text = "10"
@@ -255,7 +204,7 @@ Public Class PLUSFormTests
             ui.WaitFor(Function() stat.MaxLBL.Text = "45" AndAlso stat.MinLBL.Text = "45" AndAlso Val(stat.SamplesLBL.Text) > 1)
             ui.Run(Sub() Plus(ui).ResetStatBTN.PerformClick())
             Assert.Equal("-----", ui.Run(Function() stat.MaxLBL.Text))
-            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).StatSaveBTN.PerformClick()))
+            ClickLater(ui, Plus(ui).StatSaveBTN)
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() Plus(ui).StatSaveBTN.Text = "STOP")
             Thread.Sleep(4500)
@@ -270,12 +219,12 @@ Public Class PLUSFormTests
     <Fact> Public Sub D9_LogToFileThenViewIt()
         Dim file = IO.Path.Combine(Folder, "log.txt")
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             ui.Run(Sub()
                        Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).StatLogTab
                        UiThread.TypeEnter(Plus(ui).LogSecondsTXT, "0.5")
                    End Sub)
-            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).SaveLogBTN.PerformClick()))
+            ClickLater(ui, Plus(ui).SaveLogBTN)
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() Plus(ui).SaveLogBTN.Text = "STOP" AndAlso Plus(ui).LogSavingLBL.Visible)
             Thread.Sleep(2000)
@@ -285,17 +234,17 @@ Public Class PLUSFormTests
             Assert.Equal("W200" & vbTab & "180042" & vbTab & "YAG", lines(1).Trim())
             Assert.True(lines.Count(Function(l) l.Split(ControlChars.Tab).Length > 2 AndAlso l.Split(ControlChars.Tab)(2) = "45") >= 2)
             ' View it.
-            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).LoadLoggedDataBTN.PerformClick()))
+            ClickLater(ui, Plus(ui).LoadLoggedDataBTN)
             ui.AnswerDialog(fileName:=file)
-            ui.WaitFor(Function() Application.OpenForms.OfType(Of LoadDataLogForm)().Any(Function(f) f.Visible))
-            ui.Run(Sub() Application.OpenForms.OfType(Of LoadDataLogForm)().First().Close())
+            Dim viewer = OpenForm(Of LoadDataLogForm)(ui)
+            ui.Run(Sub() viewer.Close())
             CloseWindow(ui)
         End Using
     End Sub
 
     <Fact> Public Sub D11_MoreAndFewerDecimals()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             ui.Run(Sub()
                        Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).AdvancedTab
                        Plus(ui).MoreDecimalsBTN.PerformClick()
@@ -311,37 +260,39 @@ Public Class PLUSFormTests
 
     <Fact> Public Sub D12_AveragingOverATime()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             ui.Run(Sub() UiThread.TypeEnter(Plus(ui).AverageTXT, "1"))
             Assert.True(ui.Run(Function() Plus(ui).AverageLBL.Visible AndAlso Plus(ui).AverageLBL.Text = "Average: 1 s"))
             Plug("POWER=55")
             ' Averages of 45 and 55 first, then 55.
-            ui.WaitFor(Function() Shown(ui) = "55")
+            WaitForReading(ui, 55)
             CloseWindow(ui)
         End Using
     End Sub
 
     <Fact> Public Sub D13_MultiplyFactor()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             ui.Run(Sub() UiThread.TypeEnter(Plus(ui).MulFactorTXT, "2"))
-            ui.WaitFor(Function() Shown(ui) = "90")
+            WaitForReading(ui, 90)
             Assert.Equal("Scale Factor = 2", ui.Run(Function() Plus(ui).MulFactorLBL.Text))
             CloseWindow(ui)
         End Using
     End Sub
 
-    <Fact> Public Sub D14_BeamAreaGivesWattsPerSquareCentimetre()
+    <Fact> Public Sub D14_BeamAreaOnGivesWattsPerSquareCentimetre_OffGivesWattsAgain()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
-            ui.Run(Sub()
-                       Plus(ui).BeamCircularCHBX.Checked = True
-                       Plus(ui).BeamCircDiamTXT.Text = "20"
-                   End Sub)
+            WaitForReading(ui, 45)
+            Dim unit = Function() ui.Run(Function() WindowHelpers.Number(ui).MeasureUnitLBL.Text.Replace(vbCrLf, ""))
+            Click(ui, Plus(ui).BeamCircularCHBX)
+            ui.Run(Sub() Plus(ui).BeamCircDiamTXT.Text = "20")
             Assert.Equal("3.1416", ui.Run(Function() Plus(ui).BeamAreaTXT.Text))
             ' 45 W over pi cm2.
-            ui.WaitFor(Function() Shown(ui) = "14")
-            Assert.Equal("W/cm2", ui.Run(Function() Part(Of DisplayNumber)(ui, "Number").MeasureUnitLBL.Text.Replace(vbCrLf, "")))
+            WaitForReading(ui, 14)
+            Assert.Equal("W/cm2", unit())
+            Click(ui, Plus(ui).BeamCircularCHBX)
+            WaitForReading(ui, 45)
+            Assert.Equal("W", unit())
             CloseWindow(ui)
         End Using
     End Sub
@@ -349,10 +300,9 @@ Public Class PLUSFormTests
     <Fact> Public Sub D15_EepromTableBehindThePassword()
         Using ui = OpenPlus()
             ui.Run(Sub() Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).ExtrasTab)
-            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).EEPROMBTN.PerformClick()))
-            ui.WaitFor(Function() GALILEO.My.MyProject.Forms.EEPROM_PW.Visible)
+            ClickLater(ui, Plus(ui).EEPROMBTN)
+            Dim pw = OpenForm(Of EEPROM_PW)(ui)
             ui.Run(Sub()
-                       Dim pw = GALILEO.My.MyProject.Forms.EEPROM_PW
                        pw.PW_TXTBOX.Text = "1978"
                        pw.OK_BTN.PerformClick()
                    End Sub)
@@ -367,16 +317,46 @@ Public Class PLUSFormTests
         End Using
     End Sub
 
-    <Fact> Public Sub D17_ScreenshotToBmp()
-        Dim file = IO.Path.Combine(Folder, "shot.bmp")
+    ''' <summary>Get Screen saves a picture of the window as it stands on the screen: its client
+    ''' area, as the screen showed it just before the click, sits inside the picture below the
+    ''' title bar.</summary>
+    Private Sub AssertScreenshotHoldsTheWindow(ui As UiThread, file As String)
+        Dim f = Plus(ui)
+        Dim client = ui.Run(Function()
+                                Dim r = f.RectangleToScreen(f.ClientRectangle)
+                                Dim b As New Bitmap(r.Width, r.Height)
+                                Using g = Graphics.FromImage(b)
+                                    g.CopyFromScreen(r.Location, Point.Empty, r.Size)
+                                End Using
+                                Return b
+                            End Function)
+        Dim border = ui.Run(Function() (f.Width - f.ClientSize.Width) \ 2)
+        Dim top = ui.Run(Function() f.Height - f.ClientSize.Height - border)
+        ClickLater(ui, f.ScreenShotBTN)
+        SaveAsNewFile(ui, file)
+        ui.WaitFor(Function() IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0)
+        Thread.Sleep(500)
+        Using shot As New Bitmap(file)
+            Assert.Equal(ui.Run(Function() f.Size), shot.Size)
+            Dim same = 0, all = 0
+            For x = 0 To client.Width - 1 Step 10
+                For y = 0 To client.Height - 1 Step 10
+                    all += 1
+                    If shot.GetPixel(x + border, y + top).ToArgb() = client.GetPixel(x, y).ToArgb() Then same += 1
+                Next
+            Next
+            Assert.True(same > all * 0.9, same & " of " & all & " pixels as on the screen")
+        End Using
+    End Sub
+
+    <Fact> Public Sub D17_ScreenshotHoldsTheWindow_MaximizedAndCascaded()
         Using ui = OpenPlus()
             ui.Run(Sub() Plus(ui).MainTabCTRL.SelectedTab = Plus(ui).StatLogTab)
-            ui.Form.BeginInvoke(New Action(Sub() Plus(ui).ScreenShotBTN.PerformClick()))
-            SaveAsNewFile(ui, file)
-            ui.WaitFor(Function() IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0)
-            Using bmp As New Bitmap(file)
-                Assert.Equal(ui.Run(Function() ui.Form.Width), bmp.Width)
-            End Using
+            Assert.Equal(FormWindowState.Maximized, ui.Run(Function() Plus(ui).WindowState))
+            AssertScreenshotHoldsTheWindow(ui, IO.Path.Combine(Folder, "maximized.bmp"))
+            ' Restored, the one window stands where Cascade puts it, at the top left of the shell.
+            ui.Run(Sub() Plus(ui).WindowState = FormWindowState.Normal)
+            AssertScreenshotHoldsTheWindow(ui, IO.Path.Combine(Folder, "cascaded.bmp"))
             CloseWindow(ui)
         End Using
     End Sub
@@ -400,9 +380,10 @@ Public Class PLUSFormTests
 
     <Fact> Public Sub D19_BoardUnpluggedClosesTheWindowAndTellsMiniature()
         Using ui = OpenPlus()
-            ui.WaitFor(Function() Shown(ui) = "45")
+            WaitForReading(ui, 45)
             Plug(Nothing)
-            ui.WaitFor(Function() Disconnected > 0 AndAlso Not ui.Form.Visible)
+            ' The window closes and its Miniature leaves the shell.
+            ui.WaitFor(Function() CType(ui.Form, MainWindow).MdiChildren.Length = 0 AndAlso CType(ui.Form, MainWindow).TableMiniatures.Controls.Count = 0, 15000)
         End Using
     End Sub
 
