@@ -263,6 +263,7 @@ MinFontSize As Integer, SmallestOnFail As Boolean) As Font
         ContainerSize = New SizeF(CSng(Math.Round(ContainerSize.Width * 0.95, 0)), _
         CSng(Math.Round(ContainerSize.Height * 0.95, 0)))
 
+        MaxFontSize = Math.Min(MaxFontSize, CInt(ContainerSize.Height) - 1) 'sizes at or above the height fail the test below
         'Loop through all sizes, starting at max, ending at min...
         For x = MaxFontSize To MinFontSize Step -1
             Dim TestFont As Font = New Font(OriginalFont.Name, x, OriginalFont.Style)
@@ -276,6 +277,7 @@ MinFontSize As Integer, SmallestOnFail As Boolean) As Font
             If letterfit = GraphicString.Length And TestFont.Size < ContainerSize.Height Then
                 Return TestFont
             End If
+            TestFont.Dispose()
         Next  'Loop down to next smaller size...
 
         'Means we didn't find a font to fit - default to smallest...
