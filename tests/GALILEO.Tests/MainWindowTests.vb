@@ -60,8 +60,7 @@ Public Class MainWindowTests
 
         Public Sub Dispose() Implements IDisposable.Dispose
             ' Everything is unplugged first and the windows' "communication lost" boxes are answered,
-            ' so the windows close: under Mono their ticks keep the hot plug's DoEvents from
-            ' returning to the poller, which FormClosing joins.
+            ' so the windows close before the shell does.
             Plug()
             Dim sw = Stopwatch.StartNew()
             Do While Ui.Run(Function() CType(Ui.Form, MainWindow).MdiChildren.Length) > 0 AndAlso sw.ElapsedMilliseconds < 60000
@@ -163,8 +162,8 @@ Public Class MainWindowTests
 End Class
 
 ''' <summary>M2 for the Miniature's other launchers (Plus2 with older firmware, PC-Link, PCPlug_V2), in
-''' a MainWindow of their own: under Mono the one UI thread that runs all of a shell's windows gets
-''' slow with more than a few.</summary>
+''' a MainWindow of their own: a shell opens its windows one after the other on its one UI thread, so
+''' two shorter starts.</summary>
 Public Class MainWindowOtherFamiliesTests
     Implements IClassFixture(Of MainWindowOtherFamiliesTests.OtherShell)
 
