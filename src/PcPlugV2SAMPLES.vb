@@ -618,6 +618,14 @@ errormanagment_label:
             Return SelectedGain
         End Get
     End Property
+    ''' <summary>
+    ''' The accelerated power reading, from its natural value (the latest average) and the value
+    ''' CalcAlgoLEO accelerates with KDERP and HRAPP; called once a frame once the averages are
+    ''' filled. The PC-Plug V2 keeps the latter.
+    ''' </summary>
+    Protected Overridable Function Accelerate(ByVal natural As Double, ByVal accelerated As Double) As Double
+        Return accelerated
+    End Function
     Public Sub ResetAvg()
         AvgPointsList.Clear()
 
@@ -946,6 +954,7 @@ errormanagment_label:
                 ' weight, so a rising input reads higher than the lagging average. On a steady
                 ' signal the difference is 0 and only derivate(63) remains.
                 derivate_temp = derivate(63) + ((derivate(63) - derivate(0)) * _kderp * derivate_brab)
+                derivate_temp = Accelerate(derivate(63), derivate_temp)
                 derivative_act = derivate(63)
                 If _acceleration = True Then
                     CurTemp = derivate_temp

@@ -4,6 +4,11 @@
 ''' sends it in byte 7 of each frame ('0' x1, '1' x10, '2' x100), read back as AutoGain. The three
 ''' status digits carry the Plus2 status bits 0-7: 0 head present, 3 cool, 6 overload, 7 overflow
 ''' at the gain in use. A cleared head bit ends the stream with HeadDisconnected.
+''' Plus2FORM sets the head's Algo3 filters, times T1-T3 and constants KDER1-KDER3, and not KDERP,
+''' HRAPP, KDERE, HOFTE or KEFUN: the accelerated power response adds, for each filter n, KDERn
+''' times the change of the natural reading over the last Tn seconds (Accelerate); a result of an
+''' energy shot is held 2 s before the next shot is looked for; a PD head's stream is converted as
+''' the other heads' (count x 4).
 ''' </summary>
 Public Class Plus2SAMPLES
     Inherits PcPlugV2SAMPLES
@@ -23,9 +28,13 @@ Public Class Plus2SAMPLES
     Private _kder1 As Double = 0
     Private _kder2 As Double = 0
     Private _kder3 As Double = 0
+    ' Natural power readings of the last frames (64 a second), oldest first.
+    Private ReadOnly _natural As New List(Of Double)
 
     Sub New(ByVal com_handle As Integer)
         MyBase.New(com_handle)
+        ' The base sampler holds each energy shot for EnergyInibitTime, which Plus2FORM never sets.
+        EnergyInibitTime = 2
     End Sub
 
     ''' <summary>ADC overflow at the gain in use, as the board reports it in the frame's status.</summary>
@@ -38,7 +47,7 @@ Public Class Plus2SAMPLES
         End Set
     End Property
 
-    '''<summary>Algo3 filter settings of the head.</summary>
+    '''<summary>Algo3 filter settings of the head: times T1-T3 in s, constants KDER1-KDER3.</summary>
     Public WriteOnly Property T1() As Double
         Set(ByVal value As Double)
             _t1 = value
@@ -82,6 +91,25 @@ Public Class Plus2SAMPLES
             Return SelectedGain
         End Get
     End Property
+
+    ''' <summary>
+    ''' Algo3: to the value the base accelerated (with KDERP, which Plus2FORM leaves at 0) each
+    ''' filter n adds KDERn times the change of the natural reading over the last Tn seconds; with
+    ''' T1 = 1 and KDER1 = 0.1, a tenth of what the reading rose in the last second. The older Plus2
+    ''' window sets no filters, so its sampler keeps the base's acceleration.
+    ''' </summary>
+    Protected Overrides Function Accelerate(ByVal natural As Double, ByVal accelerated As Double) As Double
+        Dim times() As Double = {_t1, _t2, _t3}
+        Dim constants() As Double = {_kder1, _kder2, _kder3}
+        _natural.Add(natural)
+        Dim keep As Integer = CInt(Math.Max(0, times.Max()) * 64) + 1
+        If _natural.Count > keep Then _natural.RemoveRange(0, _natural.Count - keep)
+        For n As Integer = 0 To 2
+            Dim back As Integer = Math.Min(CInt(Math.Max(0, times(n)) * 64), _natural.Count - 1)
+            accelerated += constants(n) * (natural - _natural(_natural.Count - 1 - back))
+        Next
+        Return accelerated
+    End Function
 
     ''' <summary>Reads the gain in use (byte 7) and the status digits (bytes 12-14) of the frame.</summary>
     Protected Overrides Sub ManageFrame(ByVal Frame As Byte())

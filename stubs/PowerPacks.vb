@@ -5,7 +5,7 @@
 
 Namespace Microsoft.VisualBasic.PowerPacks
 
-    ''' <summary>A control that holds shapes and draws them. Fills its parent unless docked/anchored otherwise.</summary>
+    ''' <summary>A control that holds shapes and draws them, behind the controls beside it. Fills its parent unless docked/anchored otherwise.</summary>
     Public Class ShapeContainer
         Inherits Control
 
@@ -51,11 +51,19 @@ Namespace Microsoft.VisualBasic.PowerPacks
             MyBase.OnSizeChanged(e)
         End Sub
 
-        ' The background shows the parent, so repaint when the parent's colour changes.
+        ' The background shows the parent, so repaint when the parent's colour changes. The shapes
+        ' lie under the controls beside them: the container goes to the back of its parent's
+        ' controls whenever one is added, so it neither hides them nor takes their mouse.
         Protected Overrides Sub OnParentChanged(e As EventArgs)
-            If _watchedParent IsNot Nothing Then RemoveHandler _watchedParent.BackColorChanged, AddressOf ParentBackColorChanged
+            If _watchedParent IsNot Nothing Then
+                RemoveHandler _watchedParent.BackColorChanged, AddressOf ParentBackColorChanged
+                RemoveHandler _watchedParent.ControlAdded, AddressOf ParentControlAdded
+            End If
             _watchedParent = Parent
-            If _watchedParent IsNot Nothing Then AddHandler _watchedParent.BackColorChanged, AddressOf ParentBackColorChanged
+            If _watchedParent IsNot Nothing Then
+                AddHandler _watchedParent.BackColorChanged, AddressOf ParentBackColorChanged
+                AddHandler _watchedParent.ControlAdded, AddressOf ParentControlAdded
+            End If
             MyBase.OnParentChanged(e)
         End Sub
 
@@ -63,9 +71,14 @@ Namespace Microsoft.VisualBasic.PowerPacks
             Invalidate()
         End Sub
 
+        Private Sub ParentControlAdded(sender As Object, e As ControlEventArgs)
+            SendToBack()
+        End Sub
+
         Protected Overrides Sub Dispose(disposing As Boolean)
             If disposing AndAlso _watchedParent IsNot Nothing Then
                 RemoveHandler _watchedParent.BackColorChanged, AddressOf ParentBackColorChanged
+                RemoveHandler _watchedParent.ControlAdded, AddressOf ParentControlAdded
                 _watchedParent = Nothing
             End If
             MyBase.Dispose(disposing)

@@ -872,7 +872,8 @@ Namespace GALILEO
         ''' x1 count of the stream at a given time, unrounded (the x10 channel carries ten times
         ''' it). It is the inverse of PcPlugV2SAMPLES' conversion on a steady signal:
         '''   shown = count * k * 3.178962895145088E-4 * coteb * SpectralCoeff / WSENS
-        ''' with k = 16 for KEFUN 9 (CalcAlgoLEOPD) and 4 otherwise (CalcAlgoLEO), and
+        ''' with k = 16 for KEFUN 9 (CalcAlgoLEOPD) and 4 otherwise (CalcAlgoLEO); Plus2FORM does not
+        ''' tell its sampler the KEFUN, so a Plus2 stream is read with 4 for a PD head too; and
         ''' coteb = COTEB + (1 - COTEB) / 20 * temperature. So
         '''   count = POWER * units * WSENS / (k * 3.178962895145088E-4 * coteb * c)
         ''' where c is the head's spectral coefficient at the laser's wavelength WAVEL (1 without
@@ -889,7 +890,7 @@ Namespace GALILEO
             If coteb <= 0 OrElse spectral <= 0 Then Return 0
             Dim units As Double = StreamUnitsPerWatt(device)
             Dim perCount As Double = VoltsPerCountX1 * coteb * spectral
-            Dim k As Double = If(WholeNumber(device, "KEFUN") = 9, 16, 4)
+            Dim k As Double = If(WholeNumber(device, "KEFUN") = 9 AndAlso device.Description <> "Plus2", 16, 4)
 
             Dim counts As Double = Number(device, "POWER", 0) * units * Number(device, "WSENS", 1) / (k * perCount)
 

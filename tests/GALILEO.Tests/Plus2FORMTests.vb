@@ -69,16 +69,21 @@ Public Class Plus2FORMTests
         End Using
     End Sub
 
-    <Fact> Public Sub D2_EnergyShotLatchedAfterZeroCheck()
-        Using ui = Open(";POWER=0;ENERGY=50")
+    <Fact> Public Sub D2_EnergyShotsLatchedOneAfterAnother()
+        Using ui = Open(";POWER=0;ENERGY=2.4;PERIOD=5")
             Dim w = Window(ui)
             WaitForReading(ui, 0)
             Click(ui, w.EnergyCHBX)
             Assert.Equal(2, ui.Run(Function() w.MeasureMode))
             Dim n = Number(ui)
-            ' The shot's result is latched with the LED red.
-            ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - 50) <= 1 AndAlso n.EnergyLed1.LedColor = Color.Red, 20000)
             Assert.Equal("J", ui.Run(Function() n.MeasureUnitLBL.Text))
+            ' Each shot's result is latched with the LED red, and stays shown once the LED is green
+            ' again, waiting for the next shot.
+            For shot = 1 To 3
+                ui.WaitFor(Function() Math.Abs(Parse(n.NumericValueLBL.Text) - 2.4) <= 0.05 AndAlso n.EnergyLed1.LedColor = Color.Red, 10000)
+                ui.WaitFor(Function() n.EnergyLed1.LedColor <> Color.Red, 10000)
+                Assert.Equal(2.4, ui.Run(Function() Parse(n.NumericValueLBL.Text)), 2)
+            Next
         End Using
     End Sub
 
@@ -173,6 +178,21 @@ Public Class Plus2FORMTests
         End Using
     End Sub
 
+    <Fact> Public Sub D1_D5_PhotodiodeHeadReadsItsPower()
+        ' PD head: mW, sensitivities PDS000.. every 100 nm from 400 to 1100 nm (x 1000); the laser is at 800 nm.
+        Using ui = Open(";HEADN=PD300;KEFUN=9;POWER=0.0123;WAVEL=800;PDLIN=400;PDLFI=1100;PDLST=100;PDS000=200;PDS001=350;PDS002=500;PDS003=650;PDS004=800;PDS005=900;PDS006=950;PDS007=700")
+            Dim w = Window(ui)
+            Assert.Equal("mW", ui.Run(Function() Number(ui).MeasureUnitLBL.Text))
+            ClickLater(ui, w.SelectLambdaBTN)
+            Dim edit = CType(OpenForm(ui, "LambdaEdit"), LambdaEdit)
+            Click(ui, edit.EditUserLambdaBTN2)
+            ui.Run(Sub() UiThread.TypeEnter(edit.UserLambdaTXT2, "800"))
+            Click(ui, edit.UserLambdaBTN2)
+            Assert.Equal("800nm", ui.Run(Function() w.LambdaLBL.Text))
+            WaitForReading(ui, 12.3, 0.1)
+        End Using
+    End Sub
+
     <Fact> Public Sub D6_D7_OffsetAndProcessLimits()
         Using ui = Open()
             Dim w = Window(ui)
@@ -243,14 +263,31 @@ Public Class Plus2FORMTests
         Assert.Contains(Lines(target), Function(l) l.Contains("150"))
     End Sub
 
+    ''' <summary>Steps the power from 70.12 to 90 W and back; returns how long the reading took to climb from the old value to the new one.</summary>
+    Private Function RiseTime(ui As UiThread) As Double
+        Dim n = Number(ui)
+        Dim plugging = Task.Run(Sub() Plug(";POWER=90"))
+        ui.WaitFor(Function() Parse(n.NumericValueLBL.Text) > 70.5, 15000)
+        Dim rise = Stopwatch.StartNew()
+        ui.WaitFor(Function() Parse(n.NumericValueLBL.Text) >= 89.5, 15000)
+        rise.Stop()
+        plugging.Wait()
+        Plug(";POWER=70.12")
+        WaitForReading(ui, 70.12, 0.1)
+        Return rise.Elapsed.TotalSeconds
+    End Function
+
     <Fact> Public Sub D10_D11_ResponseAndDecimals()
-        Using ui = Open()
+        Using ui = Open(";POWER=70.12")
             Dim w = Window(ui)
-            WaitForReading(ui, 150)
+            WaitForReading(ui, 70.12, 0.1)
             Click(ui, w.AccNaturalCHBX)
             Assert.Equal("Response Time: NATURAL", ui.Run(Function() w.AccStatusLBL.Text))
+            Dim natural = RiseTime(ui)
             Click(ui, w.AccAccCHBX)
             Assert.Equal("Response Time: ACCELERATED", ui.Run(Function() w.AccStatusLBL.Text))
+            Dim accelerated = RiseTime(ui)
+            Assert.True(accelerated < natural, "accelerated " & accelerated & " s, natural " & natural & " s")
             Assert.Equal("#0.0", ui.Run(Function() w.Decimals))
             Click(ui, w.MoreDecimalsBTN)
             Assert.Equal("#0.00", ui.Run(Function() w.Decimals))
@@ -388,6 +425,24 @@ Public Class Plus2FORMTests
             Assert.Equal("CRTICAL ERROR: WARNING! Communication with device lost!", ui.AnswerDialog(button:="OK"))
             ui.WaitFor(Function() w.IsDisposed OrElse Not w.Visible, 15000)
             Assert.Equal(Serial, lost)
+        End Using
+    End Sub
+
+    <Fact> Public Sub G4_NumberScaleEndsShownAndEditedByDoubleClick()
+        Using ui = Open()
+            Dim w = Window(ui)
+            Click(ui, w.NumberCHKBX)
+            Dim n = Number(ui)
+            ' The scale's labels lie over the tick marks' container: what is at a label's spot, and
+            ' takes a double-click there, is the label.
+            For Each scaleLabel In {n.SlideMinLBL, n.Label3, n.SlideMaxLBL}
+                Dim spot = ui.Run(Function() New Point(scaleLabel.Left + scaleLabel.Width \ 2, scaleLabel.Top + scaleLabel.Height \ 2))
+                Assert.Same(scaleLabel, ui.Run(Function() scaleLabel.Parent.GetChildAtPoint(spot, GetChildAtPointSkip.Invisible)))
+            Next
+            ui.Run(Sub() UiThread.Fire(n.SlideMaxLBL, "OnDoubleClick"))
+            Assert.True(ui.Run(Function() n.EditableMaxSlideLBL.Visible))
+            ui.Run(Sub() UiThread.TypeEnter(n.EditableMaxSlideLBL, "250"))
+            Assert.Equal("250", ui.Run(Function() n.SlideMaxLBL.Text))
         End Using
     End Sub
 
