@@ -425,6 +425,11 @@ Partial Public Class Plus2FORM
     ''' </summary>
     Public Sub SetLedColorEnergy(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
 
+        ' Raised on the sampler's read and timer threads: the work is queued on the form's thread.
+        If InvokeRequired Then
+            Me.BeginInvoke(Sub() SetLedColorEnergy(Ledcolor, LedState))
+            Exit Sub
+        End If
         If Ledcolor = 1 Then
             Number.EnergyLed1.LedColor = Color.LimeGreen
             Number.NumericValueLBL.ForeColor = SystemColors.ControlText
@@ -470,6 +475,11 @@ Partial Public Class Plus2FORM
     ''' </summary>
     Public Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
 
+        ' Raised on the sampler's read thread: the work is queued on the form's thread.
+        If InvokeRequired Then
+            Me.BeginInvoke(Sub() SetLedColorFIT(Ledcolor, LedState))
+            Exit Sub
+        End If
         If Ledcolor = 1 Then
             Number.EnergyLed1.LedColor = Color.Lime
             Number.EnergyLed1.State = Leds.LBLed.LedState.ON

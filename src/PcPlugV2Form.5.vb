@@ -680,6 +680,11 @@ Partial Public Class PcPlugV2Form
     ''' 2 is dimmed. Other values leave that aspect unchanged.
     ''' </summary>
     Public Sub SetLedColorEnergy(ByVal Ledcolor As Integer, ByVal LedState As Integer, ByVal Text As Integer)
+        ' Raised on the sampler's read and timer threads: the work is queued on the form's thread.
+        If InvokeRequired Then
+            BeginInvoke(New Notifydone(Sub() SetLedColorEnergy(Ledcolor, LedState, Text)))
+            Exit Sub
+        End If
         If Ledcolor = 1 Then
             Number.EnergyLed1.LedColor = System.Drawing.Color.LimeGreen
             Graphnumber.EnergyLed1.LedColor = System.Drawing.Color.LimeGreen

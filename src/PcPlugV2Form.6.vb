@@ -15,7 +15,14 @@ Partial Public Class PcPlugV2Form
     'SETS GALILEO MAIN FORM GUI ELEMENTS ACCORDING TO STATE OF FIT ACQUISITIONS
     '****************************************************************************************************
 
+    Delegate Sub Notifydone()
+
     Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean) 'Led color can assume 3 different values
+        ' Raised on the sampler's read thread: the work is queued on the form's thread.
+        If InvokeRequired Then
+            BeginInvoke(New Notifydone(Sub() SetLedColorFIT(Ledcolor, LedState)))
+            Exit Sub
+        End If
         If Ledcolor = 1 Then 'To signal that the system is acquiring data thus waiting for fit parameters, in this case Led1 is turned on "lime"
             Number.EnergyLed1.LedColor = Color.Lime
             Number.EnergyLed1.State = Leds.LBLed.LedState.On
@@ -67,7 +74,7 @@ Partial Public Class PcPlugV2Form
         If Ledcolor = 3 Then 'This is for LED without visible blinking. Usually used while here needs 2 actions (Acquisition AND fitting)
             ' BeginInvoke queues TimerFitLedEnable on the form's message loop, so the timer starts
             ' after this call returns rather than partway through it.
-            Dim d As MethodInvoker = New MethodInvoker(AddressOf TimerFitLedEnable)
+            Dim d As Notifydone = New Notifydone(AddressOf TimerFitLedEnable)
             Me.BeginInvoke(d)
             Number.NumericValueLBL.ForeColor = SystemColors.ControlDark
             ' While the fit is pending, the greyed display shows only the current offset, which is

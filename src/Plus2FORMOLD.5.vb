@@ -723,6 +723,11 @@ Partial Public Class Plus2FORMOLD
     ''' Argument values not listed in the header comment change nothing for that argument.
     ''' </summary>
     Public Sub SetLedColorEnergy(ByVal Ledcolor As Integer, ByVal LedState As Integer, ByVal Text As Integer)
+        ' Raised on the sampler's read and timer threads: the work is queued on the form's thread.
+        If InvokeRequired Then
+            BeginInvoke(New MyDelegate(Sub() SetLedColorEnergy(Ledcolor, LedState, Text)))
+            Exit Sub
+        End If
         'Ledcolor 1 green 2 red
         'ledstate 0 off 1 on
         'led text 0 no change 1 active 2 idle

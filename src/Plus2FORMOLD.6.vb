@@ -17,6 +17,11 @@ Partial Public Class Plus2FORMOLD
     ''' </remarks>
     Public Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
 
+        ' Raised on the sampler's read thread: the work is queued on the form's thread.
+        If InvokeRequired Then
+            BeginInvoke(New MyDelegate(Sub() SetLedColorFIT(Ledcolor, LedState)))
+            Exit Sub
+        End If
         If Ledcolor = 1 Then
             Number.EnergyLed1.LedColor = Color.Lime
             Number.EnergyLed1.State = LBLed.LedState.On
@@ -65,7 +70,7 @@ Partial Public Class Plus2FORMOLD
         If Ledcolor = 3 Then
             ' BeginInvoke queues the timer restart on the UI thread, so it runs after this call
             ' returns.
-            Me.BeginInvoke(New MethodInvoker(AddressOf TimerFitLedEnable))
+            Me.BeginInvoke(New MyDelegate(AddressOf TimerFitLedEnable))
 
             ' Grey text marks the shown value as the offset placeholder while a new fit result is
             ' awaited.
@@ -81,6 +86,7 @@ Partial Public Class Plus2FORMOLD
 
 
     End Sub
+    Delegate Sub MyDelegate()
     ''' <summary>
     ''' Enables Timer to count
     ''' </summary>

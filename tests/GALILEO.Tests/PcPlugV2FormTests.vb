@@ -83,6 +83,11 @@ Public Class PcPlugV2FormTests
             Assert.True(ui.Run(Function() w.EnergyCHBX.Checked AndAlso n.MeasureUnitLBL.Text = "J"))
             Plug(";KEFUN=8;POWER=0;ENERGY=0.8")
             ui.WaitFor(Function() n.EnergyLed1.LedColor = Color.Red AndAlso Math.Abs(Parse(n.NumericValueLBL.Text) - 0.8) < 0.02, 15000)
+            ' Shot after shot (one every 4 s), each latched as a new column of the energy chart.
+            Dim shots = ui.Run(Function() ui.Find(Of EnergyFitGraph)("EnergyFitGraph").Chart1.Series("SerieDati").Points)
+            Dim latched = ui.Run(Function() shots.Count)
+            ui.WaitFor(Function() shots.Count >= latched + 2, 15000)
+            Assert.All(ui.Run(Function() shots.Skip(latched).Select(Function(p) p.YValues(0)).ToArray()), Sub(j) Assert.InRange(j, 0.78, 0.82))
         End Using
     End Sub
 

@@ -74,7 +74,7 @@ Public Class Plus2FORMOLDTests
         End Using
     End Sub
 
-    <Fact> Public Sub D2_EnergyRefusedUntilAtRestThenLatchesTheShot()
+    <Fact> Public Sub D2_EnergyRefusedUntilAtRestThenLatchesEachShot()
         Using ui = Open()
             Dim w = Window(ui)
             Dim n = Number(ui)
@@ -91,6 +91,11 @@ Public Class Plus2FORMOLDTests
             Assert.Equal("J", ui.Run(Function() n.MeasureUnitLBL.Text))
             Plug(";POWER=0;ENERGY=5")
             ui.WaitFor(Function() n.EnergyLed1.LedColor = Color.Red AndAlso Math.Abs(Parse(n.NumericValueLBL.Text) - 5) <= 0.05, 20000)
+            ' Shot after shot (one every 4 s), each latched as a new column of the energy chart.
+            Dim shots = ui.Run(Function() ui.Find(Of EnergyFitGraph)("EnergyFitGraph").Chart1.Series("SerieDati").Points)
+            Dim latched = ui.Run(Function() shots.Count)
+            ui.WaitFor(Function() shots.Count >= latched + 2, 15000)
+            Assert.All(ui.Run(Function() shots.Skip(latched).Select(Function(p) p.YValues(0)).ToArray()), Sub(j) Assert.InRange(j, 4.95, 5.05))
 
             Click(ui, w.PowerCHBX)
             Assert.Equal("W", ui.Run(Function() n.MeasureUnitLBL.Text))
