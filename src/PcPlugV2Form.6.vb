@@ -18,9 +18,9 @@ Partial Public Class PcPlugV2Form
     Delegate Sub Notifydone()
 
     Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean) 'Led color can assume 3 different values
-        ' Raised on the sampler's read thread: the work is queued on the form's thread.
+        ' Raised on the sampler's read thread, which waits while the form's thread does the work.
         If InvokeRequired Then
-            BeginInvoke(New Notifydone(Sub() SetLedColorFIT(Ledcolor, LedState)))
+            Invoke(New Notifydone(Sub() SetLedColorFIT(Ledcolor, LedState)))
             Exit Sub
         End If
         If Ledcolor = 1 Then 'To signal that the system is acquiring data thus waiting for fit parameters, in this case Led1 is turned on "lime"

@@ -17,9 +17,9 @@ Partial Public Class Plus2FORMOLD
     ''' </remarks>
     Public Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
 
-        ' Raised on the sampler's read thread: the work is queued on the form's thread.
+        ' Raised on the sampler's read thread, which waits while the form's thread does the work.
         If InvokeRequired Then
-            BeginInvoke(New MyDelegate(Sub() SetLedColorFIT(Ledcolor, LedState)))
+            Invoke(New MyDelegate(Sub() SetLedColorFIT(Ledcolor, LedState)))
             Exit Sub
         End If
         If Ledcolor = 1 Then
