@@ -73,7 +73,7 @@ Partial Public Class PcPlugV2Form
 
         If Ledcolor = 3 Then 'This is for LED without visible blinking. Usually used while here needs 2 actions (Acquisition AND fitting)
             ' BeginInvoke queues TimerFitLedEnable on the form's message loop, so the timer starts
-            ' after this call returns rather than partway through it.
+            ' at the DoEvents below, once the display is greyed.
             Dim d As Notifydone = New Notifydone(AddressOf TimerFitLedEnable)
             Me.BeginInvoke(d)
             Number.NumericValueLBL.ForeColor = SystemColors.ControlDark

@@ -68,8 +68,8 @@ Partial Public Class Plus2FORMOLD
         End If
         'Set all numeric controls to the offset value and restart the led blinking
         If Ledcolor = 3 Then
-            ' BeginInvoke queues the timer restart on the UI thread, so it runs after this call
-            ' returns.
+            ' BeginInvoke queues the timer restart on the UI thread, so it runs at the DoEvents
+            ' below, once the display is greyed.
             Me.BeginInvoke(New MyDelegate(AddressOf TimerFitLedEnable))
 
             ' Grey text marks the shown value as the offset placeholder while a new fit result is
