@@ -311,7 +311,7 @@ Public Class StatisticsCTRL
             ' Energy and fit readings arrive one per pulse, so the display is refreshed on every
             ' sample rather than by the timer.
             If (MeasureMode = MEASUMODE.ENERGY Or MeasureMode = MEASUMODE.FIT) And StatisticMode <> STATMODE.OFF Then
-                SamplesLBL.Text = displayedsamplescounter
+                Me.Invoke(New InvokeWithNoArguments(Sub() RefreshSampleLabel(displayedsamplescounter)))
                 displayedsamplescounter += 1
                 Me.Invoke(New InvokeWithNoArguments(Sub() UpdateDisplay()))
             End If
