@@ -580,6 +580,12 @@ Public Class PcLinkFORMTests
     <Fact> Public Sub G4_NumberScaleEndEditedByDoubleClick()
         Using ui = Open()
             Dim d = Number(ui)
+            ' The scale's labels lie over the tick marks' container: what is at a label's spot, and
+            ' takes a double-click there, is the label.
+            For Each scaleLabel In {d.SlideMinLBL, d.Label3, d.SlideMaxLBL}
+                Dim spot = ui.Run(Function() New Point(scaleLabel.Left + scaleLabel.Width \ 2, scaleLabel.Top + scaleLabel.Height \ 2))
+                Assert.Same(scaleLabel, ui.Run(Function() scaleLabel.Parent.GetChildAtPoint(spot, GetChildAtPointSkip.Invisible)))
+            Next
             ui.Run(Sub()
                        UiThread.Fire(d.SlideMaxLBL, "OnDoubleClick")
                        Assert.True(d.EditableMaxSlideLBL.Visible)

@@ -428,24 +428,6 @@ Public Class Plus2FORMTests
         End Using
     End Sub
 
-    <Fact> Public Sub G4_NumberScaleEndsShownAndEditedByDoubleClick()
-        Using ui = Open()
-            Dim w = Window(ui)
-            Click(ui, w.NumberCHKBX)
-            Dim n = Number(ui)
-            ' The scale's labels lie over the tick marks' container: what is at a label's spot, and
-            ' takes a double-click there, is the label.
-            For Each scaleLabel In {n.SlideMinLBL, n.Label3, n.SlideMaxLBL}
-                Dim spot = ui.Run(Function() New Point(scaleLabel.Left + scaleLabel.Width \ 2, scaleLabel.Top + scaleLabel.Height \ 2))
-                Assert.Same(scaleLabel, ui.Run(Function() scaleLabel.Parent.GetChildAtPoint(spot, GetChildAtPointSkip.Invisible)))
-            Next
-            ui.Run(Sub() UiThread.Fire(n.SlideMaxLBL, "OnDoubleClick"))
-            Assert.True(ui.Run(Function() n.EditableMaxSlideLBL.Visible))
-            ui.Run(Sub() UiThread.TypeEnter(n.EditableMaxSlideLBL, "250"))
-            Assert.Equal("250", ui.Run(Function() n.SlideMaxLBL.Text))
-        End Using
-    End Sub
-
     <Fact> Public Sub HeadRemovedRaisesHeadDisconnectedAndCloses()
         Using ui = Open()
             Dim w = Window(ui)
