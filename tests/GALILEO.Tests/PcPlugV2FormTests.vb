@@ -199,7 +199,8 @@ Public Class PcPlugV2FormTests
         Dim saved = Lines(file)
         Assert.StartsWith("A40", saved(1))
         Assert.Contains("Pavg (W)", saved(2))
-        Assert.InRange(Parse(saved(3).Split(ControlChars.Tab)(4)), 12.45, 12.55)
+        ' The first row may come before a sample is counted after the reset (average NaN); the last has them.
+        Assert.InRange(Parse(saved.Last().Split(ControlChars.Tab)(4)), 12.45, 12.55)
     End Sub
 
     <Fact> Public Sub D9_DataLoggingToAFileTheViewerReads()
