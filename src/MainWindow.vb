@@ -116,6 +116,7 @@ Public Class MainWindow
         AboutButton.BackColor = Drawing.Color.Transparent
 
         AddHandler AboutButton.Click, AddressOf AboutButtonClick
+        AddHandler INFOForm.CheckNowForUpdates, AddressOf InfoFormCheckNowForUpdates
         '-----------------------------------
         Call AddWindowMDILayoutButton()
 
@@ -542,6 +543,10 @@ Public Class MainWindow
     '------------------------------------------------------------------------------------
     'Showing a Software Update
     Private Sub SWUpdateFormShow()
+        ' A closed updater is disposed; a new one is made for the next check.
+        If SWUpdateForm Is Nothing OrElse SWUpdateForm.IsDisposed Then
+            SWUpdateForm = New SWUpdaterForm()
+        End If
 
         SWUpdateForm.ActualVersionLBL.Text = ActualVersion
         SWUpdateForm.Label3.Text = LatestVersion
@@ -552,10 +557,6 @@ Public Class MainWindow
         CheckForIllegalCrossThreadCalls = False
         Application.DoEvents()
         '--------------------------------------------------------
-
-        If SWUpdateForm Is Nothing Then
-            SWUpdateForm = New SWUpdaterForm()
-        End If
 
         SWUpdateForm.Show()
         '-------------------------------------------------
@@ -578,6 +579,8 @@ Public Class MainWindow
         Dim LatestSW As WebClient = New WebClient
 
         Dim CurrentVersion As String = Me.ProductVersion
+        ' SWUpdateFormShow shows it as the installed version.
+        ActualVersion = CurrentVersion
 
         Dim myFile As String = My.Settings.UpdateServer & "/Version.txt"
 

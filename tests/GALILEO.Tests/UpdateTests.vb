@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>S8: the update download against the local update server (stubs/UpdateServer).</summary>
+''' <summary>S8, and M3's About box in MainWindow: the update check and download against the local update server (stubs/UpdateServer).</summary>
 Public Class UpdateTests
 
     ''' <summary>A free loopback port for a server of the test's own.</summary>
@@ -21,19 +21,24 @@ Public Class UpdateTests
 
     Friend Shared ReadOnly Files As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "files")
 
+    ''' <summary>UPDATE! saves the server's package under the name given in the save dialog.</summary>
+    Private Shared Sub DownloadWith(ui As UiThread, updater As SWUpdaterForm)
+        Dim target = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".zip")
+        ClickLater(ui, updater.UpdateBTN)
+        ui.AnswerDialog(fileName:=target)
+        Assert.Contains("Download Complete", ui.AnswerDialog(button:="OK", timeoutMs:=20000))
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Files, "latest", "GALILEO.zip")), File.ReadAllBytes(target))
+    End Sub
+
     <Fact> Public Sub UpdateDownloadsThePackageAndCloses()
         Dim server = StartServer(Files)
-        Dim target = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".zip")
         Try
             Using ui As New UiThread(Function() New SWUpdaterForm(), onFirstThread:=True)
                 Dim f = CType(ui.Form, SWUpdaterForm)
                 Dim completed = 0
                 AddHandler f.DownloadComplete, Sub() completed += 1
-                ui.Form.BeginInvoke(New Action(Sub() f.UpdateBTN.PerformClick()))
-                ui.AnswerDialog(fileName:=target)
-                Assert.Contains("Download Complete", ui.AnswerDialog(button:="OK"))
+                DownloadWith(ui, f)
                 Assert.True(Threading.SpinWait.SpinUntil(Function() completed = 1, 10000))
-                Assert.Equal(File.ReadAllBytes(Path.Combine(Files, "latest", "GALILEO.zip")), File.ReadAllBytes(target))
             End Using
         Finally
             server.Stop()
@@ -90,6 +95,34 @@ Public Class UpdateTests
                     ui.Run(Sub() Application.OpenForms.OfType(Of SWUpdaterForm)().Single().CancelBTN.PerformClick())
                 Next
                 ui.Run(Sub() info.Close())
+            End Using
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact> Public Sub M3_MainWindowAboutChecksAndTheUpdaterDownloads()
+        Dim server = StartServer(Files)
+        ' No sensor: a devices file that does not exist.
+        Environment.SetEnvironmentVariable("GALILEO_DEVICES", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")))
+        Try
+            ' On the first UI thread, as the program's start form: the download completes there.
+            Using ui As New UiThread(Function()
+                                         GALILEO.My.MyProject.Forms.INFOForm = Nothing
+                                         Return New MainWindow()
+                                     End Function, onFirstThread:=True)
+                Dim info = OpenAbout(ui)
+                Dim updater As SWUpdaterForm = Nothing
+                ' A second check, after Cancel closed the first updater, opens a new one.
+                For check = 1 To 2
+                    If updater IsNot Nothing Then ui.Run(Sub() updater.CancelBTN.PerformClick())
+                    ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                    updater = OpenForm(Of SWUpdaterForm)(ui, 20000)
+                    Assert.Equal(ui.Run(Function() ui.Form.ProductVersion), ui.Run(Function() updater.ActualVersionLBL.Text))
+                    Assert.Equal("1.0.1", ui.Run(Function() updater.Label3.Text))
+                Next
+                ui.Run(Sub() info.Close())
+                DownloadWith(ui, updater)
             End Using
         Finally
             server.Stop()
