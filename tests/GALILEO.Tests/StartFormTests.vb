@@ -42,7 +42,10 @@ Public Class StartFormTests
         Return Application.OpenForms.OfType(Of T)().Where(Function(f) f.Visible).ToList()
     End Function
 
+    ''' <summary>Closes a device window once it has loaded (its tabs enabled): one closed while it still
+    ''' reads the head goes on to start its reader on the closed port ("Communication with device lost").</summary>
     Friend Shared Sub CloseWindow(f As Form)
+        Assert.True(SpinWait.SpinUntil(Function() f.Controls.Find("MainTabCTRL", True).Single().Enabled, 20000))
         f.BeginInvoke(New Action(Sub() f.Close()))
     End Sub
 
@@ -124,8 +127,8 @@ Public Class StartFormTests
                    UiThread.Fire(box, "OnClick")
                    s.ConnectBTN.PerformClick()
                End Sub)
-        ui.WaitFor(Function() Windows(Of T).Count = 1, 20000)
-        Assert.Single(Windows(Of Form)().Where(Function(f) f IsNot s))
+        ' No other window stays open (the calorimeter's cover notice shows until its first samples).
+        ui.WaitFor(Function() Windows(Of T).Count = 1 AndAlso Windows(Of Form).Count = 2, 20000)
         CloseWindow(Windows(Of T).Single())
         ui.WaitFor(Function() box.Enabled AndAlso Windows(Of T).Count = 0, 20000)
     End Sub
