@@ -95,6 +95,10 @@ Public Class MainWindow
         DeviceCheckingThread.Start()
         '-----------
         SWUpdateForm = New SWUpdaterForm
+        If INFOForm.DontCheckUpdateCHBX.CheckState = CheckState.Unchecked Then
+            CheckForUpdateThread = New Thread(AddressOf CheckForSWUpdate)
+            CheckForUpdateThread.Start()
+        End If
     End Sub
 
 #End Region

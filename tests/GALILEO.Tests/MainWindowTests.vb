@@ -43,7 +43,12 @@ Public Class MainWindowTests
             Plug(lines)
             ' On the first UI thread, as the program's start form. Shown runs the scan, which makes
             ' the Miniatures, which open their windows.
-            Ui = New UiThread(Function() Global.GALILEO.My.MyProject.Forms.MainWindow, onFirstThread:=True)
+            ' No check for updates at start: the default server can't be reached from here.
+            Ui = New UiThread(Function()
+                                  Global.GALILEO.My.MySettings.Default.DontCheckUpdateCHBX = True
+                                  Global.GALILEO.My.MyProject.Forms.INFOForm = Nothing
+                                  Return Global.GALILEO.My.MyProject.Forms.MainWindow
+                              End Function, onFirstThread:=True)
             Ui.WaitFor(Function() CType(Ui.Form, MainWindow).TableMiniatures.Controls.Count = lines.Length, 180000)
         End Sub
 

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>S8, and M3's About box in MainWindow: the update check and download against the local update server (stubs/UpdateServer).</summary>
+''' <summary>S8, and M3's checks in MainWindow (at start and from the About box): the update check and download against the local update server (stubs/UpdateServer).</summary>
 Public Class UpdateTests
 
     ''' <summary>A free loopback port for a server of the test's own.</summary>
@@ -101,22 +101,27 @@ Public Class UpdateTests
         End Try
     End Sub
 
-    <Fact> Public Sub M3_MainWindowAboutChecksAndTheUpdaterDownloads()
+    <Fact> Public Sub M3_MainWindowChecksAtStartAndFromAboutAndTheUpdaterDownloads()
         Dim server = StartServer(Files)
         ' No sensor: a devices file that does not exist.
         Environment.SetEnvironmentVariable("GALILEO_DEVICES", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")))
         Try
             ' On the first UI thread, as the program's start form: the download completes there.
             Using ui As New UiThread(Function()
+                                         GALILEO.My.MySettings.Default.DontCheckUpdateCHBX = False
                                          GALILEO.My.MyProject.Forms.INFOForm = Nothing
                                          Return New MainWindow()
                                      End Function, onFirstThread:=True)
-                Dim info = OpenAbout(ui)
+                ' The check at start opens the updater about 10 s after the shell; after Cancel,
+                ' each check from the About box opens a new one.
+                Dim info As INFOForm = Nothing
                 Dim updater As SWUpdaterForm = Nothing
-                ' A second check, after Cancel closed the first updater, opens a new one.
-                For check = 1 To 2
-                    If updater IsNot Nothing Then ui.Run(Sub() updater.CancelBTN.PerformClick())
-                    ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                For check = 0 To 2
+                    If check > 0 Then
+                        ui.Run(Sub() updater.CancelBTN.PerformClick())
+                        If info Is Nothing Then info = OpenAbout(ui)
+                        ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                    End If
                     updater = OpenForm(Of SWUpdaterForm)(ui, 20000)
                     Assert.Equal(ui.Run(Function() ui.Form.ProductVersion), ui.Run(Function() updater.ActualVersionLBL.Text))
                     Assert.Equal("1.0.1", ui.Run(Function() updater.Label3.Text))
