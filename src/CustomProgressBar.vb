@@ -12,6 +12,7 @@ Partial Public Class CustomProgressBar
 #Region "Eventi"
     ' Viene chiamato quando la progress bar viene ridimensionata.
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         ' Invalida la finestra in modo che il controllo venga ridisegnato.
         MyBase.Invalidate()
     End Sub
@@ -20,10 +21,10 @@ Partial Public Class CustomProgressBar
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim g As Graphics = e.Graphics
         Dim sb As New SolidBrush(Me.barColor)
-        ' Fraction of the range that is filled. Maximum must differ from Minimum, or the Decimal
-        ' division throws. With min 0, max 100 and val 42, an 81-pixel bar gets 0.42 of its width,
+        ' Fraction of the range that is filled. When Maximum equals Minimum nothing is filled.
+        ' With min 0, max 100 and val 42, an 81-pixel bar gets 0.42 of its width,
         ' a 34-pixel fill.
-        Dim percentageDone As Decimal = (Me.val - Me.min) / (Me.max - Me.min)
+        Dim percentageDone As Decimal = If(Me.max = Me.min, 0D, (Me.val - Me.min) / (Me.max - Me.min))
         '
         'Disegna la barra proporzionalmente alla larghezza massima
         Dim r As Rectangle = MyBase.ClientRectangle
@@ -37,7 +38,6 @@ Partial Public Class CustomProgressBar
         '
         'libera le risorse grafiche
         sb.Dispose()
-        g.Dispose()
         '
     End Sub
 #End Region
@@ -121,9 +121,9 @@ Partial Public Class CustomProgressBar
             Dim newValueRect As Rectangle = MyBase.ClientRectangle
             Dim oldValueRect As Rectangle = MyBase.ClientRectangle
             ' Calcola la percentuale effettiva dell'area da disegnare
-            percentageDone = (Me.val - Me.min) / (Me.max - Me.min)
+            percentageDone = If(Me.max = Me.min, 0D, (Me.val - Me.min) / (Me.max - Me.min))
             newValueRect.Width = Convert.ToInt32(newValueRect.Width * percentageDone)
-            percentageDone = (oldValue - Me.min) / (Me.max - Me.min)
+            percentageDone = If(Me.max = Me.min, 0D, (oldValue - Me.min) / (Me.max - Me.min))
             oldValueRect.Width = Convert.ToInt32(oldValueRect.Width * percentageDone)
 
             ' Ridisegna il rettangolo per evitare refresh fastidiosi
