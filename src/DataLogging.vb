@@ -293,6 +293,7 @@ Public Class DataLogging
             ' Other modes write one row per sample here.
             If MeasureMode <> MEASUMODE.POWER Then
                 If SaveLoggingFlag = True Then
+                    StartingTime = Date.Now
                     Dim logwriter As StreamWriter = File.AppendText(LogSaveFileName)
                     logwriter.WriteLine(StartingTime.ToString("D") + ControlChars.Tab + StartingTime.ToString(format) + ControlChars.Tab + _sample.ToString(_precision) + ControlChars.Tab + _temperaturestring + ControlChars.Tab + _gainstring + ControlChars.Tab + LimitAlarm + ControlChars.Tab + coolalarmstring + overloadalarmstring + overflowalarmstring)
                     logwriter.Close()
@@ -333,6 +334,7 @@ Public Class DataLogging
                         SaveLogFileStream.WriteLine("Date" + ControlChars.Tab + "Time" + ControlChars.Tab + "Energy (" + _measurementunit + ")" + ControlChars.Tab + "Temp (°C)" + ControlChars.Tab + "Gain" + ControlChars.Tab + "Limit" + ControlChars.Tab + "Alarms")
                     End If
                 End If
+                measureunitold = _measurementunit
                 SaveLoggingFlag = True
                 ' Only power mode is sampled by the timer; energy and fit rows come from the
                 ' Sample setter.
@@ -355,12 +357,22 @@ Public Class DataLogging
     Public Event SetGraphForTimedLog(ByVal Timedloggingduration As Integer)
 
     Public Sub StopSave(ByVal MainClassError As Boolean)
+        Dim wasLogging As Boolean = SaveLoggingFlag
         SaveLoggingFlag = False
         TimerSaveLog.Enabled = False
         samplecounter = 0
-        ' The error line is written before closing so it is the last line of the file.
-        If MainClassError = True Then
-            If SaveLogFileStream IsNot Nothing Then SaveLogFileStream.WriteLine("Communication error found. Device may have been disconnected")
+        ' The error line is written before closing so it is the last line of the file of a log
+        ' that was running.
+        If MainClassError = True AndAlso wasLogging Then
+            If SaveLogFileStream IsNot Nothing Then
+                If SaveLogFileStream.BaseStream IsNot Nothing Then
+                    SaveLogFileStream.WriteLine("Communication error found. Device may have been disconnected")
+                Else
+                    Dim logwriter As StreamWriter = File.AppendText(LogSaveFileName)
+                    logwriter.WriteLine("Communication error found. Device may have been disconnected")
+                    logwriter.Close()
+                End If
+            End If
         End If
         _timedloggingduration = 0
         ' Wrapped so that stopping when no file was ever opened does not raise.
