@@ -251,6 +251,7 @@ Public Class DisplayNumber
 
     Private Sub NumericValueLBL_ForeColorChanged(sender As Object, e As EventArgs) Handles NumericValueLBL.ForeColorChanged
         ' NumericValueLBL is never shown. Its ForeColor sets the colour of the painted digits.
+        If NumberBrush IsNot Nothing Then NumberBrush.Dispose()
         NumberBrush = New SolidBrush(NumericValueLBL.ForeColor)
         PictureBox1.Invalidate()
     End Sub
@@ -269,9 +270,12 @@ MinFontSize As Integer, SmallestOnFail As Boolean) As Font
             Dim TestFont As Font = New Font(OriginalFont.Name, x, OriginalFont.Style)
             Dim letterfit As Integer
             Dim linesfit As Integer
-            Dim newSize As SizeF = GraphicRef.MeasureString _
-            (GraphicString, TestFont, ContainerSize, _
-            New StringFormat, letterfit, linesfit)
+            Dim newSize As SizeF
+            Using sf As New StringFormat
+                newSize = GraphicRef.MeasureString _
+                (GraphicString, TestFont, ContainerSize, _
+                sf, letterfit, linesfit)
+            End Using
 
             'Check to see if all letters fit into the container...
             If letterfit = GraphicString.Length And TestFont.Size < ContainerSize.Height Then
@@ -295,6 +299,7 @@ MinFontSize As Integer, SmallestOnFail As Boolean) As Font
 
             rectf = New RectangleF(e.ClipRectangle.Location, e.ClipRectangle.Size)
             rectf = New RectangleF(New PointF(0, 0), PictureBox1.ClientRectangle.Size)
+            If f IsNot Nothing Then f.Dispose()
             f = GetAdjustedFont(e.Graphics, m_strToPaint, font, PictureBox1.Size, 600, 100, True)
             Dim Drawformat As New StringFormat()
             Drawformat.Alignment = StringAlignment.Far
@@ -334,13 +339,17 @@ MinFontSize As Integer, SmallestOnFail As Boolean) As Font
             MessageBox.Show("Character typed is not a number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         ElseIf Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrEmpty(EditableMaxSlideLBL.Text) Then
-                ' NumberStyles.Any also accepts group separators. In a culture where "," is the
-                ' decimal sign, "1.5" parses as 15.
-                SlideMax = Double.Parse(EditableMaxSlideLBL.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-                SlideMaxlabel = EditableMaxSlideLBL.Text
-                EditableMaxSlideLBL.Visible = False
-                ' The markers are moved whether or not process limits are active.
-                SetProcessLines()
+                Try
+                    ' NumberStyles.Any also accepts group separators. In a culture where "," is the
+                    ' decimal sign, "1.5" parses as 15.
+                    SlideMax = Double.Parse(EditableMaxSlideLBL.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    SlideMaxlabel = EditableMaxSlideLBL.Text
+                    EditableMaxSlideLBL.Visible = False
+                    ' The markers are moved whether or not process limits are active.
+                    SetProcessLines()
+                Catch ex As Exception
+
+                End Try
             End If
         End If
     End Sub
@@ -351,10 +360,14 @@ MinFontSize As Integer, SmallestOnFail As Boolean) As Font
             MessageBox.Show("Character typed is not a number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         ElseIf Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrEmpty(EditableMinSlideLBL.Text) Then
-                SlideMin = Double.Parse(EditableMinSlideLBL.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-                SlideMinLabel = EditableMinSlideLBL.Text
-                EditableMinSlideLBL.Visible = False
-                SetProcessLines()
+                Try
+                    SlideMin = Double.Parse(EditableMinSlideLBL.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    SlideMinLabel = EditableMinSlideLBL.Text
+                    EditableMinSlideLBL.Visible = False
+                    SetProcessLines()
+                Catch ex As Exception
+
+                End Try
             End If
         End If
     End Sub
