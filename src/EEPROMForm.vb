@@ -55,11 +55,14 @@ Public Class EEPROMForm
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim tempAppName$ = Application.StartupPath + "\" + "appres.exe"
-        ' FileMode.Create overwrites any earlier copy; the Using block closes the file before it
-        ' is started.
-        Using myProcess As New System.IO.FileStream(tempAppName, System.IO.FileMode.Create)
-            myProcess.Write(My.Resources.EEpromWriter4, 0, My.Resources.EEpromWriter4.Length)
-        End Using
+        ' FileMode.Create overwrites any earlier copy unless that copy is still running and locked,
+        ' in which case it is started as it is; the Using block closes the file before it is started.
+        Try
+            Using myProcess As New System.IO.FileStream(tempAppName, System.IO.FileMode.Create)
+                myProcess.Write(My.Resources.EEpromWriter4, 0, My.Resources.EEpromWriter4.Length)
+            End Using
+        Catch ex As System.IO.IOException
+        End Try
         Process.Start(tempAppName)
     End Sub
 
