@@ -166,18 +166,18 @@ Partial Public Class CalorimetroForm
                 Minutes = Minutes + Int(SecondsInteger / 60)
                 SecondsInteger = SecondsInteger Mod 60
                 LogMinutesTXT.Text = Minutes.ToString("#00")
-                LogSecondsTXT.Text = SecondsInteger.ToString("#00")
+                LogSecondsTXT.Text = (SecondsInteger + Milliseconds / 1000).ToString("#00.###")
             End If
             If Minutes > 60 Then
                 Hours = Hours + Int(Minutes / 60)
                 Minutes = Minutes Mod 60
                 LogHoursTXT.Text = Hours.ToString("#00")
                 LogMinutesTXT.Text = Minutes.ToString("#00")
-                LogSecondsTXT.Text = SecondsInteger.ToString("#00")
+                LogSecondsTXT.Text = (SecondsInteger + Milliseconds / 1000).ToString("#00.###")
             End If
 
             ' Check whether Total Sampling time exceeds Software limit of 2 hrs
-            If Hours > 2 Then
+            If (Hours * 3600) + (Minutes * 60) + SecondsInteger + Milliseconds / 1000 > 7200 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -186,8 +186,8 @@ Partial Public Class CalorimetroForm
                 ' Result is in milliseconds. Example: 0 h, 0 min, 90.5 s gives SecondsInteger 90
                 ' and Milliseconds 500, then the carry makes it 1 min 30 s, so LogSamplingRate =
                 ' (60 + 30) * 1000 + 500 = 90500. When a carry happens, the seconds field is
-                ' rewritten with "#00", so the fraction is dropped from the text but is still
-                ' counted here.
+                ' rewritten with "#00.###", so the fraction stays in the text as it is counted
+                ' here.
                 LogSamplingRate = ((Hours * 3600) + (Minutes * 60) + SecondsInteger) * 1000 + Milliseconds ' *1000 for Milliseconds
             End If
         Else
@@ -199,6 +199,11 @@ Partial Public Class CalorimetroForm
         ' The button text is the logging state. It becomes "STOP" only when DataLogging1.Save
         ' reports success, and any other text takes the stop branch.
         If String.Compare(sender.text, "SAVE...") = 0 Then
+            LogSamplingRate = 0
+            CalcSampling()
+            If LogSamplingRate = 0 Then
+                Exit Sub
+            End If
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
                 ' Verify if Time Window is equal or higher than Logging Sampling Rate
@@ -210,7 +215,6 @@ Partial Public Class CalorimetroForm
                 ' Untimed logging is marked by a duration of 0.
                 LogTimedDuration = 0
             End If
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
             Exit Sub
         Else
@@ -248,9 +252,14 @@ Partial Public Class CalorimetroForm
     End Sub
 
     Private Sub CalcLogTimedDuration()
-        ' Each field must hold an integer within the Int16 range. Empty or larger text makes
-        ' Convert.ToInt16 throw. A value of exactly 60 is not carried. Example: 0 h 90 min 0 s
-        ' becomes 1 h 30 min, giving 5400 s.
+        ' Each field must hold an integer within the Int16 range. Empty fields are reported and
+        ' give a duration of 0, and larger text makes Convert.ToInt16 throw. A value of exactly
+        ' 60 is not carried. Example: 0 h 90 min 0 s becomes 1 h 30 min, giving 5400 s.
+        If String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text) Or String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text) Or String.IsNullOrWhiteSpace(TDLogHoursTXT.Text) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            LogTimedDuration = 0
+            Exit Sub
+        End If
         Dim Seconds As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
         Dim Minutes As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
         Dim Hours As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
@@ -270,9 +279,10 @@ Partial Public Class CalorimetroForm
 
         If Hours > 600 Then
             MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            LogHoursTXT.Text = "00"
-            LogMinutesTXT.Text = "00"
-            LogSecondsTXT.Text = "10"
+            TDLogHoursTXT.Text = "00"
+            TDLogMinutesTXT.Text = "00"
+            TDLogSecondsTXT.Text = "10"
+            LogTimedDuration = 0
         Else
             LogTimedDuration = ((Hours * 3600) + (Minutes * 60) + Seconds)
         End If
@@ -320,9 +330,9 @@ Partial Public Class CalorimetroForm
         LogHoursTXT.Enabled = True
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        TDLogSecondsTXT.Enabled = True
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
         LogTimedCHBX.Enabled = True
@@ -478,11 +488,11 @@ Partial Public Class CalorimetroForm
     End Sub
 
     Private Sub CalcStatDuration()
-        ' Same parsing rules as the timed-log fields. The result is in seconds, for example 1 h 0
-        ' min 5 s gives 3605.
-        Dim Seconds As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim Minutes As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim Hours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        ' An empty box counts as zero. The result is in seconds, for example 1 h 0 min 5 s gives
+        ' 3605.
+        Dim Seconds As Integer = If(String.IsNullOrWhiteSpace(StatSecTXT.Text), 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim Minutes As Integer = If(String.IsNullOrWhiteSpace(StatMinTXT.Text), 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim Hours As Integer = If(String.IsNullOrWhiteSpace(StatHoursTXT.Text), 0, Convert.ToInt16(StatHoursTXT.Text))
         If Seconds > 60 Then
             Minutes = Minutes + Int(Seconds / 60)
             Seconds = Seconds Mod 60
