@@ -31,7 +31,7 @@ Partial Public Class Flussimetro
             '
             Try
                 '
-                _flux = Double.Parse(_flux, System.Globalization.CultureInfo.InvariantCulture)
+                _flux = Double.Parse(_flux.ToString(System.Globalization.CultureInfo.InvariantCulture), System.Globalization.CultureInfo.InvariantCulture)
                 '
                 FluxLBL.Text = _flux.ToString("#0.0")
                 '
