@@ -56,7 +56,7 @@ Partial Public Class MainForm
 
                 ' Trial parse. On failure the message is shown and no event is raised. The
                 ' invariant culture makes '.' the decimal point on any locale.
-                Dim c As Double = System.Double.Parse(MulFactorTXT.Text, CultureInfo.InvariantCulture)
+                Dim c As Double = System.Double.Parse(MulFactorTXT.Text.Replace(",", "."), CultureInfo.InvariantCulture)
 
 
             Catch ex As Exception
@@ -67,7 +67,7 @@ Partial Public Class MainForm
 
             End Try
 
-            RaiseEvent ChangeMulFactor(ActiveMdiChild, Double.Parse(MulFactorTXT.Text, CultureInfo.InvariantCulture))
+            RaiseEvent ChangeMulFactor(ActiveMdiChild, Double.Parse(MulFactorTXT.Text.Replace(",", "."), CultureInfo.InvariantCulture))
 
         End If
     End Sub
@@ -87,10 +87,7 @@ Partial Public Class MainForm
                 RaiseEvent SetProcessLimits(ActiveMdiChild, ProcessMax, ProcessMin, False)
             End If
         Else
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-
-                RaiseEvent SetProcessLimits(ActiveMdiChild, ProcessMax, ProcessMin, False)
-            End If
+            RaiseEvent SetProcessLimits(ActiveMdiChild, ProcessMax, ProcessMin, False)
 
         End If
     End Sub
@@ -294,15 +291,15 @@ Partial Public Class MainForm
         End If
     End Sub
     ''' <summary>
-    ''' No empty check: empty or non-integer text throws from Convert.ToInt16. Example: 0 h, 90 min,
-    ''' 30 s becomes 1 h 30 min 30 s, so 5430 s.
+    ''' An empty box counts as zero; non-integer text throws from Convert.ToInt16. Example: 0 h,
+    ''' 90 min, 30 s becomes 1 h 30 min 30 s, so 5430 s.
     ''' </summary>
     Private Sub CalcLogTimedDuration()
 
 
-        Dim tmp_sec As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim tmp_min As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim tmp_hr As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        Dim tmp_sec As Integer = If(String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text), 0, Convert.ToInt16(TDLogSecondsTXT.Text))
+        Dim tmp_min As Integer = If(String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text), 0, Convert.ToInt16(TDLogMinutesTXT.Text))
+        Dim tmp_hr As Integer = If(String.IsNullOrWhiteSpace(TDLogHoursTXT.Text), 0, Convert.ToInt16(TDLogHoursTXT.Text))
 
         If tmp_sec > 60 Then
 
@@ -351,7 +348,7 @@ Partial Public Class MainForm
 
             If Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
                 ' tmp is the radius in mm.
-                tmp = Double.Parse(CStr(CDbl(BeamCircDiamTXT.Text) / 2), CultureInfo.InvariantCulture)
+                tmp = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
                 ' Dividing by 10 turns mm into cm. Example: diameter 10 mm, radius 0.5 cm, area π
                 ' * 0.25 = 0.7854 cm².
                 tmp_area = Math.PI * (tmp / 10) * (tmp / 10)
@@ -445,7 +442,12 @@ Partial Public Class MainForm
 
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
 
-            tmp = Double.Parse(CStr(CDbl(BeamCircDiamTXT.Text) / 2), CultureInfo.InvariantCulture)
+            tmp = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
+
+            If tmp = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             ' The radius is limited to 0.01 to 99 mm, which is a diameter of 0.02 to 198 mm.
             ' Resetting the text to "2" raises TextChanged again with a valid value, giving 0.0314
@@ -482,8 +484,10 @@ Partial Public Class MainForm
         Dim waux As Double
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
 
-            waux = Double.Parse(BeamRectWidthTXT.Text, CultureInfo.InvariantCulture)
-            laux = Double.Parse(BeamRectLengthTXT.Text, CultureInfo.InvariantCulture)
+            If Not Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, waux) Or Not Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, laux) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             If waux < 0.01 Or waux > 99 Or laux < 0.01 Or laux > 99.0 Then
 
@@ -533,22 +537,27 @@ Partial Public Class MainForm
         Dim graphics As Drawing.Graphics = Drawing.Graphics.FromImage(memoryImage)
         graphics.CopyFromScreen(New Drawing.Point(0, 0), New Drawing.Point(0, 0), ScreenSize)
         graphics.Flush()
+        graphics.Dispose()
 
         SaveScreenShotDialog = New SaveFileDialog
         SaveScreenShotDialog.Filter = "BMP Files (*.bmp*)|*.bmp"
         SaveScreenShotDialog.CreatePrompt = True
         SaveScreenShotDialog.OverwritePrompt = True
+        SaveScreenShotDialog.InitialDirectory = System.Windows.Forms.Application.StartupPath
 
 
         If SaveScreenShotDialog.ShowDialog() = DialogResult.OK Then
 
-            SaveScreenShotDialog.InitialDirectory = System.Windows.Forms.Application.StartupPath
             If SaveScreenShotDialog.FileName <> "" Then
-                memoryImage.Save(SaveScreenShotDialog.FileName)
+                memoryImage.Save(SaveScreenShotDialog.FileName, Drawing.Imaging.ImageFormat.Bmp)
             End If
+            memoryImage.Dispose()
+            SaveScreenShotDialog.Dispose()
             Exit Sub
 
         End If
+        memoryImage.Dispose()
+        SaveScreenShotDialog.Dispose()
     End Sub
 
     Private Sub MoreDecimalsBTN_Click(sender As System.Object, e As System.EventArgs) Handles MoreDecimalsBTN.Click
