@@ -253,7 +253,7 @@ Partial Class MainForm
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 74!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 89!))
-        Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel16, 6, 0)
@@ -747,7 +747,7 @@ Partial Class MainForm
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 205!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 20!))
-        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 5, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 4, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel15, 2, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel3, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel7, 1, 0)
@@ -1211,7 +1211,7 @@ Partial Class MainForm
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 106!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 120!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 228!))
-        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel19, 5, 0)
+        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel19, 4, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel12, 2, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel10, 3, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel9, 1, 0)
@@ -1874,7 +1874,7 @@ Partial Class MainForm
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments)
         Me.OpenLoggedDataDialog.ReadOnlyChecked = true
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
