@@ -440,25 +440,26 @@ Public Class Miniature
             FT_Status = FT_Read_String(COM_Handle, LPCom_Received, Queue, NumBytesRead)
             Try
                 Dim StatusValue As UInt16
-                ' The reply is expected to carry a decimal number in characters 2 to 6. It is
-                ' turned into a 16-character binary string, so Status(15) is the lowest bit. For
-                ' example, "00005" gives 5, which becomes "0000000000000101", and Status(15) is
-                ' "1". If parsing fails, Status keeps the value from the previous pass.
-                StatusValue = Convert.ToInt16(LPCom_Received.Substring(2, 5))
+                ' The reply is expected to carry a decimal number in characters 2 to 6, or 2 to 4
+                ' for PC-Plug V2. It is turned into a 16-character binary string, so Status(15) is
+                ' the lowest bit. For example, "00005" gives 5, which becomes "0000000000000101",
+                ' and Status(15) is "1". If parsing fails, Status keeps the value from the previous
+                ' pass.
+                StatusValue = Convert.ToInt16(LPCom_Received.Substring(2, If(Me.devicedescription = "PCPlug_V2", 3, 5)))
                 ' Convert Decimal into Binary
                 Status = Convert.ToString(StatusValue, 2).PadLeft(16, "0"c)
             Catch
             End Try
 
             ' Check if head is present
-            If Status(15) = "1" Then
+            If Status.Length = 16 AndAlso Status(15) = "1" Then
                 Me.CheckForHeadThreadFlag = False
                 OpenComFlag = False
                 ' BeginInvoke is needed because this loop runs on its own thread and Run touches
                 ' controls and opens forms. The flag is cleared first so the loop ends after this
                 ' pass. OpenComFlag is set to False so Run reuses the handle that is already open
                 ' instead of opening the device again.
-                Me.BeginInvoke(Sub() Run("Plus2"))
+                Me.BeginInvoke(Sub() Run(If(Me.devicedescription = "PCPlug_V2", "PCPlug_V2", "Plus2")))
 
             Else
                 Thread.Sleep(500)
@@ -688,7 +689,11 @@ Public Class Miniature
         FT_Status = FT_Read_String(COM_Handle, LPCom_Received, Queue, NumBytesRead)
         ' The EEPROM type is read from characters 3 and 4 of the reply. Run compares it with 56
         ' and 66.
-        eepromType = Convert.ToInt16(LPCom_Received.Substring(3, 2))
+        Try
+            eepromType = Convert.ToInt16(LPCom_Received.Substring(3, 2))
+        Catch
+            Return False
+        End Try
 
         FT_Status = FT_Write_String(COM_Handle, "*KEFUN:", 7, NumBytesUsed)
         Thread.Sleep(50)
@@ -697,9 +702,13 @@ Public Class Miniature
         FT_Status = FT_Read_String(COM_Handle, LPCom_Received, Queue, NumBytesRead)
         ' This is read from characters 2 and 3. It stays 0 until a Plus2 open gets this far, and 0
         ' selects the old form.
-        kefun = Convert.ToInt16(LPCom_Received.Substring(2, 2))
+        Try
+            kefun = Convert.ToInt16(LPCom_Received.Substring(2, 2))
+        Catch
+            Return False
+        End Try
         ' Only the status of this last read decides the result. Earlier steps fail the open only
-        ' when a reply is empty.
+        ' when a reply is empty or cannot be read.
         If FT_Status <> 0 Then
             Return False
         Else
