@@ -178,8 +178,8 @@ Public Class NeedleGraph
             Me.MaxLBL.Text = "------"
             MinLBL.Text = "------"
             tunevalue = 0
-            Min = minbeforetuning
             Max = maxbeforetuning
+            Min = minbeforetuning
         End If
     End Sub
 
@@ -301,6 +301,8 @@ Public Class NeedleGraph
             g.DrawString(value, f, b, pos)
             i += 1
         Next
+        f.Dispose()
+        b.Dispose()
     End Sub
 
     Private Sub PaintBar(ByVal g As Graphics, ByVal outerRect As RectangleF, ByVal innerRect As RectangleF, ByVal a As Double, ByVal width As Single, ByVal c As Color)
@@ -329,6 +331,7 @@ Public Class NeedleGraph
         textformat.FormatFlags = CType(0, StringFormatFlags)
         textformat.Trimming = StringTrimming.None
         _MeasureText = g.MeasureString(text, f, maxwidth, textformat)
+        textformat.Dispose()
 
         Return _MeasureText
     End Function
