@@ -208,6 +208,7 @@ Partial Public Class Plus2FORM
 
     Public Sub SetPowerMode()
 
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 1
         AccAccCHBX.Enabled = True
         AccNaturalCHBX.Enabled = True
@@ -235,8 +236,10 @@ Partial Public Class Plus2FORM
             MeasureUnit = MeasureUnit + "/cm2"
         End If
 
-        StatModeCMB.Items.Add("Repeated")
-        StatModeCMB.Items.Add("Single")
+        If Not StatModeCMB.Items.Contains("Repeated") Then
+            StatModeCMB.Items.Add("Repeated")
+            StatModeCMB.Items.Add("Single")
+        End If
         StatHoursTXT.Enabled = True
         StatMinTXT.Enabled = True
         StatSecTXT.Enabled = True
@@ -244,9 +247,9 @@ Partial Public Class Plus2FORM
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
 
-        ' The current index is saved as the energy setting before the power/fit one is loaded.
-        ' Reversing these two lines would overwrite one setting with the other.
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        ' Leaving energy mode, the index is saved as the energy setting before the power/fit one
+        ' is loaded. Reversing these two lines would overwrite one setting with the other.
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
 
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
         StatisticsCTRL1.ResetDisplay()
@@ -268,6 +271,7 @@ Partial Public Class Plus2FORM
 
     Public Sub SetFitMode()
 
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 3
         ' Fit mode always uses acceleration mode 1. Both acceleration checkboxes are locked.
         SetAccelerationMode(1)
@@ -290,7 +294,7 @@ Partial Public Class Plus2FORM
         LogHoursTXT.Enabled = False
         LogMinutesTXT.Enabled = False
         LogSecondsTXT.Enabled = False
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
         StatisticsCTRL1.ResetDisplay()
         StatisticsCTRL1.ResetValues()
@@ -332,8 +336,8 @@ Partial Public Class Plus2FORM
             MessageBox.Show("ZEROING necessary before switching to energy mode", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' The click handler has already checked EnergyCHBX, so it is unchecked again here.
             EnergyCHBX.CheckState = CheckState.Unchecked
-            PowerCHBX.CheckState = CheckState.Checked
-            FitCHBX.CheckState = CheckState.Checked
+            PowerCHBX.CheckState = If(MeasureMode = 1, CheckState.Checked, CheckState.Unchecked)
+            FitCHBX.CheckState = If(MeasureMode = 3, CheckState.Checked, CheckState.Unchecked)
             Application.DoEvents()
             Exit Sub
         End If
@@ -774,9 +778,7 @@ Partial Public Class Plus2FORM
                 SetProcessLimits(ProcessMax, ProcessMin, False)
             End If
         Else
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
 
         End If
     End Sub
