@@ -460,6 +460,8 @@ Partial Public Class PLUSForm
 
             Number.NumericSlideVal = 9999999
 
+            StatisticsCTRL1.OverflowLBL.Text = "OVERFLOW ADC"
+            StatisticsCTRL1.OverflowLBL.ForeColor = SystemColors.ControlText
             StatisticsCTRL1.OverflowLBL.Visible = True
             StatisticsCTRL1.OverflowLBL.BringToFront()
 
@@ -469,8 +471,8 @@ Partial Public Class PLUSForm
 
         Else
 
-            ' The label text and colour set here stay after the alarm clears, because the other
-            ' branches only change its visibility.
+            ' The label text and colour set here stay after the alarm clears, until an overflow
+            ' branch sets its own.
             If PLUSSamples1.Cool = True Then
 
                 Number.NumericValueLBL.Text = "-----"
@@ -634,6 +636,7 @@ Partial Public Class PLUSForm
 
     Public Sub SetPowerMode()
 
+        Dim previousMode As Integer = MeasureMode
         MeasureMode = 1
 
         'change graph label
@@ -655,7 +658,7 @@ Partial Public Class PLUSForm
         LogSecondsTXT.Enabled = True
 
         'set measurement mode
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If previousMode = 2 Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
 
         StatisticsCTRL1.ResetDisplay()
@@ -678,10 +681,17 @@ Partial Public Class PLUSForm
 
     Public Sub SetFitMode()
 
+        Dim previousMode As Integer = MeasureMode
         MeasureMode = 3
 
         EnergyFitChart.Y_Title = "Power"
         MeasureUnit = "W"
+
+        If previousMode = 2 Then
+            plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        ElseIf previousMode = 1 Then
+            plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+        End If
 
         'Energy mode
         StatModeCMB.Items.Remove("Repeated")
@@ -696,8 +706,7 @@ Partial Public Class PLUSForm
         LogMinutesTXT.Enabled = False
         LogSecondsTXT.Enabled = False
 
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
+        If plus2formSettings.PowerFitStatMode < StatModeCMB.Items.Count Then StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
 
         StatisticsCTRL1.ResetDisplay()
         StatisticsCTRL1.ResetValues()
@@ -766,8 +775,8 @@ Partial Public Class PLUSForm
             ' On rejection MeasureMode is unchanged and the previous mode keeps running.
             MessageBox.Show("ZEROING necessary before switching to energy mode", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             EnergyCHBX.CheckState = CheckState.Unchecked
-            PowerCHBX.CheckState = CheckState.Checked
-            FitCHBX.CheckState = CheckState.Checked
+            PowerCHBX.CheckState = If(MeasureMode = 1, CheckState.Checked, CheckState.Unchecked)
+            FitCHBX.CheckState = If(MeasureMode = 3, CheckState.Checked, CheckState.Unchecked)
             Application.DoEvents()
         Else
 
@@ -941,6 +950,8 @@ Partial Public Class PLUSForm
 
                         Number.NumericSlideVal = 9999999
 
+                        StatisticsCTRL1.OverflowLBL.Text = "OVERFLOW ADC"
+                        StatisticsCTRL1.OverflowLBL.ForeColor = SystemColors.ControlText
                         StatisticsCTRL1.OverflowLBL.Visible = True
                         StatisticsCTRL1.OverflowLBL.BringToFront()
 
