@@ -218,10 +218,9 @@ Partial Public Class PLUSForm
         plus2formSettings.StatMin = Me.StatMinTXT.Text
         plus2formSettings.StatSec = Me.StatSecTXT.Text
 
-        ' Duration is stored in seconds, e.g. 1 h, 2 min, 30 s gives 3600 + 120 + 30 = 3750. CDbl
-        ' throws if any of the three boxes holds empty or non-numeric text, and then Settings.Save
-        ' is never reached.
-        plus2formSettings.StatDuration = CDbl(plus2formSettings.StatHours) * 3600 + CDbl(plus2formSettings.StatMin) * 60 + CDbl(plus2formSettings.StatSec)
+        ' Duration is stored in seconds, e.g. 1 h, 2 min, 30 s gives 3600 + 120 + 30 = 3750. A box
+        ' holding empty or non-numeric text counts as zero.
+        plus2formSettings.StatDuration = Val(plus2formSettings.StatHours) * 3600 + Val(plus2formSettings.StatMin) * 60 + Val(plus2formSettings.StatSec)
         'Save Stat file directory
         plus2formSettings.DirectoryFileStat = SaveStatDir
         'Save Stat Mode Power Fit
@@ -266,6 +265,7 @@ Partial Public Class PLUSForm
     End Sub
 
     Private Sub ApplySettingsPlus2Form()
+        _plus2SettingsApplied = True
         Settings.SettingsKey = HeadSerial
 
         ' Reload discards values not yet saved and re-reads the stored set for this head's key.
@@ -302,13 +302,15 @@ Partial Public Class PLUSForm
 
     End Sub
 
+    Private _plus2SettingsApplied As Boolean
+
     ''' <summary>
-    ''' Stored settings are re-applied every time the form gets focus, so on-screen edits not yet
-    ''' saved are overwritten by the stored values.
+    ''' Stored settings are applied when the form gets focus only if Run has not applied them yet,
+    ''' so later focus changes keep on-screen edits not yet saved.
     ''' </summary>
     Private Sub PcPlugForm_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
 
-        ApplySettingsPlus2Form()
+        If Not _plus2SettingsApplied Then ApplySettingsPlus2Form()
 
     End Sub
     ''' <summary>
