@@ -239,9 +239,8 @@ Partial Public Class PLUSForm
         Dim LambdaCmd As String = String.Empty
         ' The head reports the wavelength as a power of two (01, 02, 04, 08, 16, 32), but *SETLAM
         ' takes the ordinal 1 to 6. For example, YAG is set with "*SETLAM 3:" and reads back as
-        ' "04". An unmatched code leaves the label empty, and a reply shorter than two characters
-        ' makes Substring throw.
-        Select Case Lambda.Substring(0, 2)
+        ' "04". An unmatched code, or a reply shorter than two characters, leaves the label empty.
+        Select Case If(Lambda.Length >= 2, Lambda.Substring(0, 2), String.Empty)
             Case "01"
                 LambdaCmd = "CO2"
             Case "02"
@@ -358,7 +357,7 @@ Partial Public Class PLUSForm
             Else
                 NumericValue = Number.NumericValueLBL.Text
             End If
-            Dim indexdecimalpoint As Integer = NumericValue.LastIndexOf(".")
+            Dim indexdecimalpoint As Integer = NumericValue.LastIndexOfAny(New Char() {".", ","})
             ' A point at index 2 means two integer digits, so four decimals would exceed the
             ' five-digit limit. For example, "12.3456" drops to three decimals.
             If indexdecimalpoint = 2 Then
@@ -379,6 +378,7 @@ Partial Public Class PLUSForm
         Graph.CopyFromScreen(New Point(Rect.Left, Rect.Top), _
                              New Point(0, 0), Rect.Size)
         Graph.Flush()
+        Graph.Dispose()
 
         SaveScreenShotDialog = New SaveFileDialog()
         SaveScreenShotDialog.Filter = "BMP Files (*.bmp*)|*.bmp"
@@ -388,10 +388,11 @@ Partial Public Class PLUSForm
         If SaveScreenShotDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' An empty file name writes nothing.
             If SaveScreenShotDialog.FileName <> "" Then
-                Screen_Image.Save(SaveScreenShotDialog.FileName)
+                Screen_Image.Save(SaveScreenShotDialog.FileName, Imaging.ImageFormat.Bmp)
             End If
         End If
 
+        Screen_Image.Dispose()
     End Sub
     ' <-- ScreenShot Button Click
 
@@ -459,8 +460,10 @@ Partial Public Class PLUSForm
 
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
-                ' With the invariant culture only "." is the decimal separator.
-                AverageVal = Double.Parse(AverageTXT.Text, Globalization.CultureInfo.InvariantCulture)
+                ' A comma is read as the decimal point; with the invariant culture only "." is the separator.
+                Dim parsedAverage As Double
+                If Not Double.TryParse(AverageTXT.Text.Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, parsedAverage) Then Exit Sub
+                AverageVal = parsedAverage
 
                 Select Case AverageVal
                     Case 0
@@ -798,7 +801,7 @@ Public Class PLUSSAMPLES
     Public Function AccessBlockCOM(ByVal Command As String, ByVal Spaces As Integer) As String
 
         Try
-            Threading.Monitor.TryEnter(SerialComLock, 500)
+            If Not Threading.Monitor.TryEnter(SerialComLock, 500) Then Return Nothing
             Try
                 Dim numbytes_written As Integer = 0
                 Dim data As String = ""
