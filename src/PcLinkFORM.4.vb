@@ -288,9 +288,9 @@ Partial Public Class PcLinkFORM
         plus2formSettings.StatHours = Me.StatHoursTXT.Text
         plus2formSettings.StatMin = Me.StatMinTXT.Text
         plus2formSettings.StatSec = Me.StatSecTXT.Text
-        ' The three fields must hold whole numbers. For example, 1 h, 2 min and 3 s give 1*3600 +
+        ' An empty or non-numeric field counts as 0. For example, 1 h, 2 min and 3 s give 1*3600 +
         ' 2*60 + 3 = 3723 seconds.
-        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        plus2formSettings.StatDuration = Val(plus2formSettings.StatHours) * 3600 + Val(plus2formSettings.StatMin) * 60 + Val(plus2formSettings.StatSec)
 
         plus2formSettings.DirectoryFileStat = SaveStatDir
         ' With no mode selected, both stored stat modes keep their previous values.
