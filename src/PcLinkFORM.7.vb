@@ -231,9 +231,7 @@ Partial Public Class PcLinkFORM
             End If
         Else
             'GET PROCESS LIMITS VALUES IF ANY AND TURN OFF IF EXISTING
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
     End Sub
 
@@ -315,6 +313,8 @@ Partial Public Class PcLinkFORM
 #End Region
 
 #Region "LOGGING CONTROLS AND ROUTINES"
+    Private LogSamplingValid As Boolean
+
     'TEST THE VALIDITY OF THE VALUE INSERTED. ALLOW ONLY NUMERIC CHARS PLUS BACKSPACE BTWN 0 AND 9
     Private Sub Log_CTRLS_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs) Handles LogHoursTXT.KeyPress, LogMinutesTXT.KeyPress
         ' Digits pass through. Control keys such as backspace pass, except Enter, which recomputes
@@ -357,6 +357,7 @@ Partial Public Class PcLinkFORM
 
     'CALCULATE LOGGING SAMPLING RATE IN MS FROM HOURS, MINUTES AND SECONDS
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
 
             Dim Temp As Double = Double.Parse(LogSecondsTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
@@ -371,24 +372,25 @@ Partial Public Class PcLinkFORM
             Dim Hrs As Int32 = Convert.ToInt16(LogHoursTXT.Text)
 
             ' Overflow is carried into the next unit. For example, 90 s becomes 1 min 30 s, and 75
-            ' min becomes 1 h 15 min. Exactly 60 is left as typed.
+            ' min becomes 1 h 15 min. Exactly 60 is left as typed. The seconds box keeps its
+            ' fraction, so 90.5 s becomes 1 min "30.5".
             If Sec > 60 Then
                 Min += Int(Sec / 60)
                 Sec = Sec Mod 60
                 LogMinutesTXT.Text = Min.ToString("#00")
-                LogSecondsTXT.Text = Sec.ToString("#00")
+                LogSecondsTXT.Text = (Sec + Msec / 1000).ToString("#00.###")
             End If
             If Min > 60 Then
                 Hrs += Int(Min / 60)
                 Min = Min Mod 60
                 LogHoursTXT.Text = Hrs.ToString("#00")
                 LogMinutesTXT.Text = Min.ToString("#00")
-                LogSecondsTXT.Text = Sec.ToString("#00")
+                LogSecondsTXT.Text = (Sec + Msec / 1000).ToString("#00.###")
             End If
 
-            ' On this path the fields are reset to 10 s, but LogSamplingRate keeps its previous
-            ' value.
-            If Hrs > 2 Then
+            ' On this path the fields are reset to 10 s, LogSamplingRate keeps its previous value
+            ' and LogSamplingValid stays False, so SAVE does not start logging.
+            If (Hrs * 3600 + Min * 60 + Sec) * 1000 + Msec > 7200000 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -397,6 +399,7 @@ Partial Public Class PcLinkFORM
                 ' The result is in milliseconds. For example, 0 h 1 min 2.5 s gives (62) * 1000 +
                 ' 500 = 62500 ms.
                 LogSamplingRate = (Hrs * 3600 + Min * 60 + Sec) * 1000 + Msec
+                LogSamplingValid = True
             End If
 
         Else
@@ -409,6 +412,8 @@ Partial Public Class PcLinkFORM
         ' logging.
         If String.Compare(sender.text, "SAVE...") = 0 Then
 
+            CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
 
@@ -424,7 +429,6 @@ Partial Public Class PcLinkFORM
                 LogTimedDuration = 0
             End If
 
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else
             StopLogging()
@@ -467,6 +471,12 @@ Partial Public Class PcLinkFORM
 
     Private Sub CalcLogTimedDuration()
 
+        If String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text) Or String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text) Or String.IsNullOrWhiteSpace(TDLogHoursTXT.Text) Then
+            MessageBox.Show("Please complete all timed logging duration fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            LogTimedDuration = 0
+            Exit Sub
+        End If
+
         Dim Sec As Int32 = Convert.ToInt16(TDLogSecondsTXT.Text)
         Dim Min As Int32 = Convert.ToInt16(TDLogMinutesTXT.Text)
         Dim Hrs As Int32 = Convert.ToInt16(TDLogHoursTXT.Text)
@@ -488,9 +498,10 @@ Partial Public Class PcLinkFORM
         ' 600 h = 2,160,000 s, which fits in Int32.
         If Hrs > 600 Then
             MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            LogHoursTXT.Text = "00"
-            LogMinutesTXT.Text = "00"
-            LogSecondsTXT.Text = "10"
+            TDLogHoursTXT.Text = "00"
+            TDLogMinutesTXT.Text = "00"
+            TDLogSecondsTXT.Text = "10"
+            LogTimedDuration = 0
         Else
             ' The result is in seconds, unlike the sampling rate, which is in ms.
             LogTimedDuration = (Hrs * 3600 + Min * 60 + Sec)
@@ -544,9 +555,9 @@ Partial Public Class PcLinkFORM
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
 
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        TDLogSecondsTXT.Enabled = True
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
         LogTimedCHBX.Enabled = True
@@ -705,9 +716,9 @@ Partial Public Class PcLinkFORM
 
     Private Sub CalcStatDuration()
 
-        Dim Sec As Int32 = Convert.ToInt16(StatSecTXT.Text)
-        Dim Min As Int32 = Convert.ToInt16(StatMinTXT.Text)
-        Dim Hrs As Int32 = Convert.ToInt16(StatHoursTXT.Text)
+        Dim Sec As Int32 = If(String.IsNullOrWhiteSpace(StatSecTXT.Text), 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim Min As Int32 = If(String.IsNullOrWhiteSpace(StatMinTXT.Text), 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim Hrs As Int32 = If(String.IsNullOrWhiteSpace(StatHoursTXT.Text), 0, Convert.ToInt16(StatHoursTXT.Text))
 
         If Sec > 60 Then
 
