@@ -293,7 +293,7 @@ Partial Public Class PcLinkFORM
             End If
 
             Dim IndexLastPoint As Integer
-            IndexLastPoint = Samplestring.LastIndexOf(".")
+            IndexLastPoint = Samplestring.LastIndexOfAny(New Char() {".", ","})
             If IndexLastPoint = 2 Then
                 Decimals = "#0.000"
             End If
@@ -309,6 +309,7 @@ Partial Public Class PcLinkFORM
         ' at that moment is in the image.
         Gr.CopyFromScreen(New Point(FormSizeRect.Left, FormSizeRect.Top), New Drawing.Point(0, 0), FormSizeRect.Size)
         Gr.Flush()
+        Gr.Dispose()
 
         SaveScreenShotDialog = New SaveFileDialog()
         SaveScreenShotDialog.Filter = "BMP Files (*.bmp)|*.bmp"
@@ -320,9 +321,11 @@ Partial Public Class PcLinkFORM
         If SaveScreenShotDialog.ShowDialog = DialogResult.OK Then
             ' A cancelled dialog or an empty name saves nothing.
             If Not SaveScreenShotDialog.FileName = "" Then   'Check if user select a filename
-                Screenshot.Save(SaveScreenShotDialog.FileName)
+                Screenshot.Save(SaveScreenShotDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
+        SaveScreenShotDialog.Dispose()
+        Screenshot.Dispose()
 
     End Sub
 
@@ -390,10 +393,8 @@ Partial Public Class PcLinkFORM
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    ' Parsing follows the current culture, so the decimal separator depends on the
-                    ' locale. NumberStyles.Any also accepts group separators, so where ',' groups
-                    ' digits it is not read as a decimal point.
-                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    ' Both '.' and ',' are read as the decimal separator, whatever the locale.
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
                     If AverageVal = 0 Then
                         AverageLBL.Visible = False
                         ToolStripSeparator2.Visible = False
@@ -479,6 +480,8 @@ Public Class PcLinkSAMPLES
 
     Private objwriter As System.IO.StreamWriter
     Private Readingtimer As Timers.Timer
+    ' True while the head stays removed, so its warning is shown once.
+    Private _headGoneShown As Boolean
 #End Region
 
     Public Property StatCTRL As StatisticsCTRL
@@ -676,8 +679,13 @@ Public Class PcLinkSAMPLES
         End If
         If String.Compare(StatusString(5), "0") = 0 Then
             ReadDataThreadflag = False
-            MessageBox.Show("WARNING! Sensor head has been disconnected from electronics!", "CRTICAL ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            RaiseEvent HeadDisconnected()
+            If Not _headGoneShown Then
+                _headGoneShown = True
+                MessageBox.Show("WARNING! Sensor head has been disconnected from electronics!", "CRTICAL ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                RaiseEvent HeadDisconnected()
+            End If
+        Else
+            _headGoneShown = False
         End If
         If String.Compare(StatusString(4), "1") = 0 Then
             Cool = True
@@ -703,7 +711,7 @@ Public Class PcLinkSAMPLES
     ''' </summary>
     Public Function AccessBlockCOM(ByVal Command As String, ByVal Spaces As Integer) As String
         Try
-            System.Threading.Monitor.TryEnter(SerialComLock, 500)
+            If Not System.Threading.Monitor.TryEnter(SerialComLock, 500) Then Return Nothing
             Try
                 Dim StringWrittenLength As Integer = 0, StringReceived As String = "", BytesInReadQ As Integer = 0, BytesWritten As Integer = 0, BytesReceived As Integer = 0
 
