@@ -248,7 +248,7 @@ Partial Class PcLinkFORM
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 76.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 210.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel16, 6, 0)
@@ -745,7 +745,7 @@ Partial Class PcLinkFORM
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 385.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 125.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 5, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 4, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel15, 2, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel3, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel7, 1, 0)
@@ -2012,7 +2012,7 @@ Partial Class PcLinkFORM
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments)
         Me.OpenLoggedDataDialog.ReadOnlyChecked = True
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
