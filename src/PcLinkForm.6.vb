@@ -273,6 +273,8 @@ Partial Public Class PcLinkFORM
         '-----------------SAMPLE Overflow  process ---------------------------------------
 
         If PcLinkSamples1.Overflow And MeasureMode = 1 Then
+            StatisticsCTRL1.OverflowLBL.Text = "OVERFLOW ADC"
+            StatisticsCTRL1.OverflowLBL.ForeColor = SystemColors.ControlText
             Number.NumericValueLBL.Text = "-----"
             Graphnumber.NumValueLBL.Text = "-----"
             ' 9999999 drives the slide bar to its end while there is no valid reading.
@@ -287,8 +289,7 @@ Partial Public Class PcLinkFORM
             Number.NumericValueLBL.Text = "-----"
             Graphnumber.NumValueLBL.Text = "-----"
             Number.NumericSlideVal = 9999999
-            ' This text and colour stay on OverflowLBL afterwards. The overflow branch only
-            ' changes its visibility.
+            ' The overflow branch sets its own text and colour.
             StatisticsCTRL1.OverflowLBL.Text = "COOL HEAD!!"
             StatisticsCTRL1.OverflowLBL.ForeColor = Color.Red
             StatisticsCTRL1.OverflowLBL.Visible = True
@@ -477,13 +478,14 @@ Partial Public Class PcLinkFORM
 
         'stops measure
         'set measuremode variable to 1
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 1
         TrendGraph.Y_Title = "Power"
         MeasureUnit = "W"
         ' change combos
 
-        StatModeCMB.Items.Add("Repeated") 'at this time, minimum item is repeated
-        StatModeCMB.Items.Add("Single")
+        If Not StatModeCMB.Items.Contains("Repeated") Then StatModeCMB.Items.Add("Repeated") 'at this time, minimum item is repeated
+        If Not StatModeCMB.Items.Contains("Single") Then StatModeCMB.Items.Add("Single")
 
         StatHoursTXT.Enabled = True
         StatMinTXT.Enabled = True
@@ -494,7 +496,7 @@ Partial Public Class PcLinkFORM
 
         ' The energy statistics mode is saved before the power and fit mode is restored, so each
         ' mode keeps its own choice.
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
         StatisticsCTRL1.ResetDisplay()
         StatisticsCTRL1.ResetValues()
@@ -524,6 +526,7 @@ Partial Public Class PcLinkFORM
     '-----------------------------------FIT MODE-----------------------------------------------------------
     Public Sub SetFitMode()
 
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 3
         EnergyFitChart.Y_Title = "Power"
 
@@ -539,7 +542,7 @@ Partial Public Class PcLinkFORM
         LogMinutesTXT.Enabled = False
         LogSecondsTXT.Enabled = False
 
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
         StatisticsCTRL1.ResetDisplay()
         StatisticsCTRL1.ResetValues()
