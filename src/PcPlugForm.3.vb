@@ -187,9 +187,9 @@ Partial Public Class PcPlugForm
 		plus2formSettings.StatHours = StatHoursTXT.Text
 		plus2formSettings.StatMin = StatMinTXT.Text
 		plus2formSettings.StatSec = StatSecTXT.Text
-		' Duration in seconds, e.g. 1 h, 2 min, 3 s gives 3600 + 120 + 3 = 3723. CDbl throws if
-		' any of the three texts is empty or not numeric.
-		plus2formSettings.StatDuration = CType(CDbl(plus2formSettings.StatHours) * 3600 + CDbl(plus2formSettings.StatMin) * 60 + CDbl(plus2formSettings.StatSec), Integer)
+		' Duration in seconds, e.g. 1 h, 2 min, 3 s gives 3600 + 120 + 3 = 3723. A text that is
+		' empty or not numeric counts as zero.
+		plus2formSettings.StatDuration = CType(Val(plus2formSettings.StatHours) * 3600 + Val(plus2formSettings.StatMin) * 60 + Val(plus2formSettings.StatSec), Integer)
 		plus2formSettings.DirectoryFileStat = SaveStatDir
 		' Stat mode is stored per measure mode: modes 1 and 3 use the PowerFit slot, mode 2 uses
 		' the Energy slot.
@@ -275,6 +275,7 @@ Partial Public Class PcPlugForm
 							MessageBoxButtons.OK, MessageBoxIcon.Error)
 			GlobalErrorFlag = True
 			Me.Close()
+			Exit Sub
 		End If
 		' 9600 baud, 8 data bits, stop bits and parity passed as 0, no flow control, then 500 ms
 		' read and 100 ms write timeouts.
@@ -291,6 +292,7 @@ Partial Public Class PcPlugForm
 							MessageBoxButtons.OK, MessageBoxIcon.Error)
 			GlobalErrorFlag = True
 			Me.Close()
+			Exit Sub
 		End If
 
 #Region "Ask Head Type and load settings and defind areas"
