@@ -62,8 +62,8 @@ Partial Public Class PcPlugForm
 
     Private Sub PcPlugForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
-        ' After an error or a disconnect, the port is not talked to or closed again and settings
-        ' are not saved.
+        ' After an error or a disconnect, the port is not talked to again and settings are not
+        ' saved; after an error the handle is still closed.
         If Not Me.GlobalErrorFlag And Not Me.DeviceDisconnectedFlag Then
 
             DataLogging1.StopSave(False)
@@ -75,6 +75,10 @@ Partial Public Class PcPlugForm
             Dim result = SendSerialCommand("*EPOWER:")
             ' Settings are saved only on a normal close, after the power-restore command.
             SaveSettingsPlus2Form()
+
+            FT_Close(COMHandle)
+
+        ElseIf Me.GlobalErrorFlag Then
 
             FT_Close(COMHandle)
 
@@ -359,7 +363,7 @@ Partial Public Class PcPlugForm
                         Me.Number.SlideMax = Math.Round(PcPlugEEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                         Me.Number.SlideMin = 0
                         Me.Number.SlideMinLabel = "0"
-                        Me.NeedleGraph1.Max = Math.Round(PcPlugEEPROM1.FSSCH / 10 * _RangesMulFact * MultiplyFactor / _area, 1)
+                        Me.NeedleGraph1.Max = Math.Round(PcPlugEEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                 End Select
 
             Case 2
