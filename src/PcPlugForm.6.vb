@@ -37,10 +37,7 @@ Partial Public Class PcPlugForm
             End If
         Else
             'clear and disable PROCESSMAX and PROCESSMIN message to GRAPHS and disable on SetLimitsLocalFLAG
-            If (ProcessMax > ProcessMin And ProcessMin < ProcessMax) Then
-                'Send message with MAX and MIN to graphs on SetLimitsLocalFLAG
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
     End Sub
     'TEXT CHANGED ON Max and MIN limits
@@ -128,6 +125,8 @@ Partial Public Class PcPlugForm
     End Sub
     '''''''''''' CLOSE SECTION - LIMITS ''''''''''''
     '''''''''''' OPEN SECTION - DATA LOGGING ''''''''''''
+    Private LogSamplingValid As Boolean
+
     'REJECT ALL NON NUMBER ENTRIES
     Private Sub Log_CTRLS_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles LogHoursTXT.KeyPress, LogMinutesTXT.KeyPress
         ' Digits pass untouched. Backspace and other control keys pass too, except Return, which
@@ -172,6 +171,7 @@ Partial Public Class PcPlugForm
     End Sub
     'RECALC SAMPLING
     Private Sub CalcSampling()
+        LogSamplingValid = False
         'recalc sampling from units of seconds milliseconds (assume time above 1 second displayed in seconds)
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And _
             Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And _
@@ -190,13 +190,13 @@ Partial Public Class PcPlugForm
             Dim LogHours As Integer = Convert.ToInt16(LogHoursTXT.Text)
 
             ' Carry happens only above 60, so exactly 60 seconds stays as 60. For example, 125 s
-            ' adds 2 minutes and leaves 5 s. The rewritten box holds whole seconds only, so the
-            ' fraction still counts toward this rate but is no longer shown.
+            ' adds 2 minutes and leaves 5 s. The rewritten box keeps the fraction, so 125.5 s
+            ' becomes "05.5".
             If LogSeconds > 60 Then
                 LogMinutes = LogMinutes + (Int(LogSeconds / 60))
                 LogSeconds = LogSeconds Mod 60
                 LogMinutesTXT.Text = LogMinutes.ToString("#00")
-                LogSecondsTXT.Text = LogSeconds.ToString("#00")
+                LogSecondsTXT.Text = (LogSeconds + LogMilliSeconds / 1000).ToString("#00.###")
             End If
 
             'convert minutes
@@ -205,13 +205,13 @@ Partial Public Class PcPlugForm
                 LogMinutes = LogMinutes Mod 60
                 LogHoursTXT.Text = LogHours.ToString("#00")
                 LogMinutesTXT.Text = LogMinutes.ToString("#00")
-                LogSecondsTXT.Text = LogSeconds.ToString("#00")
+                LogSecondsTXT.Text = (LogSeconds + LogMilliSeconds / 1000).ToString("#00.###")
             End If
 
-            ' The limit tests hours alone, after the carries above. On rejection the boxes reset
+            ' The limit tests the total time, after the carries above. On rejection the boxes reset
             ' to 00:00:10 and LogSamplingRate keeps its previous value. Otherwise the rate is in
             ' milliseconds, so 00:01:30.5 gives (0 + 60 + 30) * 1000 + 500 = 90500.
-            If LogHours > 2 Then
+            If LogHours > 2 OrElse ((LogHours * 3600) + (LogMinutes * 60) + LogSeconds) * 1000 + LogMilliSeconds > 7200000 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -219,6 +219,7 @@ Partial Public Class PcPlugForm
             Else
                 'update logger sampling
                 LogSamplingRate = ((LogHours * 3600) + (LogMinutes * 60) + LogSeconds) * 1000 + LogMilliSeconds
+                LogSamplingValid = True
             End If
         Else
             ' If any field is empty, LogSamplingRate is left unchanged.
@@ -231,12 +232,14 @@ Partial Public Class PcPlugForm
         ' caption means a log is running, so renaming the caption here or in
         ' StartLogging/StopLogging changes which branch runs.
         If String.Compare(sender.text, "SAVE...") = 0 Then
+            'Pass the Log sampling to local SampleRate variable inside Datalogger.vb
+            CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
             'if Log timed is checked
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
                 ' LogSamplingRate is in milliseconds and LogTimedDuration in seconds, hence the
-                ' division by 1000. The rate compared here comes from the last CalcSampling, which
-                ' runs again only after this check.
+                ' division by 1000. The rate compared here comes from the CalcSampling call above.
                 If (LogSamplingRate / 1000) > LogTimedDuration Then
                     MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -245,8 +248,6 @@ Partial Public Class PcPlugForm
                 'set max duration
                 LogTimedDuration = 0
             End If
-            'Pass the Log sampling to local SampleRate variable inside Datalogger.vb
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else
             StopLogging()
@@ -283,11 +284,11 @@ Partial Public Class PcPlugForm
     'recalc LOG TIMED duration
     Private Sub CalcLogTimedDuration()
         'recalc sampling from units of seconds milliseconds (assume time above 1 second displayed in seconds)
-        Dim LogTimedSeconds As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        ' All three boxes must hold whole numbers in the Int16 range. Unlike the sampling rate, no
-        ' fraction of a second is accepted here.
-        Dim LogTimedMinutes As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim LogTimedHours As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        Dim LogTimedSeconds As Integer = If(String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text), 0, Convert.ToInt16(TDLogSecondsTXT.Text))
+        ' All three boxes must hold whole numbers in the Int16 range, and an empty box counts as
+        ' zero. Unlike the sampling rate, no fraction of a second is accepted here.
+        Dim LogTimedMinutes As Integer = If(String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text), 0, Convert.ToInt16(TDLogMinutesTXT.Text))
+        Dim LogTimedHours As Integer = If(String.IsNullOrWhiteSpace(TDLogHoursTXT.Text), 0, Convert.ToInt16(TDLogHoursTXT.Text))
 
         'convert seconds
         If LogTimedSeconds > 60 Then
@@ -307,13 +308,14 @@ Partial Public Class PcPlugForm
         End If
 
         ' The limit checks hours only, after the carries. On rejection the boxes reset to 00:00:10
-        ' and LogTimedDuration keeps its previous value. Otherwise the result is in seconds, so
-        ' 01:30:00 gives 5400.
+        ' and LogTimedDuration is set to 0. Otherwise the result is in seconds, so 01:30:00 gives
+        ' 5400.
         If LogTimedHours > 600 Then
             MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TDLogHoursTXT.Text = "00"
             TDLogMinutesTXT.Text = "00"
             TDLogSecondsTXT.Text = "10"
+            LogTimedDuration = 0
         Else
             'update timed log duration
             LogTimedDuration = ((LogTimedHours * 3600) + (LogTimedMinutes * 60) + LogTimedSeconds)
@@ -360,9 +362,9 @@ Partial Public Class PcPlugForm
         LogHoursTXT.Enabled = True
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        TDLogSecondsTXT.Enabled = True
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
 
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
@@ -518,13 +520,14 @@ Partial Public Class PcPlugForm
 
     ''' <summary>
     ''' All three boxes must hold whole numbers in the Int16 range, and no upper limit is applied.
+    ''' An empty box counts as zero.
     ''' For example, 00:02:75 carries to 00:03:15, giving 195 seconds.
     ''' </summary>
     Private Sub CalcStatDuration()
         'recalc sampling from units of seconds milliseconds (assume time above 1 second displayed in seconds)
-        Dim StatSeconds As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim StatMinutes As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim StatHours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        Dim StatSeconds As Integer = If(String.IsNullOrWhiteSpace(StatSecTXT.Text), 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim StatMinutes As Integer = If(String.IsNullOrWhiteSpace(StatMinTXT.Text), 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim StatHours As Integer = If(String.IsNullOrWhiteSpace(StatHoursTXT.Text), 0, Convert.ToInt16(StatHoursTXT.Text))
 
         'convert seconds
         If StatSeconds > 60 Then
