@@ -136,7 +136,7 @@ Partial Public Class PcPlugForm
     ' ********** UPDATE PROGRESS BAR (EEPROM Read) **********
     Private Sub UpdateEEPROMProgressBar()
         ' Each call adds 2.5 on top of the last value held, not on top of zero.
-        Me.ReadingEEPROMProgBar.Value = 2.5 + oldvalue
+        Me.ReadingEEPROMProgBar.Value = CInt(Math.Floor(2.5 * (Math.Ceiling(oldvalue / 2.5) + 1)))
         oldvalue = Me.ReadingEEPROMProgBar.Value
         ' DoEvents lets the bar repaint between rows while the read keeps this thread busy.
         Application.DoEvents()
@@ -221,8 +221,8 @@ Partial Public Class PcPlugForm
             Else
                 Val = Number.NumericValueLBL.Text
             End If
-            ' Only '.' is searched here, so a display using ',' never matches index 2.
-            LastPointIndex = Val.LastIndexOf(".")
+            ' Both '.' and ',' are searched here, as in MoreDecimalsBTN_Click.
+            LastPointIndex = Val.LastIndexOfAny(New Char() {".", ","})
             If LastPointIndex = 2 Then
                 Decimals = "#0.000"
 
@@ -246,6 +246,7 @@ Partial Public Class PcPlugForm
         imgScreenShot = Graphics.FromImage(bmpScreenShot)
         imgScreenShot.CopyFromScreen(New Point(r.Left, r.Top), New Point(0, 0), r.Size)
         imgScreenShot.Flush()
+        imgScreenShot.Dispose()
 
         ' AVVIA FINESTRA DI DIALOGO PER IL SALVATAGGIO DEI FILES
         SaveScreenShotDialog = New SaveFileDialog
@@ -261,9 +262,11 @@ Partial Public Class PcPlugForm
         If SaveScreenShotDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Write the contents of the file
             If SaveScreenShotDialog.FileName <> "" Then
-                bmpScreenShot.Save(SaveScreenShotDialog.FileName)
+                bmpScreenShot.Save(SaveScreenShotDialog.FileName, Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
+        SaveScreenShotDialog.Dispose()
+        bmpScreenShot.Dispose()
 
     End Sub
 
@@ -278,9 +281,9 @@ Partial Public Class PcPlugForm
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    ' The current culture decides whether '.' or ',' is read as the decimal
+                    ' Both '.' and ',' are read as the decimal
                     ' separator.
-                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
 
                     ' 0 turns averaging off, and the graph goes back to the acquisition timer's
                     ' rate.
