@@ -213,7 +213,7 @@ Partial Class PcPlugForm
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments)
         Me.OpenLoggedDataDialog.ReadOnlyChecked = true
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
@@ -918,7 +918,7 @@ Partial Class PcPlugForm
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 76!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 210!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100!))
-        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel16, 6, 0)
@@ -984,7 +984,7 @@ Partial Class PcPlugForm
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 385!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 124!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100!))
-        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 5, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 4, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel15, 2, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel3, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel7, 1, 0)
@@ -1460,7 +1460,7 @@ Partial Class PcPlugForm
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 104!))
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 120!))
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 219!))
-        Me.TableLayoutPanel4.Controls.Add(Me.CustomPanel19, 5, 0)
+        Me.TableLayoutPanel4.Controls.Add(Me.CustomPanel19, 4, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.CustomPanel12, 2, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.CustomPanel10, 3, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.CustomPanel9, 1, 0)
