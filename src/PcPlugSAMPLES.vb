@@ -310,7 +310,7 @@ Public Class PcPlugSAMPLES
         ' Serialises each command and reply pair, since timer ticks can overlap and each exchange
         ' needs its 50 ms gap without another write in between.
         Try 'Monitor.TryEnter limita il tempo di attesa per l'acquisizione del lock
-            Monitor.TryEnter(SerialComLock, 500) 'Acquisizione lock per risorsa COM, con timeout
+            If Not Monitor.TryEnter(SerialComLock, 500) Then Exit Function 'Acquisizione lock per risorsa COM, con timeout
             Try ' Con blocco finally così da assicurarsi che comunque alla fine il lock sia rilasciato anche in caso di errore
                 Dim l1 As Integer = 0 ' Numero byte scritti in COM
                 Dim response As String = ""
