@@ -259,7 +259,7 @@ Partial Public Class PcPlugV2Form
         TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 74.0!))
         TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 213.0!))
         TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        TableLayoutPanel3.Controls.Add(CustomPanel21, 4, 0)
+        TableLayoutPanel3.Controls.Add(CustomPanel21, 5, 0)
         TableLayoutPanel3.Controls.Add(CustomPanel6, 0, 0)
         TableLayoutPanel3.Controls.Add(CustomPanel17, 7, 0)
         TableLayoutPanel3.Controls.Add(CustomPanel16, 6, 0)
