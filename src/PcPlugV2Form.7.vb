@@ -19,11 +19,10 @@ Partial Public Class PcPlugV2Form
         Dim CalcMinutes As Int32
         Dim CalcHours As Int32
 
-        ' Convert.ToInt16 throws FormatException on an empty or non-numeric box and
-        ' OverflowException above 32767, and nothing in this sub catches either.
-        CalcSeconds = Convert.ToInt16(StatSecTXT.Text)
-        CalcMinutes = Convert.ToInt16(StatMinTXT.Text)
-        CalcHours = Convert.ToInt16(StatHoursTXT.Text)
+        ' Int32.TryParse leaves 0 for an empty or non-numeric box.
+        Int32.TryParse(StatSecTXT.Text, CalcSeconds)
+        Int32.TryParse(StatMinTXT.Text, CalcMinutes)
+        Int32.TryParse(StatHoursTXT.Text, CalcHours)
 
         ' Seconds carry into minutes only above 60, so exactly 60 stays in the box and still adds
         ' 60 s. For example, 125 s becomes 2 min and 05 s, because Int(125/60) = 2 and 125 Mod 60
@@ -266,21 +265,20 @@ Partial Public Class PcPlugV2Form
         NumStr = Number.NumericValueLBL.Text
         ' A value with no separator has no decimals to remove.
         If NumStr.IndexOfAny(New Char() {".", ","}) = -1 Then Exit Sub
-        Decimals = Decimals.Remove(Decimals.Length - 1)
+        If Decimals.Length > 3 Then Decimals = Decimals.Remove(Decimals.Length - 1)
     End Sub
 
     Private Sub CheckDecimals()
         'Changes format of decimal places (2 decimal only for up to 99
         Dim NumStr As String = String.Empty
         ' Only the four-decimal format is checked. Pos = 2 means two integer digits, as in
-        ' "12.3456", which is cut to three decimals to stay within five digits. Only '.' is looked
-        ' for here, not ','.
+        ' "12.3456", which is cut to three decimals to stay within five digits.
         If String.Compare(Decimals, "#0.0000") = 0 Then
             If Number.NumericValueLBL.Text.Chars(0) = "-" Then
                 NumStr = Number.NumericValueLBL.Text.Substring(1)
             Else : NumStr = Number.NumericValueLBL.Text
             End If
-            Dim Pos As Integer = NumStr.LastIndexOf(".")
+            Dim Pos As Integer = NumStr.LastIndexOfAny(New Char() {".", ","})
             If Pos = 2 Then
                 Decimals = "#0.000"
             End If
@@ -525,11 +523,11 @@ Partial Public Class PcPlugV2Form
             End If
         Else
             Dim J As Integer
-            ' The PD table needs at least two rows. A Lambda at or above the last row finds no
-            ' larger row, so the coefficient is left unchanged.
-            For J = 0 To (howmanyPDlambdas - 1) Step 1
+            ' The PD table needs at least two rows. A Lambda above the last row finds no row at or
+            ' above it, so the coefficient is left unchanged.
+            For J = 0 To howmanyPDlambdas Step 1
                 If LambdaCoeffArrayPD(J, 1) <> 0 Or J < howmanyPDlambdas Then
-                    If LambdaCoeffArrayPD(J, 0) > Lambda Then  'Creates new Coeffieient range for LambdaCoeffNow based on Lambda
+                    If LambdaCoeffArrayPD(J, 0) >= Lambda Then  'Creates new Coeffieient range for LambdaCoeffNow based on Lambda
                         Dim X, X1, X2, Y1, Y2 As Double
                         ' Below the first point, the first two rows are used, which extends the
                         ' first segment.
