@@ -715,14 +715,14 @@ errormanagment_label:
         ' Peak detector with hold-off. At or above _energythreshold, energy_peak follows rising
         ' samples. The first sample not above the peak publishes energy_peak. Example with
         ' threshold 1.0: 0.5 is idle, 1.2 and 1.5 raise the peak, and 1.4 publishes 1.5.
-        If energysample < _energythreshold And EnergyInibFlag = False Then
+        If energysample < _energythreshold And EnergyInibFlag = False And energy_peak = 0 Then
             'riporta stato led ad idle
             RaiseEvent SetLedColorEnergy(LEDCOLOR.GREEN, 1, 1)
             Exit Sub
         End If
         ' While inhibited, EnergyInibFlag and EnergyAcqInProgress are both True, so this branch
         ' and the idle branch above are both skipped.
-        If energysample >= _energythreshold And EnergyAcqInProgress = False Then
+        If (energysample >= _energythreshold Or energy_peak > 0) And EnergyAcqInProgress = False Then
             RaiseEvent SetLedColorEnergy(LEDCOLOR.RED, 1, 2)
             If energysample > energy_peak Then
                 'se insirsce il campione il le viene aggiornato.
@@ -811,7 +811,11 @@ errormanagment_label:
                         ' InvalidOperationException if no sample was collected. UpdateStats lets
                         ' StatCTRL receive the result once per cycle, and it is re-armed only in
                         ' the idle branch.
-                        Sample = FITSamplesList.Average()
+                        SyncLock FITSamplesList
+                            If FITTimerMeasuringFlag = False Then
+                                Sample = FITSamplesList.Average()
+                            End If
+                        End SyncLock
                         If UpdateStats Then
                             StatCTRL.StatLastSample = Sample
                             UpdateStats = False
@@ -836,10 +840,12 @@ errormanagment_label:
     Private Sub FITInibitionElapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
 
         FITTImerInibition.Enabled = False
-        FITSamplesList.Clear()
-        FITTimerWaitFlag = True
-        FITTimerMeasuringFlag = True
-        FITTimerInibitionFlag = True
+        SyncLock FITSamplesList
+            FITSamplesList.Clear()
+            FITTimerWaitFlag = True
+            FITTimerMeasuringFlag = True
+            FITTimerInibitionFlag = True
+        End SyncLock
     End Sub
 #End Region
     ''' <summary>
