@@ -14,30 +14,32 @@ Partial Public Class Plus2FORM
         'open Communication
         FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, 1, COMHandle)
         ' Only a failed open is tested here; a non-zero status shows the message, sets
-        ' GlobalErrorFlag so FormClosing skips the cleanup, and closes the form.
+        ' GlobalErrorFlag so FormClosing only closes the handle, and closes the form.
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         'set all the specification to open and interact with Plus2
         FT_Status = FT_SetBaudRate(COMHandle, 38400)
         ' 8 data bits, one stop bit (0), no parity (0).
-        FT_Status = FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
+        FT_Status = FT_Status Or FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
         ' No hardware or Xon/Xoff flow control.
-        FT_Status = FT_SetFlowControl(COMHandle, 0, 0, 0)
+        FT_Status = FT_Status Or FT_SetFlowControl(COMHandle, 0, 0, 0)
         ' Read timeout 500 ms, write timeout 100 ms.
-        FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
+        FT_Status = FT_Status Or FT_SetTimeouts(COMHandle, 500, 100)
         ' Mask 3 purges both the receive (1) and transmit (2) buffers, so no stale bytes from an
         ' earlier session precede the replies below.
-        FT_Status = FT_Purge(COMHandle, 3)
+        FT_Status = FT_Status Or FT_Purge(COMHandle, 3)
 
         'if there is any problem with comunication
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
 
@@ -68,6 +70,7 @@ Partial Public Class Plus2FORM
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         System.Threading.Thread.Sleep(50)
@@ -82,6 +85,7 @@ Partial Public Class Plus2FORM
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         System.Threading.Thread.Sleep(50)
@@ -107,6 +111,7 @@ Partial Public Class Plus2FORM
                 MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
 
             System.Threading.Thread.Sleep(50)
@@ -126,6 +131,7 @@ Partial Public Class Plus2FORM
                 MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
 
             System.Threading.Thread.Sleep(50)
@@ -244,8 +250,8 @@ Partial Public Class Plus2FORM
     Private Sub Plus2Form_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
 
-        ' After a communication failure during opening, none of the cleanup below runs, including
-        ' the settings save and the unlock command.
+        ' After a communication failure during opening, only the handle is closed; the settings
+        ' save and the unlock command do not run.
         If GlobalErrorFlag = False Then
 
             'stop saving
@@ -262,6 +268,9 @@ Partial Public Class Plus2FORM
             'closecommunication
             FT_Close(COMHandle)
 
+        Else
+            'closecommunication
+            FT_Close(COMHandle)
         End If
 
     End Sub
@@ -415,9 +424,9 @@ Partial Public Class Plus2FORM
         End If
 
 
-        ' This block runs in every measure mode and sends either "*SLOW:" or "*FAST:" according to
-        ' the saved setting.
-        If plus2formSettings.AccNatSelected = True Then
+        ' This block sends either "*SLOW:" or "*FAST:" according to the saved setting; fit mode
+        ' keeps the forced "*FAST:".
+        If plus2formSettings.AccNatSelected = True AndAlso MeasureMode <> 3 Then
             Plus2Samples1.Acceleration = False
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
