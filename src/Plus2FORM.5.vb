@@ -93,7 +93,7 @@ Partial Class Plus2FORM
 
                             EnergyFitChart.YMaxRealD = Math.Round(Plus2EEPROM1.FSSCH / 10 * MultiplyFactor / _area, 1)
                             EnergyFitChart(_RangesMulFact100) = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
-                            NeedleGraph1.Max = Math.Round(Plus2EEPROM1.FSSCH / 12 * _RangesMulFact100 * MultiplyFactor / _area, 1)
+                            NeedleGraph1.Max = Math.Round(Plus2EEPROM1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
                         End If
 
                         If Plus2EEPROM1.PNOMW / Plus2EEPROM1.PMSEW <= 5 Then
