@@ -101,6 +101,8 @@ Partial Public Class Plus2FORM
     '***********************************************
 
 
+    Private LogSamplingValid As Boolean
+
     Private Sub Log_CTRLS_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles LogHoursTXT.KeyPress, LogMinutesTXT.KeyPress
 
         ' Digits pass through. Backspace and other control keys pass unhandled so editing still
@@ -143,6 +145,7 @@ Partial Public Class Plus2FORM
     End Sub
 
     Private Sub CalcSampling()
+        LogSamplingValid = False
         ' All three boxes must be non-blank. And evaluates every test, which changes nothing here
         ' since none of them has side effects.
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
@@ -157,13 +160,13 @@ Partial Public Class Plus2FORM
             Dim LogHours As Integer = Convert.ToInt16(LogHoursTXT.Text)
 
             ' Only values above 60 carry, so exactly 60 seconds or 60 minutes stays as typed.
-            ' Example: 125.5 s adds 2 minutes and leaves 5 s. The box is rewritten as "05", which
-            ' drops the fraction from the box, while MilliSec still holds 500 for this call.
+            ' Example: 125.5 s adds 2 minutes and leaves 5 s. The box is rewritten as "05.5", which
+            ' keeps the fraction in the box, and MilliSec still holds 500 for this call.
             If Seconds > 60 Then
                 LogMinutes += Int(Seconds / 60)
                 Seconds = Seconds Mod 60
                 LogMinutesTXT.Text = LogMinutes.ToString("#00")
-                LogSecondsTXT.Text = Seconds.ToString("#00")
+                LogSecondsTXT.Text = (Seconds + MilliSec / 1000).ToString("#00.###")
             End If
 
             If LogMinutes > 60 Then
@@ -171,13 +174,12 @@ Partial Public Class Plus2FORM
                 LogMinutes = LogMinutes Mod 60
                 LogHoursTXT.Text = LogHours.ToString("#00")
                 LogMinutesTXT.Text = LogMinutes.ToString("#00")
-                LogSecondsTXT.Text = Seconds.ToString("#00")
+                LogSecondsTXT.Text = (Seconds + MilliSec / 1000).ToString("#00.###")
             End If
 
-            ' Hours up to 2 pass, so with the carry rule the longest accepted interval is 2 h 60
-            ' min 60 s plus the fraction. On rejection the boxes reset to 10 s, but
-            ' LogSamplingRate keeps its previous value.
-            If LogHours > 2 Then
+            ' The total is tested, so 2 h 0 min 1 s is refused. On rejection the boxes reset to
+            ' 10 s, LogSamplingRate keeps its previous value and SAVE does not start.
+            If LogHours > 2 OrElse ((LogHours * 3600) + (LogMinutes * 60) + Seconds) * 1000 + MilliSec > 7200000 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -188,6 +190,7 @@ Partial Public Class Plus2FORM
             ' The result is in milliseconds: 0 h 1 min 30.25 s gives (0 + 60 + 30) * 1000 + 250 =
             ' 90250.
             LogSamplingRate = ((LogHours * 3600) + (LogMinutes * 60) + Seconds) * 1000 + MilliSec
+            LogSamplingValid = True
 
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -200,12 +203,14 @@ Partial Public Class Plus2FORM
         ' through PerformClick.
         If String.Compare(sender.text, "SAVE...") = 0 Then
 
+            CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
+
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
                 ' LogSamplingRate is in milliseconds and LogTimedDuration in seconds, hence the
                 ' division; a rate of 90250 ms against a 60 s window is refused. The rate compared
-                ' here is the one from the previous CalcSampling call, since CalcSampling runs
-                ' only after this check.
+                ' here is the one just computed by CalcSampling above.
                 If ((LogSamplingRate / 1000) > LogTimedDuration) Then
                     MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -216,7 +221,6 @@ Partial Public Class Plus2FORM
                 LogTimedDuration = 0
             End If
 
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
 
         Else
@@ -256,11 +260,10 @@ Partial Public Class Plus2FORM
 
     Private Sub CalcLogTimedDuration()
 
-        ' Unlike CalcSampling, nothing checks for blank boxes here; empty text makes
-        ' Convert.ToInt16 throw.
-        Dim LogTimedSecs As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim LogTimedMins As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim LogTimedHours As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        ' Unlike CalcSampling, a blank box here counts as 0.
+        Dim LogTimedSecs As Integer = If(String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text), 0, Convert.ToInt16(TDLogSecondsTXT.Text))
+        Dim LogTimedMins As Integer = If(String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text), 0, Convert.ToInt16(TDLogMinutesTXT.Text))
+        Dim LogTimedHours As Integer = If(String.IsNullOrWhiteSpace(TDLogHoursTXT.Text), 0, Convert.ToInt16(TDLogHoursTXT.Text))
 
         If LogTimedSecs > 60 Then
             LogTimedMins += Int(LogTimedSecs / 60)
@@ -278,12 +281,13 @@ Partial Public Class Plus2FORM
         End If
 
         ' The carry rule is the same as in CalcSampling, but the cap is 600 hours. On rejection
-        ' LogTimedDuration keeps its previous value.
+        ' LogTimedDuration is set to 0.
         If LogTimedHours > 600 Then
             MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TDLogHoursTXT.Text = "00"
             TDLogMinutesTXT.Text = "00"
             TDLogSecondsTXT.Text = "10"
+            LogTimedDuration = 0
             Exit Sub
         End If
 
@@ -331,10 +335,10 @@ Partial Public Class Plus2FORM
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
 
-        ' The timed-duration boxes are re-enabled whatever the state of LogTimedCHBX.
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        TDLogSecondsTXT.Enabled = True
+        ' The timed-duration boxes are re-enabled only when LogTimedCHBX is ticked.
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
 
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
@@ -489,11 +493,19 @@ Partial Public Class Plus2FORM
 
         ' The loop ends only when that flag is read as set. Every pass costs one full
         ' SendSerialCommand, about 300 ms, on the UI thread.
+        Dim ShortReplies As Integer = 0
         Do While ZeroBit = False
 
-            ' Characters 2 to 6 of the status reply are parsed as a decimal number, so a reply
-            ' shorter than 7 characters makes Substring throw.
-            StatusReg = Convert.ToInt16(SendSerialCommand("*STATUS:").Substring(2, 5))
+            ' Characters 2 to 6 of the status reply are parsed as a decimal number; a reply
+            ' shorter than 7 characters is polled again. After ten of them (a board unplugged)
+            ' zeroing is given up and reading restarts, so the lost board is reported.
+            Dim StatusReply As String = SendSerialCommand("*STATUS:")
+            If StatusReply.Length < 7 Then
+                ShortReplies += 1
+                If ShortReplies >= 10 Then Exit Do
+                Continue Do
+            End If
+            StatusReg = Convert.ToInt16(StatusReply.Substring(2, 5))
             'Convert the value in a string of 16 bits
             'because the meaningful value is in bit 13 we need to consider the whole string
             'it is better to convert it in a string cause the status of the bit
@@ -553,10 +565,10 @@ Partial Public Class Plus2FORM
 
     Private Sub CalcStatDuration()
         ' The carry rule is the same as for the logging fields, with no upper limit, and blank
-        ' boxes make Convert.ToInt16 throw.
-        Dim StatSeconds As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim StatMinutes As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim StatHours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        ' boxes count as 0.
+        Dim StatSeconds As Integer = If(String.IsNullOrWhiteSpace(StatSecTXT.Text), 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim StatMinutes As Integer = If(String.IsNullOrWhiteSpace(StatMinTXT.Text), 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim StatHours As Integer = If(String.IsNullOrWhiteSpace(StatHoursTXT.Text), 0, Convert.ToInt16(StatHoursTXT.Text))
 
         If StatSeconds > 60 Then
             StatMinutes += Int(StatSeconds / 60)
@@ -844,7 +856,7 @@ Partial Public Class Plus2FORM
 
             'WE ASSURE THE DECIMALS ARE OK FOR NUMBER < 0
             'IF THE NUMBER IS < 0, THERE CAN'T BE MORE THAN 2 "" BEFORE THE FIRST PERIOD
-            PeriodIndex = ValueToBeChecked.LastIndexOf(".")
+            PeriodIndex = ValueToBeChecked.LastIndexOfAny(New Char() {".", ","})
 
             ' Only "." is searched here, while the buttons also accept ",". "12.3456" gives index
             ' 2 and the format drops to three decimals, keeping five digits in all.
