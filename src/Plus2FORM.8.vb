@@ -86,11 +86,11 @@ Partial Public Class Plus2FORM
             '------------------
             ' INTERPOLAZIONE PD
             '------------------
-            For c = 0 To howmanyPDlambdas - 1
-                ' Within this loop c is always below howmanyPDlambdas, so every row is tested
-                ' whatever its coefficient. The loop stops at index howmanyPDlambdas - 1.
-                If LambdaCoeffArrayPD(c, 1) <> 0 Or c < howmanyPDlambdas Then
-                    If LambdaCoeffArrayPD(c, 0) > Lambda Then
+            For c = 0 To howmanyPDlambdas
+                ' Within this loop c never exceeds howmanyPDlambdas, so every row is tested
+                ' whatever its coefficient. The loop stops at index howmanyPDlambdas.
+                If LambdaCoeffArrayPD(c, 1) <> 0 Or c <= howmanyPDlambdas Then
+                    If LambdaCoeffArrayPD(c, 0) >= Lambda Then
                         Dim y1, y2, x1, x2, x, SpectralCoeff As Double
                         ' A Lambda below the first PD wavelength is extrapolated from the first
                         ' two entries with the same formula.
