@@ -75,6 +75,7 @@ Partial Public Class Plus2FORM
         ' captured too.
         myGraphic.CopyFromScreen(New Point(myRect.Left, myRect.Top), New Point(0, 0), myRect.Size)
         myGraphic.Flush()
+        myGraphic.Dispose()
 
         Dim saveFile As New SaveFileDialog
 
@@ -87,10 +88,12 @@ Partial Public Class Plus2FORM
 
         If saveFile.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             If Not saveFile.FileName = "" Then
-                myImage.Save(saveFile.FileName)
+                myImage.Save(saveFile.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
 
+        saveFile.Dispose()
+        myImage.Dispose()
 
     End Sub
 #End Region
@@ -256,9 +259,9 @@ Partial Public Class Plus2FORM
 
 
                 Try
-                    ' The decimal separator follows the current culture, so "0,5" and "0.5" may
-                    ' parse differently.
-                    AverageVal = Double.Parse(AverageTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                    ' Both '.' and ',' are read as the decimal separator, so "0,5" and "0.5" are
+                    ' the same.
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
                     ' The running average is cleared before the range check, so a rejected value
                     ' also discards it.
                     Plus2Samples1.ResetAvg()
