@@ -236,9 +236,9 @@ Partial Public Class Plus2FORMOLD
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' Stores the statistics duration in seconds, e.g. 1 h, 2 min, 3 s gives 3600 + 120 + 3 =
-        ' 3723. Text that CDbl cannot convert throws here, before Save is reached, and CInt rounds
-        ' any fractional seconds.
-        plus2formSettings.StatDuration = CInt(CDbl(plus2formSettings.StatHours) * 3600 + CDbl(plus2formSettings.StatMin) * 60 + CDbl(plus2formSettings.StatSec))
+        ' 3723. Empty or non-numeric text counts as zero, and CInt rounds any fractional
+        ' seconds.
+        plus2formSettings.StatDuration = CInt(Val(plus2formSettings.StatHours) * 3600 + Val(plus2formSettings.StatMin) * 60 + Val(plus2formSettings.StatSec))
         plus2formSettings.DirectoryFileStat = SaveStatDir
         ' Modes 1 and 3 share PowerFitStatMode and mode 2 uses EnergyStatMode. In any other mode,
         ' or with no selection (-1), no statistics mode is written.

@@ -291,6 +291,8 @@ Partial Public Class Plus2FORMOLD
         Thread.Sleep(500)
         Application.DoEvents()
         SetMeasurementMode()
+        ' A head that starts in energy mode takes its own saved statistics mode.
+        If MeasureMode = 2 Then StatModeCMB.SelectedIndex = plus2formSettings.EnergyStatMode
 
         If MeasureMode = 1 Then ' Power Mode Energy mode
 
