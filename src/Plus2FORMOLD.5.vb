@@ -499,6 +499,7 @@ Partial Public Class Plus2FORMOLD
     End Sub
 
     Public Sub SetPowerMode()
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 1
         AccAccCHBX.Enabled = True
         AccNaturalCHBX.Enabled = True
@@ -521,8 +522,12 @@ Partial Public Class Plus2FORMOLD
             MeasureUnit = MeasureUnit & "/cm2"
         End If
 
-        StatModeCMB.Items.Add("Repeated")
-        StatModeCMB.Items.Add("Single")
+        If Not StatModeCMB.Items.Contains("Repeated") Then
+            StatModeCMB.Items.Add("Repeated")
+        End If
+        If Not StatModeCMB.Items.Contains("Single") Then
+            StatModeCMB.Items.Add("Single")
+        End If
 
         StatHoursTXT.Enabled = True
         StatMinTXT.Enabled = True
@@ -532,9 +537,9 @@ Partial Public Class Plus2FORMOLD
         LogSecondsTXT.Enabled = True
 
 
-        ' The statistics index being left is stored as the energy setting, then the power/fit one
-        ' is restored. SetEnergyMode does the reverse.
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        ' Leaving energy mode stores its statistics index as the energy setting, then the
+        ' power/fit one is restored. SetEnergyMode does the reverse.
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
 
         StatisticsCTRL1.ResetDisplay()
@@ -565,6 +570,7 @@ Partial Public Class Plus2FORMOLD
     End Sub
 
     Public Sub SetFitMode()
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 3
         SetAccelerationMode(1)
         AccAccCHBX.Checked = True
@@ -587,7 +593,7 @@ Partial Public Class Plus2FORMOLD
         LogMinutesTXT.Enabled = False
         LogSecondsTXT.Enabled = False
 
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
 
         StatisticsCTRL1.ResetDisplay()
@@ -632,8 +638,8 @@ Partial Public Class Plus2FORMOLD
             MessageBox.Show("ZEROING necessary before switching to energy mode", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             EnergyCHBX.CheckState = CheckState.Unchecked
-            PowerCHBX.CheckState = CheckState.Checked
-            FitCHBX.CheckState = CheckState.Checked
+            PowerCHBX.CheckState = If(MeasureMode = 1, CheckState.Checked, CheckState.Unchecked)
+            FitCHBX.CheckState = If(MeasureMode = 3, CheckState.Checked, CheckState.Unchecked)
             Application.DoEvents()
             Exit Sub
         End If
