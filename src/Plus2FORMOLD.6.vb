@@ -144,7 +144,7 @@ Partial Public Class Plus2FORMOLD
                 ' Example: diameter 10 mm gives radius 5 mm = 0.5 cm, so the area is pi * 0.25 =
                 ' 0.7854 cm2.
                 Dim BeamAREA As Double = Math.PI * (Radius / 10) * (Radius / 10) 'A= pi*R^2 (converting radius value of mm to cm)
-                BeamAreaTXT.Text = BeamAREA.ToString("#0.0000")
+                BeamAreaTXT.Text = If(BeamAREA < 0.0001, BeamAREA.ToString("G4"), BeamAREA.ToString("#0.0000"))
             End If
             AreaDensity(True)
         Else
@@ -175,11 +175,12 @@ Partial Public Class Plus2FORMOLD
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
                 Dim Width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
                 Dim Lenght As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
                 ' Example: width 5 mm and length 4 mm give 0.5 cm * 0.4 cm = 0.2000 cm2.
-                BeamAreaTXT.Text = ((Width / 10) * (Lenght / 10)).ToString("#0.0000") 'Conversion from mm to cm with /10
+                Dim RectArea As Double = (Width / 10) * (Lenght / 10)
+                BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000")) 'Conversion from mm to cm with /10
             End If
             AreaDensity(True)
         Else
@@ -213,6 +214,11 @@ Partial Public Class Plus2FORMOLD
     Private Sub BeamCircDiamTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             Dim Radius As Double = Double.Parse(BeamCircDiamTXT.Text / 2, NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If Radius = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' Radius 0.01 to 99 mm matches the diameter range of 0.02 to 198 mm in the message.
             If Radius < 0.01 Or Radius > 99 Then
                 MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -222,7 +228,8 @@ Partial Public Class Plus2FORMOLD
                 Exit Sub
             End If
             Dim BeamAREA As Double = Math.PI * (Radius / 10) * (Radius / 10)
-            BeamAreaTXT.Text = BeamAREA.ToString("#0.0000")
+            ' Areas below 0.0001 cm2 are written with significant digits so that they do not show as zero.
+            BeamAreaTXT.Text = If(BeamAREA < 0.0001, BeamAREA.ToString("G4"), BeamAREA.ToString("#0.0000"))
 
         End If
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
@@ -239,6 +246,11 @@ Partial Public Class Plus2FORMOLD
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
             Dim Width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
             Dim Lenght As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If Width = 0 Or Lenght = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             If Width < 0.01 Or Width > 99 Or Lenght < 0.01 Or Lenght > 99 Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Each assignment re-enters this handler through TextChanged before Exit Sub is
@@ -247,7 +259,8 @@ Partial Public Class Plus2FORMOLD
                 BeamRectLengthTXT.Text = "2"
                 Exit Sub
             End If
-            BeamAreaTXT.Text = ((Width / 10) * (Lenght / 10)).ToString("#0.0000")
+            Dim RectArea As Double = (Width / 10) * (Lenght / 10)
+            BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000"))
         End If
         If (BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
             BeamAreaTXT.Clear()
@@ -362,10 +375,7 @@ Partial Public Class Plus2FORMOLD
                 SetProcessLimits(ProcessMax, ProcessMin, False) 'reset limits
             End If
         Else
-            'Make sure max lims are bigger or equal to min lims
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False) 'reset limits
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False) 'reset limits
         End If
     End Sub
     ''' <summary>
@@ -598,7 +608,7 @@ Partial Public Class Plus2FORMOLD
             Else
                 NumericText = Number.NumericValueLBL.Text
             End If
-            Dim PointIndex As Integer = NumericText.LastIndexOf(".")
+            Dim PointIndex As Integer = NumericText.LastIndexOfAny(New Char() {".", ","})
             ' A point at index 2 means two integer digits. For example, "12.3456" is cut to 3
             ' decimals, which keeps the 5-digit total used in MoreDecimalsBTN_Click.
             If PointIndex = 2 Then
@@ -801,11 +811,15 @@ Partial Public Class Plus2FORMOLD
         End If
 
     End Sub
+    ' Set by CalcSampling and CalcLogTimedDuration when the entered values were accepted.
+    Private SamplingRateValid As Boolean
+    Private TimedDurationValid As Boolean
     ''' <summary>
     ''' Calculate the logging rate in Ms taking into account the secs mins and hours values
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub CalcSampling()
+        SamplingRateValid = False
 
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             Dim LogSeconds As Double = Double.Parse(LogSecondsTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
@@ -816,12 +830,12 @@ Partial Public Class Plus2FORMOLD
             Dim Minutes As Integer = Convert.ToInt16(LogMinutesTXT.Text)
             Dim Hours As Integer = Convert.ToInt16(LogHoursTXT.Text)
             ' Only values above 60 carry, so exactly 60 stays as 60. For example, 125 s becomes 2
-            ' min 5 s. The rewritten seconds text holds whole seconds only.
+            ' min 5 s. The rewritten seconds text keeps the milliseconds.
             If Secs > 60 Then  'Make sure we never exceed 60 seconds
                 Minutes += Int(Secs / 60)
                 Secs = Secs Mod 60
                 LogMinutesTXT.Text = Minutes.ToString("#00")
-                LogSecondsTXT.Text = Secs.ToString("#00")
+                LogSecondsTXT.Text = (Secs + MilliSecs / 1000).ToString("#00.###")
             End If
             ' Example: 90 min becomes 1 h 30 min.
             If Minutes > 60 Then  'Make sure we never exceed 60 minutes
@@ -829,10 +843,10 @@ Partial Public Class Plus2FORMOLD
                 Minutes = Minutes Mod 60
                 LogHoursTXT.Text = Hours.ToString("#00")
                 LogMinutesTXT.Text = Minutes.ToString("#00")
-                LogSecondsTXT.Text = Secs.ToString("#00")
+                LogSecondsTXT.Text = (Secs + MilliSecs / 1000).ToString("#00.###")
             End If
-            ' Only whole hours are tested, so 2 h 59 min is still accepted.
-            If Hours > 2 Then  'Avoid exceeding 2 hour sampling 
+            ' The whole interval is tested, so 2 h 0 min 1 s is rejected.
+            If (Hours * 3600) + (Minutes * 60) + Secs + (MilliSecs / 1000) > 7200 Then  'Avoid exceeding 2 hour sampling 
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -840,6 +854,7 @@ Partial Public Class Plus2FORMOLD
             Else
                 ' Example: 0 h 1 min 2.5 s gives (60 + 2) * 1000 + 500 = 62500 ms.
                 LogSamplingRate = ((Hours * 3600) + (Minutes * 60) + Secs) * 1000 + MilliSecs
+                SamplingRateValid = True
             End If
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -857,8 +872,15 @@ Partial Public Class Plus2FORMOLD
         ' The button caption decides the action. "SAVE..." starts logging, and any other caption
         ' stops it.
         If String.Compare(sender.text, "SAVE...") = 0 Then
+            CalcSampling()
+            If Not SamplingRateValid Then
+                Exit Sub
+            End If
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
+                If Not TimedDurationValid Then
+                    Exit Sub
+                End If
                 If (LogSamplingRate / 1000) > LogTimedDuration Then
                     MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -867,7 +889,6 @@ Partial Public Class Plus2FORMOLD
                 ' Duration 0 is passed when the timed option is off.
                 LogTimedDuration = 0
             End If
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else
             StopLogging()
@@ -924,6 +945,11 @@ Partial Public Class Plus2FORMOLD
     ''' </remarks>
     Private Sub CalcLogTimedDuration()
 
+            TimedDurationValid = False
+            If String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text) Or String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text) Or String.IsNullOrWhiteSpace(TDLogHoursTXT.Text) Then
+                MessageBox.Show("Please complete all logging duration fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             'In seconds!
             Dim Secs As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
             Dim Minutes As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
@@ -945,12 +971,13 @@ Partial Public Class Plus2FORMOLD
             End If
             If Hours > 600 Then  'Avoid exceeding 600 hours total duration 
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                LogHoursTXT.Text = "00"
-                LogMinutesTXT.Text = "00"
-                LogSecondsTXT.Text = "10"
+                TDLogHoursTXT.Text = "00"
+                TDLogMinutesTXT.Text = "00"
+                TDLogSecondsTXT.Text = "10"
             Else
                 ' Result in seconds. For example, 1 h 2 min 3 s gives 3600 + 120 + 3 = 3723.
                 LogTimedDuration = ((Hours * 3600) + (Minutes * 60) + Secs)
+                TimedDurationValid = True
             End If
     End Sub
 #End Region
