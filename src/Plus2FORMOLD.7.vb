@@ -39,9 +39,9 @@ Partial Public Class Plus2FORMOLD
         LogHoursTXT.Enabled = True
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        TDLogSecondsTXT.Enabled = True
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
         LogTimedCHBX.Enabled = True
@@ -97,17 +97,17 @@ Partial Public Class Plus2FORMOLD
 
     ''' <summary>
     ''' Converts the three boxes to seconds. Example: 1 h, 2 min, 125 s carries to 1 h, 4 min, 5 s,
-    ''' giving 3600 + 240 + 5 = 3845. Each box must hold an integer in Int16 range, or
-    ''' Convert.ToInt16 throws.
+    ''' giving 3600 + 240 + 5 = 3845. An empty box counts as zero. A value outside Int16 range
+    ''' makes Convert.ToInt16 throw.
     ''' </summary>
     Private Sub CalcStatDuration()
         Dim StatSec As Integer
         Dim StatMin As Integer
         Dim StatHours As Integer
 
-        StatSec = Convert.ToInt16(StatSecTXT.Text)
-        StatMin = Convert.ToInt16(StatMinTXT.Text)
-        StatHours = Convert.ToInt16(StatHoursTXT.Text)
+        StatSec = Convert.ToInt16(Val(StatSecTXT.Text))
+        StatMin = Convert.ToInt16(Val(StatMinTXT.Text))
+        StatHours = Convert.ToInt16(Val(StatHoursTXT.Text))
 
         ' The carry is strictly above 60, so exactly 60 s or 60 min stays in its own box. The
         ' total in seconds is still correct.
@@ -711,6 +711,7 @@ Partial Public Class Plus2FORMOLD
         ' image.
         gr.CopyFromScreen(New Point(Me.Bounds.Left, Me.Bounds.Top), New Point(0, 0), Me.Bounds.Size)
         gr.Flush()
+        gr.Dispose()
         SaveScreenShotDialog = New SaveFileDialog
         SaveScreenShotDialog.Filter = "BMP Files (*.bmp)|*.bmp"
         SaveScreenShotDialog.ValidateNames = True
@@ -722,5 +723,6 @@ Partial Public Class Plus2FORMOLD
             ' The file is written only on OK with a non-empty name. Cancel discards the capture.
             If SaveScreenShotDialog.FileName <> "" Then bm.Save(SaveScreenShotDialog.FileName, Imaging.ImageFormat.Bmp)
         End If
+        bm.Dispose()
     End Sub
 End Class
