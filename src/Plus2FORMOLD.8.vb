@@ -194,9 +194,8 @@ Partial Public Class Plus2FORMOLD
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    ' With NumberStyles.Any the current culture's group separator is skipped. Only
-                    ' that culture's decimal separator gives a fraction.
-                    AverageVal = CDbl(Double.Parse(AverageTXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
+                    ' Both '.' and ',' are read as the decimal separator, whatever the culture.
+                    AverageVal = CDbl(Double.Parse(AverageTXT.Text.Replace(",", "."), Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture))
                     ' The running average is cleared before the range check, so an out-of-range
                     ' entry clears it too.
                     Plus2Samples1OLD.ResetAvg()
