@@ -17,26 +17,28 @@ Partial Public Class Plus2FORMOLD
 
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' GlobalErrorFlag makes FormClosing skip its shutdown sequence, including the *BLON:
-            ' command and FT_Close.
+            ' command, and only run FT_Close.
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
 
         End If
 
         ' The port runs at 38400 baud with 8 data bits, one stop bit and no parity (D2XX codes 0
         ' and 0), and no flow control.
         FT_Status = D2XX_Unit_NET.FT_SetBaudRate(COMHandle, 38400)
-        FT_Status = D2XX_Unit_NET.FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
-        FT_Status = D2XX_Unit_NET.FT_SetFlowControl(COMHandle, 0, 0, 0)
+        FT_Status = FT_Status Or D2XX_Unit_NET.FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
+        FT_Status = FT_Status Or D2XX_Unit_NET.FT_SetFlowControl(COMHandle, 0, 0, 0)
         ' The read timeout is 500 ms and the write timeout is 100 ms.
-        FT_Status = D2XX_Unit_NET.FT_SetTimeouts(COMHandle, 500, 100)
-        FT_Status = D2XX_Unit_NET.FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
+        FT_Status = FT_Status Or D2XX_Unit_NET.FT_SetTimeouts(COMHandle, 500, 100)
+        FT_Status = FT_Status Or D2XX_Unit_NET.FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> FT_OK Then
 
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
 
         End If
 
@@ -67,6 +69,7 @@ Partial Public Class Plus2FORMOLD
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
 
         End If
 
@@ -89,6 +92,7 @@ Partial Public Class Plus2FORMOLD
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
 
         End If
 
@@ -122,6 +126,7 @@ Partial Public Class Plus2FORMOLD
                 MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
 
             End If
 
@@ -145,6 +150,7 @@ Partial Public Class Plus2FORMOLD
                 MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
 
             End If
 
@@ -227,13 +233,17 @@ Partial Public Class Plus2FORMOLD
     Private Sub Plus2Form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         ' Logging and reads stop before settings are saved. *BLON: is sent before FT_Close because
-        ' it needs the open handle. When GlobalErrorFlag is set, the whole sequence is skipped.
+        ' it needs the open handle. When GlobalErrorFlag is set, only FT_Close runs.
         If Not GlobalErrorFlag Then
 
             DataLogging1.StopSave(False)
             StopReadingData()
             SaveSettingsPlus2Form()
             SendSerialCommand("*BLON:")
+            D2XX_Unit_NET.FT_Close(COMHandle)
+
+        Else
+
             D2XX_Unit_NET.FT_Close(COMHandle)
 
         End If
@@ -301,7 +311,7 @@ Partial Public Class Plus2FORMOLD
         End If
 
         ' Fit mode forces accelerated response and locks the response choice. The response block
-        ' below runs for every mode afterwards and applies the saved choice again.
+        ' below applies the saved natural choice only outside fit mode.
         If MeasureMode = 3 Then 'Fit
 
             SendSerialCommand("*FIT:")
@@ -349,7 +359,7 @@ Partial Public Class Plus2FORMOLD
 
         End If
 
-        If plus2formSettings.AccNatSelected Then
+        If plus2formSettings.AccNatSelected AndAlso MeasureMode <> 3 Then
 
             Plus2Samples1OLD.Acceleration = False
             SendSerialCommand("*SLOW:")
@@ -693,7 +703,7 @@ Partial Public Class Plus2FORMOLD
                         Number.SlideMin = 0
                         Number.SlideMinLabel = "0"
 
-                        NeedleGraph1.Max = Math.Round(Plus2EEPROMOLD1.FSSCH / 10 * _RangesMulFact * MultiplyFactor / _area, 1)
+                        NeedleGraph1.Max = Math.Round(Plus2EEPROMOLD1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
 
                 End Select
 
@@ -726,7 +736,7 @@ Partial Public Class Plus2FORMOLD
                         Number.SlideMin = 0
                         Number.SlideMinLabel = "0"
 
-                        NeedleGraph1.Max = Math.Round(Plus2EEPROMOLD1.FSSCH / 10 * _RangesMulFact * MultiplyFactor / _area, 1)
+                        NeedleGraph1.Max = Math.Round(Plus2EEPROMOLD1.FSSCH / 10 * _RangesMulFact100 * MultiplyFactor / _area, 1)
 
                 End Select
 
@@ -806,10 +816,9 @@ Partial Public Class Plus2FORMOLD
 
                     End If
 
-                    ' At gain 100, only model index 2 with a working area of 20 or less switches
+                    ' At gain 100, model indices 0 to 2 with a working area of 20 or less switch
                     ' to milli. Factor 1000 pairs with prefix "m", so 0.0035 shows as 3.5 m.
-                    ' Models 0 and 1 of that size match no branch.
-                    If (ModelIndex = 2) And WorkingArea <= 20 Then
+                    If (ModelIndex = 0 Or ModelIndex = 1 Or ModelIndex = 2) And WorkingArea <= 20 Then
                         'photodiodes
 
                         MeasureUnitPrefix = "m"
