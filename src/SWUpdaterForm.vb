@@ -4,6 +4,8 @@ Imports System.Net
 Public Class SWUpdaterForm
     Public Event DownloadComplete() ' notifies the update state
 
+    Private _ActiveUploader As System.Net.WebClient ' download in progress, if any
+
     ' update button click, allows user to compile informations for
     ' software upgrade
     Private Sub UpdateBTN_Click(sender As System.Object, e As System.EventArgs) Handles UpdateBTN.Click
@@ -34,10 +36,13 @@ Public Class SWUpdaterForm
                     LatestVersion = _Uploader.DownloadString(url)
 
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                    Exit Sub
                 End Try
 
                 AddHandler _Uploader.DownloadProgressChanged, AddressOf client_ProgressChanged
                 AddHandler _Uploader.DownloadFileCompleted, AddressOf client_DownloadCompleted
+                _ActiveUploader = _Uploader
 
                 _Uploader.DownloadFileAsync(New Uri(LatestVersion), FileToDownload)
 
@@ -71,6 +76,16 @@ Public Class SWUpdaterForm
     ' download is completed, enables user to browse other GUI menus
     Private Sub client_DownloadCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
 
+        If e.Cancelled Then
+            Exit Sub
+        End If
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message)
+            Me.Label5.Visible = False
+            Me.UpdateBTN.Enabled = True
+            Exit Sub
+        End If
+
         MessageBox.Show("Download Complete")
         Me.Label5.Visible = False
         Me.UpdateBTN.Enabled = True
@@ -85,6 +100,16 @@ Public Class SWUpdaterForm
 
         RaiseEvent DownloadComplete()
         Me.Close()
+
+    End Sub
+
+    ' closing the window, by Cancel or its title bar, stops a download still running
+    Private Sub SWUpdaterForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+
+        If _ActiveUploader IsNot Nothing Then
+            RemoveHandler _ActiveUploader.DownloadProgressChanged, AddressOf client_ProgressChanged
+            _ActiveUploader.CancelAsync()
+        End If
 
     End Sub
 End Class
