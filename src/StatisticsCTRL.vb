@@ -328,7 +328,7 @@ Public Class StatisticsCTRL
         ' Population standard deviation from running sums, sqrt(n·Σx² − (Σx)²) / n. For samples 2
         ' and 4: n=2, Σx=6, Σx²=20, so sqrt(40 − 36) / 2 = 1. With no counted samples both this
         ' and the average are 0/0, which gives NaN.
-        sigma = Math.Sqrt(_statsamplescount * squaresumofsamplesa - sumofsamples * sumofsamples) / _statsamplescount
+        sigma = Math.Sqrt(Math.Max(0, _statsamplescount * squaresumofsamplesa - sumofsamples * sumofsamples)) / _statsamplescount
         '############ ADDED in 1.2.1 #############################################
         If String.Compare(_precision, "#0") = 0 Then
             AverageLBL.Text = (average * SampleMultiplyFactor).ToString("#0.0")
@@ -392,8 +392,8 @@ Public Class StatisticsCTRL
         If mintemp <> -999 And maxtemp <> -999 Then
             MinLBL.Text = (mintemp * SampleMultiplyFactor).ToString(_precision)
             MaxLBL.Text = (maxtemp * SampleMultiplyFactor).ToString(_precision)
-            AverageLBL.Text = (average * SampleMultiplyFactor).ToString(_precision & "0")
-            SigmaLBL.Text = (sigma * SampleMultiplyFactor).ToString(_precision & "0")
+            AverageLBL.Text = (average * SampleMultiplyFactor).ToString(If(String.Compare(_precision, "#0") = 0, "#0.0", _precision & "0"))
+            SigmaLBL.Text = (sigma * SampleMultiplyFactor).ToString(If(String.Compare(_precision, "#0") = 0, "#0.0", _precision & "0"))
         End If
     End Sub
 #End Region
@@ -484,6 +484,7 @@ Public Class StatisticsCTRL
                 SaveFile.WriteLine("Communication error fuond. Device may have been disconnected")
             End If
             SaveFile.Close()
+            SaveFile = Nothing
         Catch ex As Exception
 
         End Try
