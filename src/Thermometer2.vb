@@ -10,7 +10,7 @@ Public Class Thermometer2
             Val_NumberLBL.Text = _tempvalue.ToString("#0.0°C")
             ' Panel1 masks the unfilled column: 0 gives height 30 (empty), 40 gives 15, 80 gives 0
             ' (full).
-            Panel1.Height = 30 - Convert.ToInt16(0.375 * _tempvalue)
+            Panel1.Height = Math.Max(0, Math.Min(30, 30 - Convert.ToInt16(0.375 * _tempvalue)))
         End Set
     End Property
     Sub New()
