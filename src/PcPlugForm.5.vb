@@ -36,6 +36,8 @@ Partial Public Class PcPlugForm
             Graphnumber.NumValueLBL.Text = "-----"
             Number.NumericSlideVal = 9999999
 
+            StatisticsCTRL1.OverflowLBL.Text = "OVERFLOW ADC"
+            StatisticsCTRL1.OverflowLBL.ForeColor = SystemColors.ControlText
             StatisticsCTRL1.OverflowLBL.Visible = True
             StatisticsCTRL1.OverflowLBL.BringToFront()
             DataLogging1.OverFlowAlarm = True
@@ -312,6 +314,7 @@ Partial Public Class PcPlugForm
         StopReadingData()
 
 
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 1
 
         AccAccCHBX.Enabled = True
@@ -331,8 +334,8 @@ Partial Public Class PcPlugForm
         MeasureUnit = "W"
         ' Power mode is the only mode with the "Repeated" and "Single" entries. Energy and fit
         ' modes remove them again.
-        StatModeCMB.Items.Add("Repeated")
-        StatModeCMB.Items.Add("Single")
+        If Not StatModeCMB.Items.Contains("Repeated") Then StatModeCMB.Items.Add("Repeated")
+        If Not StatModeCMB.Items.Contains("Single") Then StatModeCMB.Items.Add("Single")
         StatHoursTXT.Enabled = True
         StatMinTXT.Enabled = True
         StatSecTXT.Enabled = True
@@ -341,9 +344,9 @@ Partial Public Class PcPlugForm
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
 
-        ' The current statistics index is saved before the power/fit one is loaded, so each mode
-        ' family keeps its own selection.
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        ' Coming from energy mode, its statistics index is saved before the power/fit one is
+        ' loaded, so each mode family keeps its own selection.
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
         StatisticsCTRL1.ResetDisplay()
         StatisticsCTRL1.ResetValues()
@@ -380,6 +383,7 @@ Partial Public Class PcPlugForm
     Public Sub SetFitMode()
 
 
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 3
 
         EnergyFitChart.Y_Title = "Power"
@@ -393,7 +397,7 @@ Partial Public Class PcPlugForm
         LogMinutesTXT.Enabled = False
         LogSecondsTXT.Enabled = False
 
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
         StatisticsCTRL1.ResetDisplay()
         StatisticsCTRL1.ResetValues()
