@@ -464,6 +464,7 @@ Partial Public Class PcPlugV2Form
         End Select
     End Sub
     Public Sub SetPowerMode()
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 1
 
         AccAccCHBX.Enabled = True
@@ -484,8 +485,8 @@ Partial Public Class PcPlugV2Form
         MeasureUnit = "W"
 
         ' These two entries exist only in power mode; fit and energy remove them by text.
-        StatModeCMB.Items.Add("Repeated")
-        StatModeCMB.Items.Add("Single")
+        If Not StatModeCMB.Items.Contains("Repeated") Then StatModeCMB.Items.Add("Repeated")
+        If Not StatModeCMB.Items.Contains("Single") Then StatModeCMB.Items.Add("Single")
 
         StatHoursTXT.Enabled = True
         StatMinTXT.Enabled = True
@@ -495,8 +496,9 @@ Partial Public Class PcPlugV2Form
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
 
-        ' Stores the outgoing index under the energy setting, then restores the power/fit one.
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        ' Coming from energy, stores the outgoing index under the energy setting, then restores
+        ' the power/fit one.
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
 
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
 
@@ -523,6 +525,7 @@ Partial Public Class PcPlugV2Form
         Application.DoEvents()
     End Sub
     Public Sub SetFitMode()
+        Dim fromEnergy As Boolean = (MeasureMode = 2)
         MeasureMode = 3
 
         ' Fit always uses acceleration mode 1, and the choice is locked.
@@ -548,7 +551,7 @@ Partial Public Class PcPlugV2Form
         LogSecondsTXT.Enabled = False
 
 
-        plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+        If fromEnergy Then plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
 
         StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
 
