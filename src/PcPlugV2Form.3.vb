@@ -280,9 +280,8 @@ Partial Public Class PcPlugV2Form
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' The duration is kept in seconds: 1 h, 2 min, 3 s gives 3600 + 120 + 3 = 3723. Text that
-        ' CDbl cannot convert throws here, before Save, so nothing is stored. CInt rounds
-        ' fractional seconds.
-        plus2formSettings.StatDuration = CInt(CDbl(plus2formSettings.StatHours) * 3600.0 + CDbl(plus2formSettings.StatMin) * 60.0 + CDbl(plus2formSettings.StatSec))
+        ' is empty or not numeric counts as zero. CInt rounds fractional seconds.
+        plus2formSettings.StatDuration = CInt(Val(plus2formSettings.StatHours) * 3600.0 + Val(plus2formSettings.StatMin) * 60.0 + Val(plus2formSettings.StatSec))
         plus2formSettings.DirectoryFileStat = SaveStatDir
         ' An index of -1 means nothing is chosen, and no mode is stored. Modes 1 and 3 share
         ' PowerFitStatMode and mode 2 uses EnergyStatMode. Any other mode stores neither.
