@@ -26,6 +26,7 @@ Partial Public Class PcLinkFORM
             MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         ' The link settings are 9600 baud, 8 data bits, 1 stop bit, no parity and no flow control,
@@ -41,6 +42,7 @@ Partial Public Class PcLinkFORM
             MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         'we use this part of code two time in order to clear the device from previous read/write operation
@@ -68,6 +70,7 @@ Partial Public Class PcLinkFORM
             MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         ' The first three characters of the reply are read as a decimal number and written as an
@@ -90,6 +93,7 @@ Partial Public Class PcLinkFORM
                 MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
             System.Threading.Thread.Sleep(50)
 
@@ -107,6 +111,7 @@ Partial Public Class PcLinkFORM
                 MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
             System.Threading.Thread.Sleep(50)
 

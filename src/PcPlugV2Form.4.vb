@@ -30,6 +30,7 @@ Partial Public Class PcPlugV2Form
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         FT_Status = FT_SetBaudRate(COMHandle, 38400)
@@ -42,6 +43,7 @@ Partial Public Class PcPlugV2Form
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
 
         End If
 
@@ -62,6 +64,7 @@ Partial Public Class PcPlugV2Form
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
 
@@ -76,6 +79,7 @@ Partial Public Class PcPlugV2Form
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
         Thread.Sleep(50)
         ' The answer must hold at least ten characters: the first two are skipped and the next
