@@ -166,7 +166,7 @@ Partial Public Class PcPlugV2Form
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
 
 
                 Dim lato1 As Double = Double.Parse(BeamRectWidthTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
@@ -351,11 +351,8 @@ Partial Public Class PcPlugV2Form
                 SetProcessLimits(ProcessMax, ProcessMin, False)
             End If
         Else
-            ' SetProcessLimits sees the box unchecked and takes its switch-off branch. It is only
-            ' reached when the stored limits satisfy max > min.
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            ' SetProcessLimits sees the box unchecked and takes its switch-off branch.
+            SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
     End Sub
     Private Sub LimitsMaxTXT_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles LimitsMINTXT.KeyPress, LimitsMaxTXT.KeyPress
@@ -514,7 +511,7 @@ Partial Public Class PcPlugV2Form
 
             ' On rejection the fields read 10 s, but LogSamplingRate keeps its previous value
             ' until the next calculation.
-            If hours > 2 Then
+            If hours > 2 OrElse ((hours * 3600) + (mins * 60) + seci2) * 1000 + seci1 > 7200000 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -534,6 +531,7 @@ Partial Public Class PcPlugV2Form
         ' The button text holds the state. "SAVE..." starts a log, and any other text stops it.
         If String.Compare(sender.text, "SAVE...") = 0 Then
 
+            CalcSampling()
             If LogTimedCHBX.CheckState = CheckState.Checked Then 'Calc TimedDuration for  only once here
                 CalcLogTimedDuration()
                 ' The sampling rate is in ms and the duration in s. For example, 72750 ms is 72.75
@@ -546,7 +544,6 @@ Partial Public Class PcPlugV2Form
                 ' A duration of zero marks an untimed log.
                 LogTimedDuration = 0
             End If
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else : StopLogging()
         End If
@@ -581,10 +578,10 @@ Partial Public Class PcPlugV2Form
     Private Sub CalcLogTimedDuration()
 
         ' Only whole seconds are accepted, and the same Int16 limits and carry rules as
-        ' CalcSampling apply.
-        Dim seci As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim mins As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim hours As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        ' CalcSampling apply. An empty box counts as zero.
+        Dim seci As Integer = If(String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text), 0, Convert.ToInt16(TDLogSecondsTXT.Text))
+        Dim mins As Integer = If(String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text), 0, Convert.ToInt16(TDLogMinutesTXT.Text))
+        Dim hours As Integer = If(String.IsNullOrWhiteSpace(TDLogHoursTXT.Text), 0, Convert.ToInt16(TDLogHoursTXT.Text))
 
         If seci > 60 Then
             mins = mins + Int(seci / 60)
