@@ -569,7 +569,7 @@ Partial Public Class PcPlugV2Form
         If SaveScreenShotDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' An empty name is ignored, so nothing is written.
             If SaveScreenShotDialog.FileName <> "" Then
-                Image.Save(SaveScreenShotDialog.FileName)
+                Image.Save(SaveScreenShotDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
     End Sub
