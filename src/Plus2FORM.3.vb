@@ -209,8 +209,8 @@ Partial Public Class Plus2FORM
       plus2formSettings.StatMin = StatMinTXT.Text
       plus2formSettings.StatSec = StatSecTXT.Text
       ' Total statistics time in seconds. For example, 1 h, 2 min and 3 s give 1*3600 + 2*60 + 3 =
-      ' 3723.
-      plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600.0 + plus2formSettings.StatMin * 60.0 + plus2formSettings.StatSec
+      ' 3723. Empty or non-numeric text counts as zero.
+      plus2formSettings.StatDuration = Val(plus2formSettings.StatHours) * 3600.0 + Val(plus2formSettings.StatMin) * 60.0 + Val(plus2formSettings.StatSec)
       plus2formSettings.DirectoryFileStat = SaveStatDir
       ' Stat mode is stored per measure mode. Modes 1 and 3 share the power-fit entry and mode 2
       ' uses the energy entry. Nothing is stored when no item is selected.
