@@ -197,8 +197,8 @@ Partial Public Class CalorimetroForm
         plus2formSettings.StatMin = Me.StatMinTXT.Text
         plus2formSettings.StatSec = Me.StatSecTXT.Text
         ' The duration is stored in seconds. For example, 1 h 2 min 3 s gives 3600 + 120 + 3 =
-        ' 3723. Empty or non-numeric text makes CDbl throw.
-        plus2formSettings.StatDuration = CInt(CDbl(plus2formSettings.StatHours) * 3600.0R + CDbl(plus2formSettings.StatMin) * 60.0R + CDbl(plus2formSettings.StatSec))
+        ' 3723. Empty or non-numeric text counts as zero.
+        plus2formSettings.StatDuration = CInt(Val(plus2formSettings.StatHours) * 3600.0R + Val(plus2formSettings.StatMin) * 60.0R + Val(plus2formSettings.StatSec))
         plus2formSettings.DirectoryFileStat = Me.SaveStatDir
         ' Power and Fit share one saved statistics mode, and Energy has its own.
         If Not StatModeCMB.SelectedIndex < 0 Then
@@ -273,6 +273,7 @@ Partial Public Class CalorimetroForm
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         ' The link runs at 9600 baud, 8 data bits, 1 stop bit, no parity and no flow control.
@@ -289,6 +290,7 @@ Partial Public Class CalorimetroForm
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         byteswritten = 0

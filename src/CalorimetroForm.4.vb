@@ -514,6 +514,8 @@ Partial Public Class CalorimetroForm
             ' This pins the slide far beyond any range maximum, so the slide reads as out of range
             ' while the number shows dashes.
             Number.NumericSlideVal = 9999999.0
+            StatisticsCTRL1.OverflowLBL.Text = "OVERFLOW ADC"
+            StatisticsCTRL1.OverflowLBL.ForeColor = SystemColors.ControlText
             StatisticsCTRL1.OverflowLBL.Visible = True
             StatisticsCTRL1.OverflowLBL.BringToFront()
             DataLogging1.OverfLowAlarm = True
@@ -952,10 +954,7 @@ Partial Public Class CalorimetroForm
 
         Else
 
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
 
 
         End If

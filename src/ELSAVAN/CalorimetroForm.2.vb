@@ -233,14 +233,14 @@ Partial Public Class CalorimetroForm
     Private Sub CheckDecimals()
         Dim valuestring As String = String.Empty
         ' This only acts at four decimals. A point at index 2 means two integer digits, so one
-        ' decimal is dropped to keep five digits; only "." is looked for here.
+        ' decimal is dropped to keep five digits; "." or "," is looked for here.
         If String.Compare(Me.Decimals, "#0.0000") = 0 Then
             If Number.NumericValueLBL.Text.Chars(0) = "-" Then
                 valuestring = Number.NumericValueLBL.Text.Substring(startIndex:=1)
             Else
                 valuestring = Number.NumericValueLBL.Text
             End If
-            Dim placeofpoint As Integer = valuestring.LastIndexOf(".")
+            Dim placeofpoint As Integer = valuestring.LastIndexOfAny(New Char() {".", ","})
             If placeofpoint = 2 Then
                 Me.Decimals = "#0.000"
             End If
@@ -265,7 +265,7 @@ Partial Public Class CalorimetroForm
         Dim screenButtonresult As DialogResult = Me.SaveScreenShotDialog.ShowDialog()
         If screenButtonresult = Windows.Forms.DialogResult.OK Then
             If Me.SaveScreenShotDialog.FileName <> "" Then
-                screenBMP.Save(SaveScreenShotDialog.FileName)
+                screenBMP.Save(SaveScreenShotDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
     End Sub
@@ -642,12 +642,12 @@ Public Class CalorimetroSAMPLES
 
     ''' <summary>
     ''' Sends one command and returns the reply as received. It returns Nothing when communication
-    ''' fails or a SynchronizationLockException is caught below.
+    ''' fails, the lock is not free within 500 ms, or a SynchronizationLockException is caught below.
     ''' </summary>
     Public Function AccessBlockCOM(ByVal Command As String, ByVal Spaces As Integer) As String
         Try
             ' Waits at most 500 ms for the lock shared by every caller of this instance.
-            Monitor.TryEnter(SerialComLock, 500)
+            If Not Monitor.TryEnter(SerialComLock, 500) Then Return Nothing
             Try
                 Dim BytesWritten As Integer = 0
                 Dim RxBuffer As String = ""
