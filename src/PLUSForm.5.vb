@@ -149,7 +149,7 @@ Partial Public Class PLUSForm
                 ' The value is the radius in mm. Dividing by 10 below gives cm, so the area is in
                 ' cm². For example, a 2 mm diameter gives a 0.1 cm radius and π × 0.01 ≈ 0.0314
                 ' cm².
-                Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text / 2, CultureInfo.InvariantCulture)
+                Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
                 Dim BeamAreaTXTval As Double = PI * (BeamCircDiamTXTval / 10) * (BeamCircDiamTXTval / 10)
                 BeamAreaTXT.Text = BeamAreaTXTval.ToString("#0.0000")
             End If
@@ -212,7 +212,7 @@ Partial Public Class PLUSForm
 
     Private Sub BeamCircDiamTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
-            Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text / 2, CultureInfo.InvariantCulture)
+            Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
             ' Limits apply to the radius: 0.01 to 99 mm of radius is the 0.02 to 198 mm diameter
             ' range in the message.
             If BeamCircDiamTXTval < 0.01 Or BeamCircDiamTXTval > 99 Then
@@ -329,9 +329,7 @@ Partial Public Class PLUSForm
                 SetProcessLimits(ProcessMax, ProcessMin, False)
             End If
         Else
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
     End Sub
 
@@ -468,9 +466,9 @@ Partial Public Class PLUSForm
             End If
 
 
-            ' If the hours exceed 2, the fields are reset and LogSamplingRate keeps its previous
-            ' value. SaveLogBTN_Click still starts logging with that previous value.
-            If SamplingTimeHours > 2 Then
+            ' If the total exceeds 2 hours, the fields are reset and LogSamplingRate keeps its
+            ' previous value. SaveLogBTN_Click still starts logging with that previous value.
+            If SamplingTimeHours > 2 OrElse ((SamplingTimeHours * 3600) + (SamplingTimeMinutes * 60) + SamplingTimeSeconds) * 1000 + SamplingTimeMSeconds > 7200000 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
                 LogMinutesTXT.Text = "00"
@@ -535,10 +533,10 @@ Partial Public Class PLUSForm
     End Sub
 
     Private Sub CalcLogTimedDuration()
-        ' Convert.ToInt16 throws on empty or non-numeric text and on values above 32767.
-        Dim TDDurationSeconds As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim TDDurationMinutes As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim TDDurationHours As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        ' An empty box counts as 0; Convert.ToInt16 throws on non-numeric text or above 32767.
+        Dim TDDurationSeconds As Integer = If(String.IsNullOrWhiteSpace(TDLogSecondsTXT.Text), 0, Convert.ToInt16(TDLogSecondsTXT.Text))
+        Dim TDDurationMinutes As Integer = If(String.IsNullOrWhiteSpace(TDLogMinutesTXT.Text), 0, Convert.ToInt16(TDLogMinutesTXT.Text))
+        Dim TDDurationHours As Integer = If(String.IsNullOrWhiteSpace(TDLogHoursTXT.Text), 0, Convert.ToInt16(TDLogHoursTXT.Text))
 
         If TDDurationSeconds > 60 Then
             TDDurationMinutes = TDDurationMinutes + Int(TDDurationSeconds / 60)
@@ -747,11 +745,12 @@ Partial Public Class PLUSForm
 
     ''' <summary>
     ''' Uses the same carry as the logging fields but has no upper limit. The result is in seconds.
+    ''' An empty box counts as zero.
     ''' </summary>
     Private Sub CalcStatDuration()
-        Dim TDDurationSeconds As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim TDDurationMinutes As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim TDDurationHours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        Dim TDDurationSeconds As Integer = If(String.IsNullOrWhiteSpace(StatSecTXT.Text), 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim TDDurationMinutes As Integer = If(String.IsNullOrWhiteSpace(StatMinTXT.Text), 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim TDDurationHours As Integer = If(String.IsNullOrWhiteSpace(StatHoursTXT.Text), 0, Convert.ToInt16(StatHoursTXT.Text))
 
         If TDDurationSeconds > 60 Then
             TDDurationMinutes = TDDurationMinutes + Int(TDDurationSeconds / 60)
