@@ -1238,7 +1238,7 @@ Public Class Graph
         saveFileDialog1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         If saveFileDialog1.ShowDialog = DialogResult.OK Then
             If Not saveFileDialog1.FileName = "" Then
-                bmp.Save(saveFileDialog1.FileName)
+                bmp.Save(saveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
 
