@@ -350,15 +350,19 @@ Public Class EnergyFitGraph
         If e.Handled = True Then
             MessageBox.Show("Character typed is not a number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
-        ' Enter applies both boxes. Double.Parse throws FormatException on an empty box or text
-        ' like "-". Typed values are display units: 5000 with MulFactor 1000 puts the axis at 5.
+        ' Enter applies both boxes. An empty box or text like "-" fails to parse and is ignored.
+        ' Typed values are display units: 5000 with MulFactor 1000 puts the axis at 5.
         If Asc(e.KeyChar) = 13 Then
-            Dim mymax As Double = (Double.Parse(YMax_TXTBX.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
-            Dim mymin As Double = (Double.Parse(YMin_TXTBX.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
-            YMaxRealD = mymax / MulFactor
-            YMinRealD = mymin / MulFactor
-            YMaxVisualD(MulFactor) = mymax
-            YMinVisualD = mymin
+            Try
+                Dim mymax As Double = (Double.Parse(YMax_TXTBX.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
+                Dim mymin As Double = (Double.Parse(YMin_TXTBX.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
+                YMaxRealD = mymax / MulFactor
+                YMinRealD = mymin / MulFactor
+                YMaxVisualD(MulFactor) = mymax
+                YMinVisualD = mymin
+            Catch ex As Exception
+
+            End Try
         End If
     End Sub
     Private Function onlyNumbers(ByVal KeyChar As Char) As Boolean
