@@ -247,7 +247,7 @@ Public Class LoadDataLogForm
 
         ' one-pass population standard deviation, sqrt(N*sum(x^2) - (sum x)^2) / N; for samples 1,
         ' 2, 3 that is sqrt(3*14 - 36) / 3 = sqrt(6) / 3, about 0.816
-        sigma = Math.Sqrt((SamplesList.Count * sumofsquaresamples - SamplesList.Sum * SamplesList.Sum)) / SamplesList.Count
+        sigma = Math.Sqrt(Math.Max(0, SamplesList.Count * sumofsquaresamples - SamplesList.Sum * SamplesList.Sum)) / SamplesList.Count
         ' rms is the deviation as a percentage of the mean, so 1, 2, 3 give 0.816 / 2 * 100 = 40.8
         rms = sigma / SamplesList.Average * 100
         ' peak-to-peak is a percentage of the maximum, so 1, 2, 3 give (3 - 1) / 3 * 100 = 66.667;
@@ -421,7 +421,7 @@ Public Class LoadDataLogForm
                     sumofsquaresamplesel += SelectionList(i) * SelectionList(i)
                 Next
 
-                sigmasel = Math.Sqrt((SelectionList.Count * sumofsquaresamplesel - SelectionList.Sum * SelectionList.Sum)) / SelectionList.Count
+                sigmasel = Math.Sqrt(Math.Max(0, SelectionList.Count * sumofsquaresamplesel - SelectionList.Sum * SelectionList.Sum)) / SelectionList.Count
                 rmssel = sigmasel / SelectionList.Average * 100
                 ptpsel = (SelectionList.Max - SelectionList.Min) / SelectionList.Max * 100
 
