@@ -813,6 +813,11 @@ Partial Public Class CalorimetroForm
 
             Dim circleauxradius As Double = Double.Parse(CStr(beamradius), NumberStyles.Any, CultureInfo.CurrentCulture)
 
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If circleauxradius = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' The limits apply to the radius: 0.01 to 99 mm of radius is 0.02 to 198 mm of
             ' diameter.
             If circleauxradius < 0.01 Or circleauxradius > 99.0 Then
@@ -839,6 +844,11 @@ Partial Public Class CalorimetroForm
             Dim auxwidth As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
             Dim auxlength As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
 
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If auxwidth = 0 Or auxlength = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             If auxwidth < 0.01 Or auxwidth > 99.0 Or auxlength < 0.01 Or auxlength > 99.0 Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 BeamRectWidthTXT.Text = "2"

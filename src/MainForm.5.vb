@@ -489,6 +489,11 @@ Partial Public Class MainForm
                 Exit Sub
             End If
 
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If waux = 0 Or laux = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             If waux < 0.01 Or waux > 99 Or laux < 0.01 Or laux > 99.0 Then
 
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -658,6 +658,11 @@ Partial Public Class Plus2FORM
 
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             _radius = Double.Parse(CStr(CDbl(BeamCircDiamTXT.Text) / 2), NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If _radius = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' A radius of 0.01 to 99 mm is a diameter of 0.02 to 198 mm. Writing "2" fires this
             ' handler again with a valid value.
             If _radius < 0.01 Or _radius > 99 Then
@@ -681,6 +686,11 @@ Partial Public Class Plus2FORM
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
             _width = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
             _length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If _width = 0 Or _length = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' Each side must be 0.01 to 99 mm. Out-of-range input resets both sides to 2 mm.
             If _width < 0.01 Or _width > 99 Or _length < 0.01 Or _length > 99 Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -214,6 +214,11 @@ Partial Public Class PLUSForm
     Private Sub BeamCircDiamTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If BeamCircDiamTXTval = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' Limits apply to the radius: 0.01 to 99 mm of radius is the 0.02 to 198 mm diameter
             ' range in the message.
             If BeamCircDiamTXTval < 0.01 Or BeamCircDiamTXTval > 99 Then
@@ -235,6 +240,11 @@ Partial Public Class PLUSForm
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
             Dim BeamRectWidthTXTval As Double = Double.Parse(BeamRectWidthTXT.Text, CultureInfo.InvariantCulture)
             Dim BeamRectLengthTXTval As Double = Double.Parse(BeamRectLengthTXT.Text, CultureInfo.InvariantCulture)
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If BeamRectWidthTXTval = 0 Or BeamRectLengthTXTval = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             If BeamRectWidthTXTval < 0.01 Or BeamRectWidthTXTval > 99 Or BeamRectLengthTXTval < 0.01 Or BeamRectLengthTXTval > 99 Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Each assignment re-fires this handler, so the area is recomputed from the reset

@@ -104,6 +104,11 @@ Partial Public Class PcLinkFORM
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) = False Then
             'ALIGN AREA TEXTBOX DEPENDING ON BEAM DIAMETER INSERTED
             Dim CircBeamRadius As Double = Double.Parse(BeamCircDiamTXT.Text / 2, NumberStyles.Any, CultureInfo.CurrentCulture)   'mm
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If CircBeamRadius = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' The radius range 0.01 to 99 mm is the diameter range 0.02 to 198 mm given in the
             ' message.
             If CircBeamRadius < 0.01 Or CircBeamRadius > 99.0 Then
@@ -130,6 +135,11 @@ Partial Public Class PcLinkFORM
             'ALIGN AREA TEXTBOX DEPENDING ON BEAM WIDTH AND LENGTH INSERTED
             Dim BeamWidth As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)      'mm
             Dim BeamLength As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)   'mm
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If BeamWidth = 0 Or BeamLength = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             If BeamWidth < 0.01 Or BeamWidth > 99.0 Or BeamLength < 0.01 Or BeamLength > 99.0 Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Each assignment that changes the text re-enters this handler. Once both fields

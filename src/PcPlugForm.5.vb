@@ -992,6 +992,11 @@ Partial Public Class PcPlugForm
 
             Dim rad As Double = Double.Parse((BeamCircDiamTXT.Text) / 2, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
 
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If rad = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' A radius of 0.01 to 99 mm corresponds to the 0.02 to 198 mm diameter range in the
             ' message.
             If rad < 0.01 Or rad > 99 Then
@@ -1025,6 +1030,11 @@ Partial Public Class PcPlugForm
             Dim w As Double = Double.Parse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
             Dim l As Double = Double.Parse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
 
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If w = 0 Or l = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             If w < 0.01 Or w > 99 Or l < 0.01 Or l > 99 Then
 
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)

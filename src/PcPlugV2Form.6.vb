@@ -206,6 +206,11 @@ Partial Public Class PcPlugV2Form
     Private Sub BeamCircDiamTXT_TextChanged(sender As Object, e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             Dim radious As Double = Double.Parse((BeamCircDiamTXT.Text / 2), System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If radious = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' A radius from 0.01 to 99 mm is a diameter from 0.02 to 198 mm. Writing "2" raises
             ' this handler again, which shows the area for a 2 mm diameter, 0.0314 cm2.
             If radious < 0.01 Or radious > 99 Then
@@ -228,6 +233,11 @@ Partial Public Class PcPlugV2Form
             Dim lato1 As Double = Double.Parse(BeamRectWidthTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
             Dim lato2 As Double = Double.Parse(BeamRectLengthTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
 
+            ' A zero value is an unfinished entry such as "0." and is not checked yet.
+            If lato1 = 0 Or lato2 = 0 Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             ' Each side is checked on its own against 0.01 to 99 mm. After the reset both sides
             ' are 2 mm and the area becomes 0.0400 cm2.
             If lato1 < 0.01 Or lato1 > 99 Or lato2 < 0.01 Or lato2 > 99 Then
