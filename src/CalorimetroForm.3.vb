@@ -278,13 +278,13 @@ Partial Public Class CalorimetroForm
 
         ' The link runs at 9600 baud, 8 data bits, 1 stop bit, no parity and no flow control.
         FT_Status = FT_SetBaudRate(COMHandle, 9600)
-        FT_Status = FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
-        FT_Status = FT_SetFlowControl(COMHandle, 0, 0, 0)
+        FT_Status = FT_Status Or FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
+        FT_Status = FT_Status Or FT_SetFlowControl(COMHandle, 0, 0, 0)
         ' Read timeout is 500 ms and write timeout is 100 ms.
-        FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
+        FT_Status = FT_Status Or FT_SetTimeouts(COMHandle, 500, 100)
         ' A purge mask of 3 clears both the receive and transmit buffers, so stale bytes don't mix
         ' into the first reply.
-        FT_Status = FT_Purge(COMHandle, 3)
+        FT_Status = FT_Status Or FT_Purge(COMHandle, 3)
 
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -65,13 +65,17 @@ Partial Public Class CalorimetroForm
 
     Private Sub PcPlugForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        ' After an error or a disconnect, the log stop, the settings save and FT_Close are all
-        ' skipped. The order matters: reading stops before the handle is closed.
+        ' After an error or a disconnect, the log stop and the settings save are skipped; after an
+        ' error only FT_Close runs. The order matters: reading stops before the handle is closed.
         If GlobalErrorFlag = False And DeviceDisconnectedFlag = False Then
 
             DataLogging1.StopSave(False)
             StopReadingData()
             SaveSettingsPlus2Form()
+            D2XX_Unit_NET.FT_Close(COMHandle)
+
+        ElseIf GlobalErrorFlag Then
+
             D2XX_Unit_NET.FT_Close(COMHandle)
 
         End If

@@ -33,10 +33,10 @@ Partial Public Class PcLinkFORM
         ' with a 500 ms read timeout and a 100 ms write timeout. The purge flag 3 clears both the
         ' receive and transmit buffers.
         FT_Status = FT_SetBaudRate(Me.COMHandle, 9600)
-        FT_Status = FT_SetDataCharacteristics(Me.COMHandle, 8, 0, 0)
-        FT_Status = FT_SetFlowControl(Me.COMHandle, 0, 0, 0)
-        FT_Status = FT_SetTimeouts(Me.COMHandle, 500, 100)
-        FT_Status = FT_Purge(Me.COMHandle, 3)
+        FT_Status = FT_Status Or FT_SetDataCharacteristics(Me.COMHandle, 8, 0, 0)
+        FT_Status = FT_Status Or FT_SetFlowControl(Me.COMHandle, 0, 0, 0)
+        FT_Status = FT_Status Or FT_SetTimeouts(Me.COMHandle, 500, 100)
+        FT_Status = FT_Status Or FT_Purge(Me.COMHandle, 3)
 
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -196,8 +196,8 @@ Partial Public Class PcLinkFORM
 
 
     Private Sub PcPLinkForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' A failed open or an unplugged device skips the shutdown commands, the settings save and
-        ' FT_Close. This branch is the only place the handle is closed.
+        ' A failed open or an unplugged device skips the shutdown commands and the settings save.
+        ' After a failed open only FT_Close runs; an unplugged device's handle is left as it is.
         If Not Me.GlobalErrorFlag And Not Me.DeviceDisconnectedFlag Then
             Me.DataLogging1.StopSave(False)
             Me.StopReadingData()
@@ -206,6 +206,8 @@ Partial Public Class PcLinkFORM
             'Save Settings
             Me.SaveSettingsPlus2Form()
             'Close the connection to the device
+            FT_Close(Me.COMHandle)
+        ElseIf Me.GlobalErrorFlag Then
             FT_Close(Me.COMHandle)
         End If
     End Sub

@@ -34,11 +34,11 @@ Partial Public Class PcPlugV2Form
         End If
 
         FT_Status = FT_SetBaudRate(COMHandle, 38400)
-        FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
-        FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
+        FT_Status = FT_Status Or FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
+        FT_Status = FT_Status Or FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
         ' D2XX timeouts are in milliseconds: 500 for reads, 100 for writes.
-        FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
-        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
+        FT_Status = FT_Status Or FT_SetTimeouts(COMHandle, 500, 100)
+        FT_Status = FT_Status Or FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
@@ -174,14 +174,16 @@ Partial Public Class PcPlugV2Form
 
     Private Sub PcPlugV2Form_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        ' After a communication error the link may never have opened, so stopping, saving settings
-        ' and FT_Close are all skipped.
+        ' After a communication error the link may never have opened, so stopping and saving
+        ' settings are skipped and only FT_Close runs.
         If Not GlobalErrorFlag Then
 
             DataLogging1.StopSave(False)
             StopReadingData()
 
             SaveSettingsPlus2Form()
+            FT_Close(COMHandle)
+        Else
             FT_Close(COMHandle)
         End If
 
@@ -271,8 +273,9 @@ Partial Public Class PcPlugV2Form
         End If
 
 
-        ' The saved response-time choice is applied after the mode 3 block, in every mode.
-        If plus2formSettings.AccNatSelected Then
+        ' The saved response-time choice is applied after the mode 3 block; fit mode keeps the
+        ' forced accelerated response.
+        If plus2formSettings.AccNatSelected AndAlso MeasureMode <> 3 Then
             PcPlugV2Samples1.Acceleration = False
             AccStatusLBL.Text = "Response Time: NATURAL"
             AccStatusLBL.BackColor = Color.FromArgb(247, 156, 66)
