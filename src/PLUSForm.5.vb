@@ -449,7 +449,10 @@ Partial Public Class PLUSForm
         End If
     End Sub
 
+    Private LogSamplingValid As Boolean
+
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             Dim SamplingTime As Double = Double.Parse(LogSecondsTXT.Text, CultureInfo.InvariantCulture)
             Dim SamplingTimeSeconds As Integer = Truncate(SamplingTime)
@@ -465,7 +468,7 @@ Partial Public Class PLUSForm
                 SamplingTimeMinutes = SamplingTimeMinutes + Int(SamplingTimeSeconds / 60)
                 SamplingTimeSeconds = SamplingTimeSeconds Mod 60
                 LogMinutesTXT.Text = SamplingTimeMinutes.ToString("#00")
-                LogSecondsTXT.Text = SamplingTimeSeconds.ToString("#00")
+                LogSecondsTXT.Text = (SamplingTimeSeconds + SamplingTimeMSeconds / 1000).ToString("#00.###", CultureInfo.InvariantCulture)
             End If
 
             If SamplingTimeMinutes > 60 Then
@@ -473,12 +476,12 @@ Partial Public Class PLUSForm
                 SamplingTimeMinutes = SamplingTimeMinutes Mod 60
                 LogHoursTXT.Text = SamplingTimeHours.ToString("#00")
                 LogMinutesTXT.Text = SamplingTimeMinutes.ToString("#00")
-                LogSecondsTXT.Text = SamplingTimeSeconds.ToString("#00")
+                LogSecondsTXT.Text = (SamplingTimeSeconds + SamplingTimeMSeconds / 1000).ToString("#00.###", CultureInfo.InvariantCulture)
             End If
 
 
             ' If the total exceeds 2 hours, the fields are reset and LogSamplingRate keeps its
-            ' previous value. SaveLogBTN_Click still starts logging with that previous value.
+            ' previous value. SaveLogBTN_Click then does not start logging.
             If SamplingTimeHours > 2 OrElse ((SamplingTimeHours * 3600) + (SamplingTimeMinutes * 60) + SamplingTimeSeconds) * 1000 + SamplingTimeMSeconds > 7200000 Then
                 MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 LogHoursTXT.Text = "00"
@@ -490,6 +493,7 @@ Partial Public Class PLUSForm
             ' The sampling rate is in milliseconds. For example, 0 h, 1 min and 1.5 s give (60 +
             ' 1) × 1000 + 500 = 61500.
             LogSamplingRate = ((SamplingTimeHours * 3600) + (SamplingTimeMinutes * 60) + SamplingTimeSeconds) * 1000 + SamplingTimeMSeconds
+            LogSamplingValid = True
 
         Else
             ' With any field empty, LogSamplingRate is also left unchanged.
@@ -511,6 +515,7 @@ Partial Public Class PLUSForm
             End If
 
             CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else
             StopLogging()
@@ -612,9 +617,9 @@ Partial Public Class PLUSForm
         LogHoursTXT.Enabled = True
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        TDLogSecondsTXT.Enabled = True
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
         LogTimedCHBX.Enabled = True

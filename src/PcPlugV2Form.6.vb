@@ -488,7 +488,10 @@ Partial Public Class PcPlugV2Form
             End If
         End If
     End Sub
+    Private LogSamplingValid As Boolean
+
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
 
             Dim sec As Double = Double.Parse(LogSecondsTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
@@ -506,9 +509,9 @@ Partial Public Class PcPlugV2Form
                 mins = mins + Int(seci2 / 60)
                 seci2 = seci2 Mod 60
                 LogMinutesTXT.Text = mins.ToString("#00")
-                ' "#00" writes whole seconds only, so the milliseconds drop out of the text box
-                ' but remain in seci1 and in the rate.
-                LogSecondsTXT.Text = seci2.ToString("#00")
+                ' "#00.###" writes the seconds with their milliseconds, so the text box keeps
+                ' what seci1 and the rate hold.
+                LogSecondsTXT.Text = (seci2 + seci1 / 1000).ToString("#00.###")
             End If
 
             If mins > 60 Then
@@ -516,7 +519,7 @@ Partial Public Class PcPlugV2Form
                 mins = mins Mod 60
                 LogHoursTXT.Text = hours.ToString("#00")
                 LogMinutesTXT.Text = mins.ToString("#00")
-                LogSecondsTXT.Text = seci2.ToString("#00")
+                LogSecondsTXT.Text = (seci2 + seci1 / 1000).ToString("#00.###")
             End If
 
             ' On rejection the fields read 10 s, but LogSamplingRate keeps its previous value
@@ -530,6 +533,7 @@ Partial Public Class PcPlugV2Form
             Else
                 ' For example, 0 h, 1 min, 12.75 s gives (60 + 12) * 1000 + 750 = 72750 ms.
                 LogSamplingRate = ((hours * 3600) + (mins * 60) + seci2) * 1000 + seci1 'Used ms to avoid rounding
+                LogSamplingValid = True
             End If
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -542,6 +546,7 @@ Partial Public Class PcPlugV2Form
         If String.Compare(sender.text, "SAVE...") = 0 Then
 
             CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
             If LogTimedCHBX.CheckState = CheckState.Checked Then 'Calc TimedDuration for  only once here
                 CalcLogTimedDuration()
                 ' The sampling rate is in ms and the duration in s. For example, 72750 ms is 72.75
@@ -609,13 +614,13 @@ Partial Public Class PcPlugV2Form
 
         End If
 
-        ' A rejected duration resets the fields to 10 s but leaves LogTimedDuration at its
-        ' previous value.
+        ' A rejected duration resets the fields to 10 s and sets LogTimedDuration to 0.
         If hours > 600 Then
             MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             TDLogHoursTXT.Text = "00"
             TDLogMinutesTXT.Text = "00"
             TDLogSecondsTXT.Text = "10"
+            LogTimedDuration = 0
 
         Else
             ' For example, 1 h 2 min 3 s gives 3600 + 120 + 3 = 3723 s.
@@ -658,10 +663,10 @@ Partial Public Class PcPlugV2Form
         LogHoursTXT.Enabled = True
         LogMinutesTXT.Enabled = True
         LogSecondsTXT.Enabled = True
-        TDLogHoursTXT.Enabled = True
-        TDLogMinutesTXT.Enabled = True
-        ' The duration boxes are re-enabled here whatever the state of LogTimedCHBX.
-        TDLogSecondsTXT.Enabled = True
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        ' The duration boxes are re-enabled here only when LogTimedCHBX is ticked.
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
         SaveLogBTN.Text = "SAVE..."
         SavingLogBlinkingTimer.Enabled = False
         LogTimedCHBX.Enabled = True
