@@ -219,9 +219,9 @@ Partial Public Class PcPlugV2Form
         Else
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    ' The decimal separator follows the current culture, for example "0,5" where a
-                    ' comma is used.
-                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    ' Both '.' and ',' are read as the decimal separator, so "0,5" and "0.5" are
+                    ' the same.
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
                     ' Runs for every parsed value, including ones rejected below.
                     PcPlugV2Samples1.ResetAvg()
                     ' Zero is checked before the range test, so it is accepted and turns averaging

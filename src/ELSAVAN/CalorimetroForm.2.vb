@@ -319,9 +319,8 @@ Partial Public Class CalorimetroForm
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(Me.AverageTXT.Text) Then
                 Try
-                    ' NumberStyles.Any with the current culture decides whether "," or "." is the
-                    ' decimal mark.
-                    Me.AverageVal = [Double].Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    ' Both "," and "." are read as the decimal mark, whatever the culture.
+                    Me.AverageVal = [Double].Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
                     ' Zero turns averaging off and returns the graph to the timer's own rate.
                     If Me.AverageVal = 0.0 Then
                         Me.AverageLBL.Visible = False
