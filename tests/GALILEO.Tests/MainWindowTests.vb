@@ -172,16 +172,21 @@ End Class
 Public Class MainWindowOtherFamiliesTests
     Implements IClassFixture(Of MainWindowOtherFamiliesTests.OtherShell)
 
+    ' A second PCPlug_V2 whose head is not fitted yet.
+    Friend Shared ReadOnly HeadlessV2 As String = MainWindowTests.PcPlugV2Line.Replace("V2B00342", "V2B00343").Replace("220342", "220343") & ";HEAD=0"
+
     Public NotInheritable Class OtherShell
         Inherits MainWindowTests.Shell
         Public Sub New()
-            MyBase.New(MainWindowTests.Plus2OldLine, MainWindowTests.PcLinkLine, MainWindowTests.PcPlugV2Line)
+            MyBase.New(MainWindowTests.Plus2OldLine, MainWindowTests.PcLinkLine, MainWindowTests.PcPlugV2Line, HeadlessV2)
         End Sub
     End Class
 
+    Private ReadOnly S As OtherShell
     Private ReadOnly Ui As UiThread
 
     Public Sub New(shell As OtherShell)
+        S = shell
         Ui = shell.Ui
     End Sub
 
@@ -189,5 +194,8 @@ Public Class MainWindowOtherFamiliesTests
         Dim windows = Ui.Run(Function() CType(Ui.Form, MainWindow).MdiChildren)
         Dim all As Form() = {windows.OfType(Of Plus2FORMOLD)().Single(), windows.OfType(Of PcLinkFORM)().Single(), windows.OfType(Of PcPlugV2Form)().Single()}
         MainWindowTests.AssertChildrenShow(Ui, all, "30.0 3.2 12.50")
+        ' A PCPlug_V2 without head waits; a head fitted opens its window.
+        S.Plug(IO.File.ReadAllText(S.DevicesFile).Replace(HeadlessV2, HeadlessV2.Replace("HEAD=0", "HEAD=1")))
+        Ui.WaitFor(Function() CType(Ui.Form, MainWindow).MdiChildren.Any(Function(f) f.Text.Contains("220343")), 60000)
     End Sub
 End Class

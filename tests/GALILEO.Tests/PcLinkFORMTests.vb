@@ -258,6 +258,15 @@ Public Class PcLinkFORMTests
             Assert.StartsWith("Date" & vbTab & "Time" & vbTab & "Pmax (W)", lines(2))
             Assert.True(lines.Length > 3)
             Assert.Contains("3.2", lines.Skip(3).Select(Function(l) l.Split(vbTab)(2)))
+            ' Power clicked again keeps one entry per statistics mode.
+            Dim modes = ui.Run(Function() f.StatModeCMB.Items.Count)
+            Click(ui, f.PowerCHBX)
+            Assert.Equal(modes, ui.Run(Function() f.StatModeCMB.Items.Count))
+            ' An emptied duration box counts as zero, on Reset and when the window closes.
+            ui.Run(Sub()
+                       f.StatSecTXT.Text = ""
+                       Press(f.ResetStatBTN)
+                   End Sub)
             Shut(ui)
         End Using
     End Sub
@@ -276,9 +285,13 @@ Public Class PcLinkFORMTests
             f.BeginInvoke(New Action(Sub() Press(f.SaveLogBTN)))
             ui.AnswerDialog(fileName:=file)
             ui.WaitFor(Function() f.SaveLogBTN.Text = "STOP" AndAlso f.LogSavingLBL.Visible)
+            ' A range switch that keeps the unit writes no second header.
+            Click(ui, f.Range100)
+            Click(ui, f.Range1)
             ' The timed log ends by itself.
             ui.WaitFor(Function() f.SaveLogBTN.Text = "SAVE...", 10000)
             Dim rows = IO.File.ReadAllLines(file).Skip(3).ToArray()
+            Assert.DoesNotContain(rows, Function(r) r.StartsWith("Date"))
             Assert.InRange(rows.Length, 4, 8)
             Assert.Equal("3.2", rows.Last().Split(vbTab)(2))
             ' View it.
@@ -362,6 +375,15 @@ Public Class PcLinkFORMTests
             Assert.Equal("0.7854", ui.Run(Function() f.BeamAreaTXT.Text))
             Assert.Equal("W/cm2", ui.Run(Function() n.MeasureUnitLBL.Text.Replace(vbCrLf, "")))
             WaitForReading(ui, 3.2 / 0.7854)
+            ' An area below 0.0001 cm2 keeps its digits instead of reading as zero.
+            ui.Run(Sub() f.BeamCircDiamTXT.Text = "0.05")
+            Assert.Equal("1.963E-05", ui.Run(Function() f.BeamAreaTXT.Text))
+            ' Typed as the user types it, ".", "0" and "0." are not refused.
+            For Each typed In {".", "0", "0.", "0.5"}
+                f.BeginInvoke(New Action(Sub() f.BeamCircDiamTXT.Text = typed))
+                Assert.False(ui.Run(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Modal AndAlso x.Visible)), typed)
+            Next
+            Assert.Equal("0.0020", ui.Run(Function() f.BeamAreaTXT.Text))
             Click(ui, f.BeamCircularCHBX)
             WaitForReading(ui, 3.2)
             Assert.Equal("W", ui.Run(Function() n.MeasureUnitLBL.Text))

@@ -428,6 +428,13 @@ Public Class PcPlugV2FormTests
             Enter(ui, edit.UserLambdaTXT3, "450")
             Click(ui, edit.UserLambdaBTN3)
             WaitForReading(ui, 12.5 * 0.275 / 0.575)
+            ' The table's last wavelength takes its own sensitivity, 0.700.
+            ClickLater(ui, w.SelectLambdaBTN)
+            OpenForm(ui, Function(f) f Is edit)
+            Click(ui, edit.EditUserLambdaBTN3)
+            Enter(ui, edit.UserLambdaTXT3, "1100")
+            Click(ui, edit.UserLambdaBTN3)
+            WaitForReading(ui, 12.5 * 0.7 / 0.575)
         End Using
     End Sub
 

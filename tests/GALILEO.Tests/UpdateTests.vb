@@ -37,6 +37,13 @@ Public Class UpdateTests
                 Dim f = CType(ui.Form, SWUpdaterForm)
                 Dim completed = 0
                 AddHandler f.DownloadComplete, Sub() completed += 1
+                ' With no server to ask, UPDATE! says so and can be pressed again.
+                GALILEO.My.MySettings.Default.UpdateServer = "http://127.0.0.1:" & FreePort()
+                ClickLater(ui, f.UpdateBTN)
+                ui.AnswerDialog(fileName:=Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".zip"))
+                ui.AnswerDialog(button:="OK")
+                Assert.True(ui.Run(Function() f.UpdateBTN.Enabled AndAlso Not f.Label5.Visible))
+                GALILEO.My.MySettings.Default.UpdateServer = server.Address
                 DownloadWith(ui, f)
                 Assert.True(Threading.SpinWait.SpinUntil(Function() completed = 1, 10000))
             End Using
