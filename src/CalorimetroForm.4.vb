@@ -812,6 +812,11 @@ Partial Public Class CalorimetroForm
 
     Private Sub BeamCircDiamTXT_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             Dim beamradius As Double = (CDbl(BeamCircDiamTXT.Text) / 2)
 
 
@@ -844,6 +849,11 @@ Partial Public Class CalorimetroForm
     End Sub
     Private Sub BeamRectLengthTXT_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BeamRectLengthTXT.TextChanged, BeamRectWidthTXT.TextChanged
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamRectWidthTXT.Text) Or Not IsNumeric(BeamRectLengthTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             Dim auxwidth As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
             Dim auxlength As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)

@@ -441,6 +441,11 @@ Partial Public Class MainForm
         Dim tmp_area As Double
 
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             tmp = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
 

@@ -657,6 +657,11 @@ Partial Public Class Plus2FORM
         Dim _area As Double
 
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             _radius = Double.Parse(CStr(CDbl(BeamCircDiamTXT.Text) / 2), NumberStyles.Any, CultureInfo.CurrentCulture)
             ' A zero value is an unfinished entry such as "0." and is not checked yet.
             If _radius = 0 Then
@@ -684,6 +689,11 @@ Partial Public Class Plus2FORM
         Dim _area As Double
 
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamRectWidthTXT.Text) Or Not IsNumeric(BeamRectLengthTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             _width = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
             _length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
             ' A zero value is an unfinished entry such as "0." and is not checked yet.

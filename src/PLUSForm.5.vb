@@ -213,6 +213,11 @@ Partial Public Class PLUSForm
 
     Private Sub BeamCircDiamTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
             ' A zero value is an unfinished entry such as "0." and is not checked yet.
             If BeamCircDiamTXTval = 0 Then
@@ -238,6 +243,11 @@ Partial Public Class PLUSForm
 
     Private Sub BeamRectLengthTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamRectWidthTXT.Text) Or Not IsNumeric(BeamRectLengthTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             Dim BeamRectWidthTXTval As Double = Double.Parse(BeamRectWidthTXT.Text, CultureInfo.InvariantCulture)
             Dim BeamRectLengthTXTval As Double = Double.Parse(BeamRectLengthTXT.Text, CultureInfo.InvariantCulture)
             ' A zero value is an unfinished entry such as "0." and is not checked yet.

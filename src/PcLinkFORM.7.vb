@@ -102,6 +102,11 @@ Partial Public Class PcLinkFORM
     'ALIGN AREA TEXT BOX DEPENDING ON CIRCULAR BEAM DIAMETER NEW INSERTED VALUE
     Private Sub BeamCircDiamTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) = False Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             'ALIGN AREA TEXTBOX DEPENDING ON BEAM DIAMETER INSERTED
             Dim CircBeamRadius As Double = Double.Parse(BeamCircDiamTXT.Text / 2, NumberStyles.Any, CultureInfo.CurrentCulture)   'mm
             ' A zero value is an unfinished entry such as "0." and is not checked yet.
@@ -132,6 +137,11 @@ Partial Public Class PcLinkFORM
     'ALIGN AREA TEXT BOX DEPENDING ON RECTANGULAR BEAM WIDTH AND LENGTH NEW INSERTED VALUE
     Private Sub BeamRectLengthTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
         If BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) = False And String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) = False Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamRectWidthTXT.Text) Or Not IsNumeric(BeamRectLengthTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             'ALIGN AREA TEXTBOX DEPENDING ON BEAM WIDTH AND LENGTH INSERTED
             Dim BeamWidth As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)      'mm
             Dim BeamLength As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)   'mm

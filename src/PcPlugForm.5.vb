@@ -989,6 +989,11 @@ Partial Public Class PcPlugForm
 
     Private Sub BeamCircDiamTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             Dim rad As Double = Double.Parse((BeamCircDiamTXT.Text) / 2, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
 
@@ -1026,6 +1031,11 @@ Partial Public Class PcPlugForm
     Private Sub BeamRectLengthTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
 
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamRectWidthTXT.Text) Or Not IsNumeric(BeamRectLengthTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             Dim w As Double = Double.Parse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
             Dim l As Double = Double.Parse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)

@@ -205,6 +205,11 @@ Partial Public Class PcPlugV2Form
 
     Private Sub BeamCircDiamTXT_TextChanged(sender As Object, e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamCircDiamTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
             Dim radious As Double = Double.Parse((BeamCircDiamTXT.Text / 2), System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
             ' A zero value is an unfinished entry such as "0." and is not checked yet.
             If radious = 0 Then
@@ -229,6 +234,11 @@ Partial Public Class PcPlugV2Form
 
     Private Sub BeamRectLengthTXT_TextChanged(sender As Object, e As System.EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            ' Text such as "." or "-" alone is an unfinished entry and is not read yet.
+            If Not IsNumeric(BeamRectWidthTXT.Text) Or Not IsNumeric(BeamRectLengthTXT.Text) Then
+                BeamAreaTXT.Clear()
+                Exit Sub
+            End If
 
             Dim lato1 As Double = Double.Parse(BeamRectWidthTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
             Dim lato2 As Double = Double.Parse(BeamRectLengthTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
