@@ -4,7 +4,7 @@ Imports System.Net
 Public Class SWUpdaterForm
     Public Event DownloadComplete() ' notifies the update state
 
-    Private _ActiveUploader As System.Net.WebClient ' download in progress, if any
+    Private _ActiveDownloader As System.Net.WebClient ' download in progress, if any
 
     ' update button click, allows user to compile informations for
     ' software upgrade
@@ -24,7 +24,7 @@ Public Class SWUpdaterForm
 
             If Not Me.SaveFileDialog1.FileName = "" Then
 
-                Dim _Uploader As New System.Net.WebClient
+                Dim _Downloader As New System.Net.WebClient
 
                 FileToDownload = Me.SaveFileDialog1.FileName
 
@@ -33,18 +33,18 @@ Public Class SWUpdaterForm
 
                 Try
                     ' gets the latest version in the cloud
-                    LatestVersion = _Uploader.DownloadString(url)
+                    LatestVersion = _Downloader.DownloadString(url)
 
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                     Exit Sub
                 End Try
 
-                AddHandler _Uploader.DownloadProgressChanged, AddressOf client_ProgressChanged
-                AddHandler _Uploader.DownloadFileCompleted, AddressOf client_DownloadCompleted
-                _ActiveUploader = _Uploader
+                AddHandler _Downloader.DownloadProgressChanged, AddressOf client_ProgressChanged
+                AddHandler _Downloader.DownloadFileCompleted, AddressOf client_DownloadCompleted
+                _ActiveDownloader = _Downloader
 
-                _Uploader.DownloadFileAsync(New Uri(LatestVersion), FileToDownload)
+                _Downloader.DownloadFileAsync(New Uri(LatestVersion), FileToDownload)
 
                 ' disable button when download started
                 Me.Label5.Visible = True
@@ -106,9 +106,9 @@ Public Class SWUpdaterForm
     ' closing the window, by Cancel or its title bar, stops a download still running
     Private Sub SWUpdaterForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
-        If _ActiveUploader IsNot Nothing Then
-            RemoveHandler _ActiveUploader.DownloadProgressChanged, AddressOf client_ProgressChanged
-            _ActiveUploader.CancelAsync()
+        If _ActiveDownloader IsNot Nothing Then
+            RemoveHandler _ActiveDownloader.DownloadProgressChanged, AddressOf client_ProgressChanged
+            _ActiveDownloader.CancelAsync()
         End If
 
     End Sub
