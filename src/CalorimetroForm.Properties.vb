@@ -282,9 +282,9 @@ Partial Public Class CalorimetroForm
         FT_Status = FT_Status Or FT_SetFlowControl(COMHandle, 0, 0, 0)
         ' Read timeout is 500 ms and write timeout is 100 ms.
         FT_Status = FT_Status Or FT_SetTimeouts(COMHandle, 500, 100)
-        ' A purge mask of 3 clears both the receive and transmit buffers, so stale bytes don't mix
-        ' into the first reply.
-        FT_Status = FT_Status Or FT_Purge(COMHandle, 3)
+        ' The purge clears both the receive and transmit buffers, so stale bytes don't mix into the
+        ' first reply.
+        FT_Status = FT_Status Or FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -600,7 +600,7 @@ Public Class Miniature
             FT_Status = FT_SetTimeouts(COM_Handle, 500, 100)
 
             ' Purge - Purge I/O Buffers
-            FT_Status = FT_Purge(COM_Handle, &H1 Or &H2)
+            FT_Status = FT_Purge(COM_Handle, FT_PURGE_RX Or FT_PURGE_TX)
             If FT_Status <> 0 Then
                 Return False
             End If
@@ -739,7 +739,7 @@ Public Class Miniature
             FT_Status = FT_SetTimeouts(COM_Handle, 500, 100)
 
             ' Purge - Purge I/O Buffers
-            FT_Status = FT_Purge(COM_Handle, &H1 Or &H2)
+            FT_Status = FT_Purge(COM_Handle, FT_PURGE_RX Or FT_PURGE_TX)
 
             If FT_Status <> 0 Then
                 Return False
@@ -829,7 +829,7 @@ Public Class Miniature
             FT_Status = FT_SetTimeouts(COM_Handle, 500, 100)
 
             ' Purge - Purge I/O Buffers
-            FT_Status = FT_Purge(COM_Handle, &H1 Or &H2)
+            FT_Status = FT_Purge(COM_Handle, FT_PURGE_RX Or FT_PURGE_TX)
             If FT_Status <> 0 Then
                 Return False
             End If
@@ -913,7 +913,7 @@ Public Class Miniature
             FT_Status = FT_SetTimeouts(COM_Handle, 500, 100)
 
             ' Purge - Purge I/O Buffers
-            FT_Status = FT_Purge(COM_Handle, &H1 Or &H2)
+            FT_Status = FT_Purge(COM_Handle, FT_PURGE_RX Or FT_PURGE_TX)
 
             If FT_Status <> 0 Then
                 Return False

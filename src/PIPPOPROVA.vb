@@ -38,7 +38,7 @@ Public Class PIPPOPROVA
         FT_Status = FT_SetDataCharacteristics(COMHandle, 8, 0, 0)
         FT_Status = FT_SetFlowControl(COMHandle, 0, 0, 0)
         FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
-        FT_Status = FT_Purge(COMHandle, 3) 'clean old string to rx and tx   
+        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX) 'clean old string to rx and tx   
         If FT_Status <> D2XX_Unit_NET.FT_OK Then
             MessageBox.Show("Critical Error in communication with sensor. GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()

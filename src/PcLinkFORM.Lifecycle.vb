@@ -36,7 +36,7 @@ Partial Public Class PcLinkFORM
         FT_Status = FT_Status Or FT_SetDataCharacteristics(Me.COMHandle, 8, 0, 0)
         FT_Status = FT_Status Or FT_SetFlowControl(Me.COMHandle, 0, 0, 0)
         FT_Status = FT_Status Or FT_SetTimeouts(Me.COMHandle, 500, 100)
-        FT_Status = FT_Status Or FT_Purge(Me.COMHandle, 3)
+        FT_Status = FT_Status Or FT_Purge(Me.COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> 0 Then
             MessageBox.Show("Critical Error in communication with sensor. " & "GALILEO will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)

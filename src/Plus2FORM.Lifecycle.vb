@@ -30,9 +30,9 @@ Partial Public Class Plus2FORM
         FT_Status = FT_Status Or FT_SetFlowControl(COMHandle, 0, 0, 0)
         ' Read timeout 500 ms, write timeout 100 ms.
         FT_Status = FT_Status Or FT_SetTimeouts(COMHandle, 500, 100)
-        ' Mask 3 purges both the receive (1) and transmit (2) buffers, so no stale bytes from an
-        ' earlier session precede the replies below.
-        FT_Status = FT_Status Or FT_Purge(COMHandle, 3)
+        ' Both the receive and transmit buffers are purged, so no stale bytes from an earlier
+        ' session precede the replies below.
+        FT_Status = FT_Status Or FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         'if there is any problem with comunication
         If FT_Status <> 0 Then
