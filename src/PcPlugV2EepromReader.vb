@@ -1,10 +1,10 @@
-Public Class PIPPOPROVA
+Public Class PcPlugV2EepromReader
     Private COMHandle As Integer = Nothing
-    Private EEPROMClass As PIPPOPROVACLASS
+    Private EEPROMClass As PcPlugV2EepromTable
     Private oldvalue As Integer = 0
 
     Private PcPlugV2EEPROM1 As PcPlugV2EEPROM
-    Private Sub PIPPOPROVA_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub PcPlugV2EepromReader_Load(sender As Object, e As EventArgs) Handles Me.Load
         OpenCommunicationPCPlugV2()
     End Sub
 
@@ -12,8 +12,8 @@ Public Class PIPPOPROVA
     ''' Shown is used instead of Load so the window is painted before the memory read starts, and
     ''' the handle from OpenCommunicationPCPlugV2 already exists.
     ''' </summary>
-    Private Sub PIPPOPROVA_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        Me.EEPROMClass = New PIPPOPROVACLASS
+    Private Sub PcPlugV2EepromReader_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        Me.EEPROMClass = New PcPlugV2EepromTable
         Me.PcPlugV2EEPROM1 = New PcPlugV2EEPROM(COMHandle)
         ' The handler is attached before Run so every UpdatePROG raised during the read reaches
         ' the progress bar.

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class PIPPOPROVA
+Partial Class PcPlugV2EepromReader
     Inherits System.Windows.Forms.Form
 
     'Form sovrascrive il metodo Dispose per pulire l'elenco dei componenti.
@@ -58,7 +58,7 @@ Partial Class PIPPOPROVA
         Me.Button1.Text = "Button1"
         Me.Button1.UseVisualStyleBackColor = True
         '
-        'PIPPOPROVA
+        'PcPlugV2EepromReader
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -66,7 +66,7 @@ Partial Class PIPPOPROVA
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.ReadingEEPROMProgBar)
         Me.Controls.Add(Me.ReadingEEPROMLBL)
-        Me.Name = "PIPPOPROVA"
+        Me.Name = "PcPlugV2EepromReader"
         Me.Text = "PIPPOPROVA"
         Me.ResumeLayout(False)
 

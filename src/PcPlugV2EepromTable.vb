@@ -2,7 +2,7 @@
 ''' Builds a three-column table of head parameters and shows it in the grid on EEPROMForm. Each row
 ''' holds a parameter code, an Italian description and the value formatted as text.
 ''' </summary>
-Public Class PIPPOPROVACLASS
+Public Class PcPlugV2EepromTable
     Public Event UpdatePROG()
     ''' <summary>
     ''' The table is an instance field, so rows and columns stay on it between calls.
