@@ -729,7 +729,7 @@ Partial Public Class CalorimetroForm
                 ' The diameter is halved and then converted from mm to cm by dividing by 10. For
                 ' example, a 2 mm diameter gives a 0.1 cm radius and an area of 0.0314 cm².
                 Dim Areaval As Double = (Math.PI * (circleauxradius / 10.0) * (circleauxradius / 10.0))
-                BeamAreaTXT.Text = If(Areaval < 0.0001, Areaval.ToString("G4"), Areaval.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(Areaval)
 
             End If
 
@@ -775,8 +775,7 @@ Partial Public Class CalorimetroForm
 
                 ' mm are converted to cm before multiplying. For example, 10 mm × 20 mm gives 1 cm
                 ' × 2 cm = 2.0000 cm².
-                Dim RectArea As Double = auxwidth / 10.0 * (auxlength / 10.0)
-                BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(auxwidth / 10.0 * (auxlength / 10.0))
             End If
 
             AreaDensity(True)
@@ -839,7 +838,7 @@ Partial Public Class CalorimetroForm
 
             Dim Areaval As Double = (Math.PI * (circleauxradius / 10.0) * (circleauxradius / 10.0))
 
-            BeamAreaTXT.Text = If(Areaval < 0.0001, Areaval.ToString("G4"), Areaval.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(Areaval)
 
         End If
 
@@ -869,8 +868,7 @@ Partial Public Class CalorimetroForm
                 BeamRectLengthTXT.Text = "2"
                 Exit Sub
             End If
-            Dim RectArea As Double = auxwidth / 10.0 * (auxlength / 10.0)
-            BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(auxwidth / 10.0 * (auxlength / 10.0))
 
         End If
         If BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then

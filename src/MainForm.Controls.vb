@@ -353,7 +353,7 @@ Partial Public Class MainForm
                 ' * 0.25 = 0.7854 cm².
                 tmp_area = Math.PI * (tmp / 10) * (tmp / 10)
 
-                BeamAreaTXT.Text = If(tmp_area < 0.0001, tmp_area.ToString("G4"), tmp_area.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(tmp_area)
             End If
 
             RaiseEvent AreaDensity(ActiveMdiChild, True)
@@ -400,7 +400,7 @@ Partial Public Class MainForm
 
                 ' Example: 20 mm by 5 mm gives 2 * 0.5 = 1.0000 cm².
                 mmtocm = waux / 10 * (laux / 10)
-                BeamAreaTXT.Text = If(mmtocm < 0.0001, mmtocm.ToString("G4"), mmtocm.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(mmtocm)
             End If
 
             RaiseEvent AreaDensity(ActiveMdiChild, True)
@@ -466,7 +466,7 @@ Partial Public Class MainForm
 
             tmp_area = Math.PI * (tmp / 10) * (tmp / 10)
 
-            BeamAreaTXT.Text = If(tmp_area < 0.0001, tmp_area.ToString("G4"), tmp_area.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(tmp_area)
         End If
 
         ' A cleared diameter also clears the area.
@@ -510,7 +510,7 @@ Partial Public Class MainForm
             End If
 
             mmtocm = waux / 10 * (laux / 10)
-            BeamAreaTXT.Text = If(mmtocm < 0.0001, mmtocm.ToString("G4"), mmtocm.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(mmtocm)
         End If
 
 

@@ -151,7 +151,7 @@ Partial Public Class PLUSForm
                 ' cm².
                 Dim BeamCircDiamTXTval As Double = Double.Parse(BeamCircDiamTXT.Text, CultureInfo.InvariantCulture) / 2
                 Dim BeamAreaTXTval As Double = PI * (BeamCircDiamTXTval / 10) * (BeamCircDiamTXTval / 10)
-                BeamAreaTXT.Text = If(BeamAreaTXTval < 0.0001, BeamAreaTXTval.ToString("G4"), BeamAreaTXTval.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(BeamAreaTXTval)
             End If
             AreaDensity(True)
         Else
@@ -182,8 +182,7 @@ Partial Public Class PLUSForm
             If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
                 Dim BeamRectWidthTXTval As Double = Double.Parse(BeamRectWidthTXT.Text, CultureInfo.InvariantCulture)
                 Dim BeamRectLengthTXTval As Double = Double.Parse(BeamRectLengthTXT.Text, CultureInfo.InvariantCulture)
-                Dim RectArea As Double = (BeamRectWidthTXTval / 10) * (BeamRectLengthTXTval / 10)
-                BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText((BeamRectWidthTXTval / 10) * (BeamRectLengthTXTval / 10))
             End If
             AreaDensity(True)
         Else
@@ -234,7 +233,7 @@ Partial Public Class PLUSForm
                 Return
             End If
             Dim BeamAreaTXTval As Double = PI * (BeamCircDiamTXTval / 10) * (BeamCircDiamTXTval / 10)
-            BeamAreaTXT.Text = If(BeamAreaTXTval < 0.0001, BeamAreaTXTval.ToString("G4"), BeamAreaTXTval.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(BeamAreaTXTval)
         End If
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             BeamAreaTXT.Clear()
@@ -266,7 +265,7 @@ Partial Public Class PLUSForm
             ' Both sides are converted from mm to cm. For example, 2 mm by 2 mm gives 0.2 × 0.2 =
             ' 0.04 cm².
             Dim BeamAreaTXTval As Double = (BeamRectWidthTXTval / 10) * (BeamRectLengthTXTval / 10)
-            BeamAreaTXT.Text = If(BeamAreaTXTval < 0.0001, BeamAreaTXTval.ToString("G4"), BeamAreaTXTval.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(BeamAreaTXTval)
         End If
         If BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
             BeamAreaTXT.Clear()

@@ -39,7 +39,7 @@ Partial Public Class PcLinkFORM
                 ' Dividing by 10 converts mm to cm. For example, diameter 10 mm gives radius 0.5
                 ' cm and an area of pi * 0.25 = 0.7854 cm2.
                 Dim Area As Double = Math.PI * (CircBeamRadius / 10) * (CircBeamRadius / 10)   ' cm2
-                BeamAreaTXT.Text = If(Area < 0.0001, Area.ToString("G4"), Area.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(Area)
             End If
             AreaDensity(True)   ' active area dendity unit of measure (/cm2)
         Else    ' If beamcircular is unchecked then inactive it!
@@ -75,7 +75,7 @@ Partial Public Class PcLinkFORM
                 ' Both sides are converted from mm to cm. For example, 5 mm x 4 mm gives 0.5 * 0.4
                 ' = 0.2000 cm2.
                 Dim Area As Double = (BeamWidth / 10) * (BeamLength / 10)  'cm2
-                BeamAreaTXT.Text = If(Area < 0.0001, Area.ToString("G4"), Area.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(Area)
             End If
             AreaDensity(True)   ' active area dendity unit of measure (/cm2)
         Else    ' If beamrect is unchecked then inactive it!
@@ -125,7 +125,7 @@ Partial Public Class PcLinkFORM
                 Exit Sub
             End If
             Dim Area As Double = Math.PI * (CircBeamRadius / 10) * (CircBeamRadius / 10)  'cm2
-            BeamAreaTXT.Text = If(Area < 0.0001, Area.ToString("G4"), Area.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(Area)
         End If
 
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) = True Then
@@ -159,7 +159,7 @@ Partial Public Class PcLinkFORM
                 Exit Sub
             End If
             Dim Area As Double = (BeamWidth / 10) * (BeamLength / 10)  'cm2
-            BeamAreaTXT.Text = If(Area < 0.0001, Area.ToString("G4"), Area.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(Area)
         End If
 
         If BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) = True Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) = True Then

@@ -905,7 +905,7 @@ Partial Public Class PcPlugForm
                 ' 0.7854 cm2.
                 Dim area2 As Double = (PI * ((rad / 10) * (rad / 10))) 'Math.PI * r^2
 
-                BeamAreaTXT.Text = If(area2 < 0.0001, area2.ToString("G4"), area2.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(area2)
 
             End If
 
@@ -951,7 +951,7 @@ Partial Public Class PcPlugForm
                 ' Width and length are in mm. 5 mm x 10 mm gives 0.5 cm x 1 cm = 0.5 cm2.
                 Dim area2 As Double = ((w / 10) * (l / 10))
 
-                BeamAreaTXT.Text = If(area2 < 0.0001, area2.ToString("G4"), area2.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(area2)
 
             End If
 
@@ -1017,7 +1017,7 @@ Partial Public Class PcPlugForm
 
             Dim area2 As Double = (PI * ((rad / 10) * (rad / 10))) 'Math.PI * r^2
 
-            BeamAreaTXT.Text = If(area2 < 0.0001, area2.ToString("G4"), area2.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(area2)
 
         End If
 
@@ -1057,7 +1057,7 @@ Partial Public Class PcPlugForm
 
             Dim area2 As Double = ((w / 10) * (l / 10))
 
-            BeamAreaTXT.Text = If(area2 < 0.0001, area2.ToString("G4"), area2.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(area2)
 
         End If
 

@@ -140,7 +140,7 @@ Partial Public Class PcPlugV2Form
                 ' For example, a 10 mm diameter gives a radius of 5 mm = 0.5 cm, so area = PI *
                 ' 0.5 * 0.5 = 0.7854 cm2.
                 Dim area1 As Double = (Math.PI) * (radious / 10) * (radious / 10) 'radious is in mm, I divide to have /cm^2 as unit measure
-                BeamAreaTXT.Text = If(area1 < 0.0001, area1.ToString("G4"), area1.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(area1)
             End If
             AreaDensity(True)
         Else
@@ -173,7 +173,7 @@ Partial Public Class PcPlugV2Form
                 Dim lato2 As Double = Double.Parse(BeamRectLengthTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
                 ' For example, width 20 mm and length 5 mm give 2.0 cm * 0.5 cm = 1.0000 cm2.
                 Dim area2 As Double = (lato1 / 10) * (lato2 / 10) 'lato1 & lato2 are in mm, I divide to have /cm^2 as unit measure
-                BeamAreaTXT.Text = If(area2 < 0.0001, area2.ToString("G4"), area2.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(area2)
 
             End If
             AreaDensity(True)
@@ -225,7 +225,7 @@ Partial Public Class PcPlugV2Form
             End If
 
             Dim area1 As Double = (Math.PI) * (radious / 10) * (radious / 10) 'radious is in mm, I divide to have /cm^2 as unit measure
-            BeamAreaTXT.Text = If(area1 < 0.0001, area1.ToString("G4"), area1.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(area1)
         End If
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             BeamAreaTXT.Clear()
@@ -258,7 +258,7 @@ Partial Public Class PcPlugV2Form
             End If
 
             Dim area2 As Double = (lato1 / 10) * (lato2 / 10) 'lato1 & lato2 are in mm, I divide to have /cm^2 as unit measure
-            BeamAreaTXT.Text = If(area2 < 0.0001, area2.ToString("G4"), area2.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(area2)
         End If
         If BeamRectCHBX.CheckState = CheckState.Checked And
             String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then

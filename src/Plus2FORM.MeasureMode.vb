@@ -590,7 +590,7 @@ Partial Public Class Plus2FORM
                 ' Diameter is in mm and the area in cm2, so the radius is divided by 10. A 2 mm
                 ' diameter gives r = 0.1 cm and pi * 0.01 = 0.0314 cm2.
                 _area = Math.PI * (_radius / 10) * (_radius / 10)
-                BeamAreaTXT.Text = If(_area < 0.0001, _area.ToString("G4"), _area.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(_area)
             End If
             AreaDensity(True)
         Else
@@ -626,7 +626,7 @@ Partial Public Class Plus2FORM
                 _length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
                 ' Sides are in mm. A 5 mm x 4 mm beam gives 0.5 * 0.4 = 0.2000 cm2.
                 _area = (_width / 10) * (_length / 10)
-                BeamAreaTXT.Text = If(_area < 0.0001, _area.ToString("G4"), _area.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(_area)
             End If
             AreaDensity(True)
         Else
@@ -676,7 +676,7 @@ Partial Public Class Plus2FORM
                 Exit Sub
             End If
             _area = Math.PI * (_radius / 10) * (_radius / 10)
-            BeamAreaTXT.Text = If(_area < 0.0001, _area.ToString("G4"), _area.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(_area)
         End If
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
             BeamAreaTXT.Clear()
@@ -709,7 +709,7 @@ Partial Public Class Plus2FORM
                 Exit Sub
             Else
                 _area = (_width / 10) * (_length / 10)
-                BeamAreaTXT.Text = If(_area < 0.0001, _area.ToString("G4"), _area.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(_area)
             End If
         End If
         If BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then

@@ -144,7 +144,7 @@ Partial Public Class Plus2FORMOLD
                 ' Example: diameter 10 mm gives radius 5 mm = 0.5 cm, so the area is pi * 0.25 =
                 ' 0.7854 cm2.
                 Dim BeamAREA As Double = Math.PI * (Radius / 10) * (Radius / 10) 'A= pi*R^2 (converting radius value of mm to cm)
-                BeamAreaTXT.Text = If(BeamAREA < 0.0001, BeamAREA.ToString("G4"), BeamAREA.ToString("#0.0000"))
+                BeamAreaTXT.Text = AreaText(BeamAREA)
             End If
             AreaDensity(True)
         Else
@@ -179,8 +179,7 @@ Partial Public Class Plus2FORMOLD
                 Dim Width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
                 Dim Lenght As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
                 ' Example: width 5 mm and length 4 mm give 0.5 cm * 0.4 cm = 0.2000 cm2.
-                Dim RectArea As Double = (Width / 10) * (Lenght / 10)
-                BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000")) 'Conversion from mm to cm with /10
+                BeamAreaTXT.Text = AreaText((Width / 10) * (Lenght / 10)) 'Conversion from mm to cm with /10
             End If
             AreaDensity(True)
         Else
@@ -233,8 +232,7 @@ Partial Public Class Plus2FORMOLD
                 Exit Sub
             End If
             Dim BeamAREA As Double = Math.PI * (Radius / 10) * (Radius / 10)
-            ' Areas below 0.0001 cm2 are written with significant digits so that they do not show as zero.
-            BeamAreaTXT.Text = If(BeamAREA < 0.0001, BeamAREA.ToString("G4"), BeamAREA.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText(BeamAREA)
 
         End If
         If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
@@ -269,8 +267,7 @@ Partial Public Class Plus2FORMOLD
                 BeamRectLengthTXT.Text = "2"
                 Exit Sub
             End If
-            Dim RectArea As Double = (Width / 10) * (Lenght / 10)
-            BeamAreaTXT.Text = If(RectArea < 0.0001, RectArea.ToString("G4"), RectArea.ToString("#0.0000"))
+            BeamAreaTXT.Text = AreaText((Width / 10) * (Lenght / 10))
         End If
         If (BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
             BeamAreaTXT.Clear()
