@@ -392,11 +392,11 @@ Partial Public Class CalorimetroForm
         'BARS
         If Termi = False Then
 
-            TableLayoutPanel1.ColumnStyles(2).Width = 0
+            TableLayoutPanel1.ColumnStyles(3).Width = 0
 
         Else
 
-            TableLayoutPanel1.ColumnStyles(2).Width = 75
+            TableLayoutPanel1.ColumnStyles(3).Width = 75
 
         End If
 

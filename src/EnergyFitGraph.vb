@@ -328,10 +328,10 @@ Public Class EnergyFitGraph
     End Sub
     Private Sub XMax_TXT_TextChanged(sender As Object, e As EventArgs) Handles XMax_TXT.TextChanged
         If String.IsNullOrWhiteSpace(XMax_TXT.Text) = False And String.IsNullOrWhiteSpace(XMin_TXT.Text) = False Then
-            ' Convert.ToInt16 throws OverflowException above 32767.
-            Dim xmin As Integer = Convert.ToInt16(XMin_TXT.Text)
-            Dim xmax As Integer = Convert.ToInt16(XMax_TXT.Text)
-            If xmax > xmin Then
+            ' A bound beyond Integer's range is not taken.
+            Dim xmin As Integer
+            Dim xmax As Integer
+            If Integer.TryParse(XMin_TXT.Text, xmin) AndAlso Integer.TryParse(XMax_TXT.Text, xmax) AndAlso xmax > xmin Then
                 If xmin < xmax Then
                     If charok = True Then
                         X_Max = xmax
@@ -356,6 +356,11 @@ Public Class EnergyFitGraph
             Try
                 Dim mymax As Double = (Double.Parse(YMax_TXTBX.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
                 Dim mymin As Double = (Double.Parse(YMin_TXTBX.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture))
+                ' A range wholly below the current one takes its minimum first, as the setters ask.
+                If mymax <= YMinVisualD Then
+                    YMinRealD = mymin / MulFactor
+                    YMinVisualD = mymin
+                End If
                 YMaxRealD = mymax / MulFactor
                 YMinRealD = mymin / MulFactor
                 YMaxVisualD(MulFactor) = mymax
@@ -400,12 +405,15 @@ Public Class EnergyFitGraph
         Else
             YMax_TXTBX.Enabled = True
             YMin_TXTBX.Enabled = True
-            ' Leaving autosize re-applies whatever the boxes hold. An empty box throws
-            ' FormatException.
-            YMinRealD = (Double.Parse(YMin_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)) / MulFactor
-            YMaxRealD = (Double.Parse(YMax_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)) / MulFactor
-            YMaxVisualD(MulFactor) = Double.Parse(YMax_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)
-            YMinVisualD = Double.Parse(YMin_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)
+            ' Leaving autosize re-applies whatever the boxes hold. A box that is empty or not a
+            ' number leaves the range as it is.
+            Try
+                YMinRealD = (Double.Parse(YMin_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)) / MulFactor
+                YMaxRealD = (Double.Parse(YMax_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)) / MulFactor
+                YMaxVisualD(MulFactor) = Double.Parse(YMax_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)
+                YMinVisualD = Double.Parse(YMin_TXTBX.Text, System.Globalization.CultureInfo.CurrentCulture)
+            Catch ex As FormatException
+            End Try
         End If
     End Sub
     ''' <summary>

@@ -452,11 +452,14 @@ Public Class Graph
                         'Calculates MAX and/or MIN values of Y axis
                         Dim tmaxarray As DataPoint = newseries.Points.FindMaxByValue("Y1", 1)
                         Dim tmaxarray2 As DataPoint = newseries.Points.FindMinByValue("Y1", 1)
+                        ' The plotted points stay as they are: the range is worked out on copies.
+                        Dim ymaxvalue As Double = tmaxarray.YValues(0)
+                        Dim yminvalue As Double = tmaxarray2.YValues(0)
 
                         'Sets the minimum range
-                        If tmaxarray.YValues(0) < 0.1 Then
-                            tmaxarray.YValues(0) = 0.5
-                            tmaxarray2.YValues(0) = -0.5
+                        If ymaxvalue < 0.1 Then
+                            ymaxvalue = 0.5
+                            yminvalue = -0.5
 
                         End If
 
@@ -464,8 +467,8 @@ Public Class Graph
                         ' 5 give an axis from 22 to 4.5. The maximum is set first, so a range
                         ' moving wholly above the old one is not rejected by the guard in
                         ' YMinRealD.
-                        YMaxRealD = tmaxarray.YValues(0) + tmaxarray.YValues(0) * 0.1
-                        YMinRealD = tmaxarray2.YValues(0) - Math.Abs(tmaxarray2.YValues(0) * 0.1)
+                        YMaxRealD = ymaxvalue + ymaxvalue * 0.1
+                        YMinRealD = yminvalue - Math.Abs(yminvalue * 0.1)
 
 
                         YMaxVisualD(MulFactor) = YMaxRealD * MulFactor
@@ -598,8 +601,8 @@ Public Class Graph
 
 
                 ' Scrolling starts only once the axis maximum falls behind the latest time plus
-                ' 20% of XInterval. After that, both ends move by samplerate milliseconds on every
-                ' call.
+                ' 20% of XInterval. After that, both ends move with each kept point by the
+                ' samplerate + 5 ms that the point's time moves.
                 If SCROLLING_CHBX.CheckState = CheckState.Checked And IsZoomed = False Then
                     If StartScrolling = False Then
                         Dim starttime As DateTime = GraphTimeCont.AddSeconds(XInterval * 0.2) 'Modificato 22/7/2013
@@ -608,10 +611,10 @@ Public Class Graph
                             StartScrolling = True
                         End If
 
-                    Else
-                        Chart1.ChartAreas(0).AxisX.Maximum = DateTime.FromOADate(Chart1.ChartAreas(0).AxisX.Maximum).AddMilliseconds(samplerate).ToOADate
+                    ElseIf modulo = 0 Then
+                        Chart1.ChartAreas(0).AxisX.Maximum = DateTime.FromOADate(Chart1.ChartAreas(0).AxisX.Maximum).AddMilliseconds(samplerate + 5).ToOADate
 
-                        Chart1.ChartAreas(0).AxisX.Minimum = DateTime.FromOADate(Chart1.ChartAreas(0).AxisX.Minimum).AddMilliseconds(samplerate).ToOADate
+                        Chart1.ChartAreas(0).AxisX.Minimum = DateTime.FromOADate(Chart1.ChartAreas(0).AxisX.Minimum).AddMilliseconds(samplerate + 5).ToOADate
                         SetLabelsX()
 
                     End If
@@ -1024,7 +1027,12 @@ Public Class Graph
 
                 ' The real limits are set before the visual ones because SetLabels reads
                 ' AxisY.Minimum and Maximum to build the label text. A box that fails TryParse
-                ' counts as 0.
+                ' counts as 0. A range wholly below the current one takes its minimum first, as the
+                ' setters ask.
+                If tempymax <= YMinVisualD Then
+                    YMinRealD = tempymin / MulFactor
+                    YMinVisualD = tempymin
+                End If
                 YMaxRealD = tempymax / MulFactor
                 YMinRealD = tempymin / MulFactor
 
@@ -1131,12 +1139,15 @@ Public Class Graph
             YMax_TXTBX.Enabled = True
             YMin_TXTBX.Enabled = True
 
-            ' Double.Parse throws when a box is empty or not a number in the current culture.
-            YMinRealD = Double.Parse(YMin_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / MulFactor
-            YMaxRealD = Double.Parse(YMax_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / MulFactor
+            ' A box that is empty or not a number in the current culture leaves the range as it is.
+            Try
+                YMinRealD = Double.Parse(YMin_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / MulFactor
+                YMaxRealD = Double.Parse(YMax_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / MulFactor
 
-            YMaxVisualD(MulFactor) = Double.Parse(YMax_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
-            YMinVisualD = Double.Parse(YMin_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                YMaxVisualD(MulFactor) = Double.Parse(YMax_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                YMinVisualD = Double.Parse(YMin_TXTBX.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            Catch ex As FormatException
+            End Try
 
         End If
 

@@ -363,9 +363,9 @@ Public Class LoadDataLogForm
             Else
                 TheoricDate1 = timeofselection1
             End If
-            ' IndexOf needs an exact DateTime match down to the tick and returns -1 when no
-            ' recorded time equals the computed one
-            Dim StartSelectionInList As Integer = AcquisitionDate.IndexOf(TheoricDate1)
+            ' the points are plotted evenly at the average rate, so the index is the time from the
+            ' first sample over that rate, and Count past the last sample
+            Dim StartSelectionInList As Integer = CInt(Math.Min(SamplesList.Count, TheoricDate1.Subtract(AcquisitionDate(0)).TotalSeconds / acquisitionrate))
 
             'once we found the date in the list, the value of its same index is the position of the cursor
             Dim dateofselection2 As DateTime = DateTime.FromOADate(Segment2)
@@ -385,15 +385,14 @@ Public Class LoadDataLogForm
                 CursorEndPosLBL.Text = dateofselection2.ToString("T")
             End If
 
-            Dim EndSelectionInList As Integer = AcquisitionDate.IndexOf(TheoricDate2)
+            Dim EndSelectionInList As Integer = CInt(Math.Min(SamplesList.Count, TheoricDate2.Subtract(AcquisitionDate(0)).TotalSeconds / acquisitionrate))
 
-            ' a missing index becomes Count, one past the last sample, so a selection end with no
-            ' match runs to the end of the data
+            ' an index of -1 becomes Count, one past the last sample
             If EndSelectionInList = -1 Then
                 EndSelectionInList = SamplesList.Count
             End If
 
-            ' if both ends are missing both become Count and the range below is empty
+            ' if both are -1 both become Count and the range below is empty
             If StartSelectionInList = -1 Then
                 StartSelectionInList = SamplesList.Count
             End If
@@ -541,12 +540,12 @@ Public Class LoadDataLogForm
 
     Private Sub SetNumber()
         If Not (String.IsNullOrEmpty(YMax_TXT.Text)) And Not (String.IsNullOrEmpty(YMin_TXT.Text)) Then
-            Dim YMax As Double = Double.Parse(YMax_TXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
-            Dim YMin As Double = Double.Parse(YMin_TXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            Dim YMax As Double
+            Dim YMin As Double
 
-            ' the new range is applied only when max is above min; otherwise the typed text stays
-            ' and the axis is unchanged
-            If YMax > YMin Then
+            ' the new range is applied only when both boxes hold a number and max is above min;
+            ' otherwise the typed text stays and the axis is unchanged
+            If Double.TryParse(YMax_TXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, YMax) AndAlso Double.TryParse(YMin_TXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, YMin) AndAlso YMax > YMin Then
                 Chart1.ChartAreas(0).AxisY.Maximum = YMax
                 Chart1.ChartAreas(0).AxisY.Minimum = YMin
                 Call SetLabels()

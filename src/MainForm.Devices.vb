@@ -15,7 +15,7 @@ Partial Public Class MainForm
         'Sets a Flag variable to Kill all active threads
         DevicecheckingThreadFlag = False
         ' Join waits until the polling loop sees the cleared flag. That takes up to one 500 ms
-        ' sleep plus a scan, or longer while a NewDevice call is running.
+        ' sleep plus a scan; the loop stops waiting for a NewDevice call once the flag is cleared.
         If DeviceCheckingThread IsNot Nothing Then
             If DeviceCheckingThread.IsAlive Then
                 DeviceCheckingThread.Join()
@@ -184,8 +184,9 @@ Partial Public Class MainForm
                 NumDevicesConnected_BU = NumDevicesConnected_BU + 1
                 Thread.Sleep(50)
                 ' Each try waits 50 ms, so 300 tries give 300*50/1000 = 15 s. The counter is
-                ' declared outside the For loop and is not reset for each device.
-                If NumDevicesConnected_BU = 300 Then '300*50/1000=15s and exit
+                ' declared outside the For loop and is not reset for each device, so once it has
+                ' passed 300 a later device gets one try.
+                If NumDevicesConnected_BU >= 300 Then '300*50/1000=15s and exit
                     Exit Do
                 End If
             Loop
@@ -237,10 +238,14 @@ Partial Public Class MainForm
                     ' Capped so that NewDevice walks at most indices 0 to 7.
                     NumDevicesConnected = 8
                 End If
-                ' Invoke runs NewDevice on the UI thread and blocks this thread until it returns.
+                ' NewDevice runs on the UI thread and this thread waits until it returns, or until
+                ' the form closes: a blocking Invoke would deadlock with the Join in FormClosing.
                 ' NewDevice sleeps at least 4 s per device index, and the window does not repaint
                 ' during that time.
-                Me.Invoke(New Delegate_NoParams(Sub() NewDevice()))
+                Dim Added As IAsyncResult = Me.BeginInvoke(New Delegate_NoParams(Sub() NewDevice()))
+                Do Until Added.IsCompleted Or Not DevicecheckingThreadFlag
+                    Thread.Sleep(50)
+                Loop
             End If
 
             'Check every 0.5s for device number change
@@ -261,10 +266,12 @@ Partial Public Class MainForm
             FT_Status = FT_GetDeviceString(I, str, FT_OPEN_BY_DESCRIPTION Or FT_LIST_BY_INDEX)
             If str.Chars(0) = " " Then
                 ' A leading space means the buffer has not been filled with a description yet.
-                ' This retries every 4 s with no limit until one arrives.
-                Do While str.Chars(0) = " "
+                ' This retries every 4 s, four times, about the 15 s the start-up scan waits.
+                Dim Tries As Integer = 0
+                Do While str.Chars(0) = " " And Tries < 4
                     FT_Status = FT_GetDeviceString(I, str, FT_OPEN_BY_DESCRIPTION Or FT_LIST_BY_INDEX)
                     Thread.Sleep(4000)
+                    Tries += 1
                 Loop
             End If
 
@@ -287,8 +294,8 @@ Partial Public Class MainForm
     Private Sub LaunchMiniature(ByVal Description As String, ByVal index As Integer)
         Dim seriaLNumber As String = Space(16)
 
-        ' Only "Plus2" and "PC-Plug" devices are added to DevicesList. Any other description is
-        ' ignored.
+        ' Only "Plus2" and "PC-Plug" devices are added to DevicesList, each serial once. Any other
+        ' description is ignored.
         Select Case Description
             Case "Plus2"
                 seriaLNumber = Space(16)
@@ -301,7 +308,7 @@ Partial Public Class MainForm
                 Device.Description = Description
                 Device.Serial = seriaLNumber
 
-                DevicesList.Add(Device)
+                If Not DevicesList.Exists(Function(d) d.Serial = seriaLNumber) Then DevicesList.Add(Device)
                 Application.DoEvents()
             Case "PC-Plug"
                 seriaLNumber = Space(16)
@@ -312,7 +319,7 @@ Partial Public Class MainForm
                 Device.Description = Description
                 Device.Serial = seriaLNumber
 
-                DevicesList.Add(Device)
+                If Not DevicesList.Exists(Function(d) d.Serial = seriaLNumber) Then DevicesList.Add(Device)
             Case Else
         End Select
     End Sub

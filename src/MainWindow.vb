@@ -209,12 +209,13 @@ Public Class MainWindow
 
                 ' Polls the description until the driver fills the space-padded buffer with text.
                 ' Each try waits 50 ms and the loop stops at 300 tries, about 15 seconds.
-                ' LocalCounter is shared by all devices in the scan.
+                ' LocalCounter is shared by all devices in the scan, so once it has passed 300 a
+                ' later device gets one try.
                 Do Until Not (String.IsNullOrWhiteSpace(Strname))
                     D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetDeviceString(DeviceCounter, Strname, &H40000002)
                     LocalCounter = LocalCounter + 1
                     System.Threading.Thread.Sleep(50)
-                    If LocalCounter = 300 Then
+                    If LocalCounter >= 300 Then
                         Exit Do
                     End If
                 Loop
@@ -321,9 +322,14 @@ Public Class MainWindow
             End If
 
             If FTDI_Devices > FTDI_Devices_Old Then
-                ' Invoke runs NewDevice on the UI thread, because it creates controls, and blocks
-                ' this poller until it returns, so the same increase is not handled twice.
-                Me.Invoke(Sub() NewDevice())
+                ' NewDevice runs on the UI thread, because it creates controls, and this poller
+                ' waits until it returns, so the same increase is not handled twice. It stops
+                ' waiting once the form closes: a blocking Invoke would deadlock with the Join in
+                ' FormClosing.
+                Dim Added As IAsyncResult = Me.BeginInvoke(Sub() NewDevice())
+                Do Until Added.IsCompleted Or Not DevicecheckingThreadFlag
+                    Thread.Sleep(50)
+                Loop
             End If
 
             Thread.Sleep(500)            'wait for 500 ms
@@ -341,9 +347,9 @@ Public Class MainWindow
     Private LPDeviceAddedDescription As String
 
     ''' <summary>
-    ''' Scans from index 0 and takes the first device whose description is read before LocalCounter
-    ''' reaches 50 and that has no Miniature yet. Setting DeviceCounter past the end then stops the
-    ''' scan.
+    ''' Scans from index 0 and takes the first Symedor device whose description is read before
+    ''' LocalCounter reaches 50 and that has no Miniature yet. Setting DeviceCounter past the end
+    ''' then stops the scan.
     ''' </summary>
     Private Sub NewDevice()
 
@@ -351,6 +357,7 @@ Public Class MainWindow
         Dim Serial As String = Space(16)
         Dim LocalCounter As Integer = 0
         Dim FusedID As Boolean = True
+        Dim NewSymedorDevice As Boolean = False
 
         For DeviceCounter As Integer = 0 To FTDI_Devices - 1
 
@@ -359,7 +366,7 @@ Public Class MainWindow
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetDeviceString(DeviceCounter, Strname, &H40000002)
                 LocalCounter = LocalCounter + 1
                 System.Threading.Thread.Sleep(50)
-                If LocalCounter = 50 Then
+                If LocalCounter >= 50 Then
                     FusedID = True
                     Exit Do
                 Else
@@ -377,13 +384,15 @@ Public Class MainWindow
                 Serial = Space(16)
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetDeviceString(DeviceCounter, Serial, &H40000001)
                 Serial = Microsoft.VisualBasic.Left(Serial, InStr(1, Serial, ControlChars.NullChar) - 1)
-                If TableMiniatures.Controls.OfType(Of Miniature).Any(Function(m) m.SerialBoard = Serial) Then Continue For
+                ' A board that is not a Symedor device, or that has its Miniature, is not the new one.
+                If SymedorDevicesArray.IndexOf(Strname) = -1 OrElse TableMiniatures.Controls.OfType(Of Miniature).Any(Function(m) m.SerialBoard = Serial) Then Continue For
 
                 'Check if it is a Symedor device
                 If SymedorDevicesArray.IndexOf(Strname) <> -1 Then
 
                     'Symedor Device connected
                     SymedorDevices += 1
+                    NewSymedorDevice = True
                     '----------------------------
 
 
@@ -427,14 +436,17 @@ Public Class MainWindow
                 LayoutMdi(MdiLayout.Cascade)
             End If
 
-            Plus2Miniature1 = New Miniature(LPDeviceAddedIndex, LPDeviceAddedDescription)
+            ' Only a recognised board gets a Miniature; any other new board is counted and left.
+            If NewSymedorDevice Then
+                Plus2Miniature1 = New Miniature(LPDeviceAddedIndex, LPDeviceAddedDescription)
 
 
-            '----------------------------------------------------------
+                '----------------------------------------------------------
 
-            AddHandler Plus2Miniature1.MiniatureDied, AddressOf MiniatureHasDied
-            TableMiniatures.Controls.Add(Plus2Miniature1)
-            Application.DoEvents()
+                AddHandler Plus2Miniature1.MiniatureDied, AddressOf MiniatureHasDied
+                TableMiniatures.Controls.Add(Plus2Miniature1)
+                Application.DoEvents()
+            End If
             ' Raises the baseline by one per call, so if two devices are plugged in at once, the
             ' next poll still sees an increase and calls NewDevice again.
             FTDI_Devices_Old += 1

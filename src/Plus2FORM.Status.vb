@@ -140,11 +140,20 @@ Partial Public Class Plus2FORM
         Dim comando As String
 
         comando = "*STATUS:"
+        ' An earlier reply still queued would be read as this one.
+        D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Purge(COMHandle, FT_PURGE_RX)
         D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHandle, comando, Len(comando), ip)
 
-        ' The 50 ms wait lets the reply arrive before the waiting byte count is read into qp.
-        Thread.Sleep(50)
-        D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetQueueStatus(COMHandle, qp)
+        ' The waiting byte count is read into qp every 50 ms until the seven characters that the
+        ' reply needs below have come, for at most 1 s. A reply still short leaves the status as
+        ' it was.
+        Dim waited As Integer = 0
+        Do
+            Thread.Sleep(50)
+            D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetQueueStatus(COMHandle, qp)
+            waited += 50
+        Loop Until qp >= 7 Or waited >= 1000
+        If qp < 7 Then Exit Sub
 
 
         ' The buffer is sized to the qp bytes waiting, so only what has already arrived is read.

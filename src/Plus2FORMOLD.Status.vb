@@ -34,11 +34,18 @@ Partial Public Class Plus2FORMOLD
         Dim ReadMasterString As String
         Dim ReadBytes As Integer = 0
         Dim MyPort As Integer = COMHandle
+        ' An earlier reply still queued would be read as this one.
+        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX)
         FT_Status = FT_Write_String(MyPort, "*STATUS:", 8, i)
-        ' Only bytes queued after this 50 ms wait are read. A later reply is left in the queue for
-        ' the next call.
-        Thread.Sleep(50)
-        FT_Status = FT_GetQueueStatus(COMHandle, NumByteAvailable)
+        ' The queued bytes are counted every 50 ms until the seven characters that the reply needs
+        ' below have come, for at most 1 s. A reply still short leaves the status as it was.
+        Dim waited As Integer = 0
+        Do
+            Thread.Sleep(50)
+            FT_Status = FT_GetQueueStatus(COMHandle, NumByteAvailable)
+            waited += 50
+        Loop Until NumByteAvailable >= 7 Or waited >= 1000
+        If NumByteAvailable < 7 Then Exit Sub
         ' The buffer is sized to exactly the number of queued bytes.
         ReadMasterString = Space(NumByteAvailable)
         FT_Status = FT_Read_String(COMHandle, ReadMasterString, NumByteAvailable, ReadBytes)

@@ -37,8 +37,9 @@ Public Class CalorimetroFormTests
         IO.File.WriteAllText(_devices, If(measures Is Nothing, "", Head & ";" & measures & Environment.NewLine))
     End Sub
 
-    ''' <summary>Opens the window as StartForm does and waits until it measures.</summary>
-    Private Function Open(Optional measures As String = Normal) As UiThread
+    ''' <summary>Opens the window as StartForm does and waits until it measures, or (measuring False)
+    ''' until it shows its open-cover notice.</summary>
+    Private Function Open(Optional measures As String = Normal, Optional measuring As Boolean = True) As UiThread
         Plug(measures)
         ' The simulation takes a devices file up once it is 0.1 s old, and looks at most every 0.2 s.
         Threading.Thread.Sleep(400)
@@ -49,6 +50,10 @@ Public Class CalorimetroFormTests
                                    Return f
                                End Function, 30000)
         _opened.Add(ui)
+        If Not measuring Then
+            ui.WaitFor(Function() CoverNotice(ui).Visible, 20000)
+            Return ui
+        End If
         ui.WaitFor(Function() Window(ui).MainTabCTRL.Enabled AndAlso Number(ui).NumericValueLBL.Text <> "0.000", 20000)
         Return ui
     End Function
@@ -119,6 +124,15 @@ Public Class CalorimetroFormTests
         ui.WaitFor(Function() Part(Of NumberForGraph)(ui).NumValueLBL.Text = "2.500")
         ui.Run(Sub() UiThread.Fire(f.NeedleCHKBX, "OnClick"))
         ui.WaitFor(Function() Part(Of NeedleGraph)(ui).Visible AndAlso Part(Of NeedleGraph)(ui)(1) = 2.5)
+    End Sub
+
+    <Fact> Public Sub D1_HeadWithoutThermistorHidesOnlyTheThermometerColumn()
+        ' The cover is read through the thermistor, so this window waits with its open-cover notice.
+        Dim ui = Open(Normal & ";TERMI=0", measuring:=False)
+        ui.Run(Sub()
+                   Assert.Equal(0.0F, Window(ui).TableLayoutPanel1.ColumnStyles(3).Width)
+                   Assert.True(Window(ui).TableLayoutPanel1.GetColumnWidths()(2) > 0)
+               End Sub)
     End Sub
 
     <Fact> Public Sub D1_OverflowAndCoolHeadAlarmsHideTheReading()

@@ -4,8 +4,9 @@ Imports System.Windows.Forms.DataVisualization.Charting
 ''' <summary>L1-L6: the log viewer on a file in the format DataLogging writes.</summary>
 Public Class LoadDataLogFormTests
 
-    ''' <summary>A power log of 1 sample a second: values 1 .. count, in W.</summary>
-    Friend Shared Function WriteLog(count As Integer) As String
+    ''' <summary>A power log of 1 sample a second: values 1 .. count, in W. From sample lateAt on, the
+    ''' samples come one second later.</summary>
+    Friend Shared Function WriteLog(count As Integer, Optional lateAt As Integer = 0) As String
         Dim path = IO.Path.GetTempFileName()
         Dim start As New Date(2026, 12, 15, 10, 0, 0)
         Using w As New StreamWriter(path)
@@ -13,7 +14,7 @@ Public Class LoadDataLogFormTests
             w.WriteLine("W3000" & vbTab & "123456" & vbTab & "1064")
             w.WriteLine("Date" & vbTab & "Time" & vbTab & "Power (W)" & vbTab & "Temp (°C)" & vbTab & "Gain" & vbTab & "Limit" & vbTab & "Alarms")
             For i = 1 To count
-                Dim t = start.AddSeconds(i - 1)
+                Dim t = start.AddSeconds(i - 1 + If(lateAt > 0 AndAlso i >= lateAt, 1, 0))
                 w.WriteLine(t.ToString("D") & vbTab & t.ToString("HH:mm:ss") & vbTab & i.ToString("#0.00") & vbTab & "25.0" & vbTab & "x1" & vbTab & "" & vbTab & "")
             Next
         End Using
@@ -59,7 +60,8 @@ Public Class LoadDataLogFormTests
     End Sub
 
     <Fact> Public Sub L2_L3_DraggedRangeGivesItsStatisticsAndZoomsAndBack()
-        Using ui = Open(WriteLog(61))
+        ' One sample a second late: the points are spaced at the average rate, no whole second.
+        Using ui = Open(WriteLog(61, lateAt:=10))
             Dim f = CType(ui.Form, LoadDataLogForm)
             Drag(ui, f.Chart1, 0.3, 0.6)
             ui.Run(Sub()
@@ -95,6 +97,10 @@ Public Class LoadDataLogFormTests
                        Assert.Equal(-5.0, f.Chart1.ChartAreas(0).AxisY.Minimum)
                        ' A maximum under the minimum is not taken.
                        f.YMax_TXT.Text = "-10"
+                       UiThread.Fire(f.YMin_TXT, "OnLostFocus")
+                       Assert.Equal(20.0, f.Chart1.ChartAreas(0).AxisY.Maximum)
+                       ' Nor is a box that holds no number, such as a lone minus sign.
+                       f.YMax_TXT.Text = "-"
                        UiThread.Fire(f.YMin_TXT, "OnLostFocus")
                        Assert.Equal(20.0, f.Chart1.ChartAreas(0).AxisY.Maximum)
                    End Sub)

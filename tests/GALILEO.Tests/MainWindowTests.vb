@@ -119,7 +119,9 @@ Public Class MainWindowTests
         Dim seen = Ui.Run(Function() minis.Select(Function(m) m.ModelLBL.Text.Trim() & " " & m.SerialHeadLBL.Text & " " & (m.HeadPicture.Image IsNot Nothing)).ToArray())
         Assert.Equal({"W3000 210417 True", "PD50 190815 True", "W200 180042 True", "NO HEAD NO HEAD False"}, seen)
         ' Hot plug: one more line in the devices file (a Plus2 without head, which opens no window
-        ' yet), one more Miniature, for that board.
+        ' yet), one more Miniature, for that board. A board of the same chip that is no sensor,
+        ' plugged in before it, gets none.
+        S.PlugMore("FT232R USB UART;A9000001")
         S.PlugMore("Plus2;P2A00099;HEADN=A40;SERNU=230099;KEFUN=9;EPROM=66;POWER=12;HEAD=0")
         Ui.WaitFor(Function() Miniatures().Length = minis.Length + 1, 60000)
         Assert.Equal("P2A00099 NO HEAD", Ui.Run(Function() Miniatures().Last().SerialBoard & " " & Miniatures().Last().ModelLBL.Text))
@@ -197,5 +199,28 @@ Public Class MainWindowOtherFamiliesTests
         ' A PCPlug_V2 without head waits; a head fitted opens its window.
         S.Plug(IO.File.ReadAllText(S.DevicesFile).Replace(HeadlessV2, HeadlessV2.Replace("HEAD=0", "HEAD=1")))
         Ui.WaitFor(Function() CType(Ui.Form, MainWindow).MdiChildren.Any(Function(f) f.Text.Contains("220343")), 60000)
+    End Sub
+End Class
+
+''' <summary>M1's hot plug as the shell closes: a sensor plugged in just before the close.</summary>
+Public Class MainWindowCloseTests
+
+    Private NotInheritable Class OneSensorShell
+        Inherits MainWindowTests.Shell
+        Public Sub New()
+            MyBase.New("Plus2;P2A00061;HEADN=A40;SERNU=230061;KEFUN=9;EPROM=66;POWER=12;HEAD=0")
+        End Sub
+    End Class
+
+    <Fact> Public Sub M1_ShellClosesWhileAPluggedSensorWaitsForItsMiniature()
+        Dim s As New OneSensorShell()
+        s.PlugMore("Plus2;P2A00062;HEADN=A40;SERNU=230062;KEFUN=9;EPROM=66;POWER=12;HEAD=0")
+        ' The shell's thread is held until the poller has seen the new board and asked for its
+        ' Miniature, then the shell is closed.
+        Dim closing = Task.Run(Sub() s.Ui.Run(Sub()
+                                                   Thread.Sleep(1500)
+                                                   s.Ui.Form.Close()
+                                               End Sub))
+        Assert.True(closing.Wait(20000), "the shell did not close")
     End Sub
 End Class

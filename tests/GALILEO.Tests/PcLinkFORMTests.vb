@@ -528,6 +528,36 @@ Public Class PcLinkFORMTests
                    End Sub)
             Assert.Equal(10.0, ui.Run(Function() (Date.FromOADate(area.AxisX.Maximum) - Date.FromOADate(area.AxisX.Minimum)).TotalSeconds), 3)
             Assert.Equal(Tuple.Create(2.0, 40.0), ui.Run(Function() Tuple.Create(area.AxisY.Minimum, area.AxisY.Maximum)))
+            ' A range wholly below takes both ends; leaving autosize with a box that holds no number
+            ' keeps the range.
+            ui.Run(Sub()
+                       g.YMin_TXTBX.Text = "-20"
+                       UiThread.TypeEnter(g.YMax_TXTBX, "-5")
+                       g.AutosizeCHBX.Checked = True
+                       g.YMin_TXTBX.Text = "-"
+                       g.AutosizeCHBX.Checked = False
+                   End Sub)
+            Assert.Equal(Tuple.Create(-20.0, -5.0), ui.Run(Function() Tuple.Create(area.AxisY.Minimum, area.AxisY.Maximum)))
+            ' Scrolling: the window moves as the points' time does, so it keeps its lead on the newest.
+            ui.Run(Sub() UiThread.Fire(g.SCROLLING_CHBX, "OnClick"))
+            Dim start = ui.Run(Function() area.AxisX.Minimum)
+            ui.WaitFor(Function() area.AxisX.Minimum > start, 20000)
+            Dim lead = Function() ui.Run(Function() (Date.FromOADate(area.AxisX.Maximum) - Date.FromOADate(data.Points.Last().XValue)).TotalMilliseconds)
+            Dim before = lead()
+            Threading.Thread.Sleep(6000)
+            Assert.InRange(lead() - before, -20.0, 20.0)
+            ' Readings under 0.1 W: autosize shows -0.5 to 0.5 plus its margin, the points stay as read.
+            Plug("POWER=0.02;TEMP=26.1")
+            ui.WaitFor(Function() data.Points.Last().YValues(0) < 0.1)
+            ui.Run(Sub()
+                       g.AutosizeCHBX.Checked = True
+                       g.ResetGraphBTN.PerformClick()
+                   End Sub)
+            ui.WaitFor(Function() data.Points.Count >= 5)
+            ui.Run(Sub()
+                       Assert.Equal(0.55, area.AxisY.Maximum, 6)
+                       Assert.DoesNotContain(data.Points, Function(p) Math.Abs(p.YValues(0)) = 0.5)
+                   End Sub)
             ' Password 1607 offers the temperature axis.
             Dim pw = ui.Run(Function() GALILEO.My.MyProject.Forms.EEPROM_PW)
             f.BeginInvoke(New Action(Sub() Press(f.EEPROMBTN)))
@@ -564,8 +594,20 @@ Public Class PcLinkFORMTests
                        g.XMax_TXT.Text = "30"
                    End Sub)
             Assert.Equal(Tuple.Create(1.0, 8.0, 2.0, 30.0), ui.Run(Function() Tuple.Create(area.AxisY.Minimum, area.AxisY.Maximum, area.AxisX.Minimum, area.AxisX.Maximum)))
-            ' Autosize: 20% above the highest column.
+            ' A range wholly below takes both ends; an X bound above 32767 is taken.
+            ui.Run(Sub()
+                       g.YMin_TXTBX.Text = "-20"
+                       UiThread.TypeEnter(g.YMax_TXTBX, "-5")
+                       g.XMax_TXT.Text = "40000"
+                   End Sub)
+            Assert.Equal(Tuple.Create(-20.0, -5.0, 40000.0), ui.Run(Function() Tuple.Create(area.AxisY.Minimum, area.AxisY.Maximum, area.AxisX.Maximum)))
+            ' Autosize: 20% above the highest column; leaving it with a box that holds no number keeps it.
             ui.Run(Sub() g.AutosizeCHBX.Checked = True)
+            Assert.Equal(1.8, ui.Run(Function() area.AxisY.Maximum), 2)
+            ui.Run(Sub()
+                       g.YMin_TXTBX.Text = "-"
+                       g.AutosizeCHBX.Checked = False
+                   End Sub)
             Assert.Equal(1.8, ui.Run(Function() area.AxisY.Maximum), 2)
             ' A reset leaves only the starting (0, 0) point.
             ui.Run(Sub()
