@@ -384,8 +384,7 @@ Public Class MainWindow
                 Serial = Space(16)
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_GetDeviceString(DeviceCounter, Serial, &H40000001)
                 Serial = Microsoft.VisualBasic.Left(Serial, InStr(1, Serial, ControlChars.NullChar) - 1)
-                ' A board that is not a Symedor device, or that has its Miniature, is not the new one.
-                If SymedorDevicesArray.IndexOf(Strname) = -1 OrElse TableMiniatures.Controls.OfType(Of Miniature).Any(Function(m) m.SerialBoard = Serial) Then Continue For
+                If TableMiniatures.Controls.OfType(Of Miniature).Any(Function(m) m.SerialBoard = Serial) Then Continue For
 
                 'Check if it is a Symedor device
                 If SymedorDevicesArray.IndexOf(Strname) <> -1 Then
@@ -408,6 +407,9 @@ Public Class MainWindow
 
                     LPDevicesFoundList.Add(LPDevicesFound)
 
+                Else
+                    ' A board that is not a Symedor device is not the new one either: the scan goes on.
+                    Continue For
                 End If
 
                 'End the for cycle with this loop
