@@ -240,8 +240,9 @@ Public Class DisplayNumber
         Dim SlideWidth As Integer = NumericSlide.Width
         Dim XStart As Integer = NumericSlide.Location.X
         ' Pixels per unit. For example, width 1000 over 0 to 50 gives 20, so a limit of 30 lands
-        ' at XStart + 600. Labels that do not parse, or that are equal, make this throw out to the
-        ' caller.
+        ' at XStart + 600. Labels that do not parse make this throw out to the caller; equal labels
+        ' leave the markers where they are.
+        If MaxSlide = MinSlide Then Exit Sub
         Dim relfactor As Double = SlideWidth / (MaxSlide - MinSlide)
         ProcessMaxLine.X1 = CInt(XStart + (_processmax - _slideminlabel) * relfactor)
         ProcessMaxLine.X2 = ProcessMaxLine.X1

@@ -575,12 +575,12 @@ Public Class Graph
                         Chart1.ChartAreas(0).AxisX.Maximum = DateTime.FromOADate(Chart1.ChartAreas(0).AxisX.Maximum).AddSeconds(axistimespan.TotalSeconds * 0.5).ToOADate
 
                         ' Windows longer than one day switch to date labels and move the minimum
-                        ' to one day before now.
+                        ' to one day before the latest sample.
                         If axistimespan.TotalSeconds > 86400 Then
                             XlabelsFormat = "d"
                             Chart1.ChartAreas(0).AxisX.Title = "Time [date]"
 
-                            Chart1.ChartAreas(0).AxisX.Minimum = DateTime.Now.AddDays(-1).ToOADate
+                            Chart1.ChartAreas(0).AxisX.Minimum = GraphTimeCont.AddDays(-1).ToOADate
                         ElseIf axistimespan.TotalSeconds <= 86400 And axistimespan.TotalSeconds >= 3600 Then
 
                             XlabelsFormat = "H:mm"

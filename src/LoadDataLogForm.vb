@@ -86,7 +86,7 @@ Public Class LoadDataLogForm
             DateLBL.Text = data(0)
             TimeLBL.Text = data(1)
             ' the decimals of the first sample set the display precision for all values; "12.345"
-            ' gives "#0.000". More than four decimals match no case and leave precision empty
+            ' gives "#0.000". Four or more decimals give "#0.0000"
             Dim punto As Integer = data(2).IndexOfAny({"."c, ","c})
 
             If punto = -1 Then
@@ -99,7 +99,7 @@ Public Class LoadDataLogForm
                         precision = "#0.00"
                     Case 3
                         precision = "#0.000"
-                    Case 4
+                    Case Is >= 4
                         precision = "#0.0000"
                 End Select
             End If
@@ -110,9 +110,9 @@ Public Class LoadDataLogForm
 
             Dim Total As String = data(1)
             Dim ParsingType As String
-            ' a "." at index 2, as in "15.29.30", selects the dotted time format; the format found
+            ' a ".", as in "15.29.30" or "9.29.30", selects the dotted time format; the format found
             ' here is reused for every row
-            If Total.Chars(2) = "." Then
+            If Total.Contains(".") Then
                 ParsingType = "H.mm.ss"
             Else
                 ParsingType = "H:mm:ss"
@@ -168,15 +168,14 @@ Public Class LoadDataLogForm
             Chart1.ChartAreas(0).AxisX.Title = "Time [sec]"
         End If
 
-        ' average seconds between samples; 10 samples over 90 s give 10 s. With a single sample
-        ' this is 0 / 0
-        acquisitionrate = TotalAqqTime.TotalSeconds / (SamplesList.Count - 1)
+        ' average seconds between samples; 10 samples over 90 s give 10 s. A single sample gives 0
+        acquisitionrate = TotalAqqTime.TotalSeconds / Math.Max(1, SamplesList.Count - 1)
 
         'converts the total acquisition time according to acquisitions rate
         Dim hoursrate As Integer = CInt(Math.Truncate(acquisitionrate / 3600))
         Dim minutesrate As Integer = CInt(Math.Truncate((acquisitionrate - hoursrate * 3600) / 60))
-        ' secondsrate is the whole rate, not what is left after hours and minutes
-        Dim secondsrate As Single = CSng(acquisitionrate)
+        ' secondsrate is what is left after hours and minutes; 75 s gives 1 min and 15 s
+        Dim secondsrate As Single = CSng(acquisitionrate - hoursrate * 3600 - minutesrate * 60)
 
         If hoursrate = 0 Then
             If minutesrate = 0 Then

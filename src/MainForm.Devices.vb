@@ -111,7 +111,7 @@ Partial Public Class MainForm
             Exit Sub
         End Try
 
-        If ActualVersion < LatestVersion Then
+        If IsNewerVersion(ActualVersion, LatestVersion) Then
             ' Invoke makes the update form be shown from the UI thread.
             Me.Invoke(New Delegate_NoParams(Sub() SWUpdateFormShow()))
         Else
@@ -120,14 +120,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SWUpdateFormShow()
+        ' A closed updater is disposed; a new one is made for the next check.
+        If SWUpdateForm Is Nothing OrElse SWUpdateForm.IsDisposed Then
+            SWUpdateForm = New SWUpdaterForm()
+        End If
         SWUpdateForm.ActualVersionLBL.Text = ActualVersion
         SWUpdateForm.Label3.Text = LatestVersion
         Control.CheckForIllegalCrossThreadCalls = False
         Application.DoEvents()
 
-        If SWUpdateForm Is Nothing Then
-            SWUpdateForm = New SWUpdaterForm()
-        End If
         SWUpdateForm.Show()
     End Sub
 
@@ -153,7 +154,7 @@ Partial Public Class MainForm
             Exit Sub
         End Try
 
-        If ActualVersion < LatestVersion Then
+        If IsNewerVersion(ActualVersion, LatestVersion) Then
             Me.Invoke(New Delegate_NoParams(Sub() SWUpdateFormShow()))
         Else
             MessageBox.Show("The current version is the most recent version. No updates available", "UPDATES INFORMATION", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -240,8 +241,8 @@ Partial Public Class MainForm
                 End If
                 ' NewDevice runs on the UI thread and this thread waits until it returns, or until
                 ' the form closes: a blocking Invoke would deadlock with the Join in FormClosing.
-                ' NewDevice sleeps at least 4 s per device index, and the window does not repaint
-                ' during that time.
+                ' NewDevice waits 4 s for each board whose description is not there yet, and the
+                ' window does not repaint during that time.
                 Dim Added As IAsyncResult = Me.BeginInvoke(New Delegate_NoParams(Sub() NewDevice()))
                 Do Until Added.IsCompleted Or Not DevicecheckingThreadFlag
                     Thread.Sleep(50)
@@ -262,7 +263,8 @@ Partial Public Class MainForm
         For I As Integer = 0 To NumDevicesConnected - 1
             str = Space(64)
             FT_Status = FT_GetDeviceString(I, str, FT_OPEN_BY_DESCRIPTION Or FT_LIST_BY_INDEX)
-            Thread.Sleep(4000)
+            ' Only a board whose description is not there yet is given 4 s.
+            If str.Chars(0) = " " Then Thread.Sleep(4000)
             FT_Status = FT_GetDeviceString(I, str, FT_OPEN_BY_DESCRIPTION Or FT_LIST_BY_INDEX)
             If str.Chars(0) = " " Then
                 ' A leading space means the buffer has not been filled with a description yet.
@@ -396,14 +398,14 @@ Partial Public Class MainForm
 
 
     ''' <summary>
-    ''' Convert.ToInt16 throws FormatException on an empty box and OverflowException above 32767.
+    ''' An empty box counts as zero; Convert.ToInt16 throws OverflowException above 32767.
     ''' Example: 0 h, 75 min, 150 s becomes 1 h, 17 min, 30 s, and StatDuration = 3600 + 1020 + 30 =
     ''' 4650.
     ''' </summary>
     Private Sub CalcStatDuration()
-        Dim sec As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim min As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim hours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        Dim sec As Integer = If(String.IsNullOrWhiteSpace(StatSecTXT.Text), 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim min As Integer = If(String.IsNullOrWhiteSpace(StatMinTXT.Text), 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim hours As Integer = If(String.IsNullOrWhiteSpace(StatHoursTXT.Text), 0, Convert.ToInt16(StatHoursTXT.Text))
 
         ' Only values above 60 are carried over. A value of exactly 60 stays in its box and still
         ' counts in the total.

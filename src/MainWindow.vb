@@ -541,8 +541,7 @@ Public Class MainWindow
 
         '--------------------------------------------------------------
         Try
-            ' The downloaded text is compared as it is, as a string, character by character. A
-            ' trailing newline in the file takes part in the comparison.
+            ' The downloaded text is compared as a version, part by part; see IsNewerVersion.
             LatestVersion = LatestSW.DownloadString(myFile)
         Catch ex As Exception
 
@@ -551,7 +550,7 @@ Public Class MainWindow
         End Try
         '-------------------------------------------------------------
 
-        If ActualVersion < LatestVersion Then
+        If IsNewerVersion(ActualVersion, LatestVersion) Then
             Me.Invoke(Sub() SWUpdateFormShow())
         Else
             CheckForUpdateThread.Abort()
@@ -612,7 +611,7 @@ Public Class MainWindow
         End Try
         '-------------------------------------------------------------
 
-        If CurrentVersion < LatestVersion Then
+        If IsNewerVersion(CurrentVersion, LatestVersion) Then
             'The latest version is available
             '-------------------------------------------------
 

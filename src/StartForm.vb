@@ -1474,7 +1474,7 @@ Public Class StartForm
             Return False
         End Try
 
-        If ActualVersion < LatestVersion Then
+        If IsNewerVersion(ActualVersion, LatestVersion) Then
             Return True
 
         Else

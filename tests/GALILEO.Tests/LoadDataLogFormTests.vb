@@ -4,9 +4,9 @@ Imports System.Windows.Forms.DataVisualization.Charting
 ''' <summary>L1-L6: the log viewer on a file in the format DataLogging writes.</summary>
 Public Class LoadDataLogFormTests
 
-    ''' <summary>A power log of 1 sample a second: values 1 .. count, in W. From sample lateAt on, the
+    ''' <summary>A power log of 1 sample every given seconds: values 1 .. count, in W. From sample lateAt on, the
     ''' samples come one second later.</summary>
-    Friend Shared Function WriteLog(count As Integer, Optional lateAt As Integer = 0) As String
+    Friend Shared Function WriteLog(count As Integer, Optional lateAt As Integer = 0, Optional seconds As Integer = 1, Optional valueFormat As String = "#0.00") As String
         Dim path = IO.Path.GetTempFileName()
         Dim start As New Date(2026, 12, 15, 10, 0, 0)
         Using w As New StreamWriter(path)
@@ -14,8 +14,8 @@ Public Class LoadDataLogFormTests
             w.WriteLine("W3000" & vbTab & "123456" & vbTab & "1064")
             w.WriteLine("Date" & vbTab & "Time" & vbTab & "Power (W)" & vbTab & "Temp (°C)" & vbTab & "Gain" & vbTab & "Limit" & vbTab & "Alarms")
             For i = 1 To count
-                Dim t = start.AddSeconds(i - 1 + If(lateAt > 0 AndAlso i >= lateAt, 1, 0))
-                w.WriteLine(t.ToString("D") & vbTab & t.ToString("HH:mm:ss") & vbTab & i.ToString("#0.00") & vbTab & "25.0" & vbTab & "x1" & vbTab & "" & vbTab & "")
+                Dim t = start.AddSeconds((i - 1) * seconds + If(lateAt > 0 AndAlso i >= lateAt, 1, 0))
+                w.WriteLine(t.ToString("D") & vbTab & t.ToString("HH:mm:ss") & vbTab & i.ToString(valueFormat) & vbTab & "25.0" & vbTab & "x1" & vbTab & "" & vbTab & "")
             Next
         End Using
         Return path
@@ -56,6 +56,18 @@ Public Class LoadDataLogFormTests
                        Assert.Equal(" 1.00s", f.SampleRateLBL.Text)
                        Assert.Equal("10.0sec", f.TotalAcqTimeLBL.Text)
                    End Sub)
+        End Using
+        ' A single sample has no interval.
+        Using ui = Open(WriteLog(1))
+            Assert.Equal("1", ui.Run(Function() CType(ui.Form, LoadDataLogForm).NumSamplesLBL.Text))
+        End Using
+        ' 75 s between samples is 1 min 15 s; five decimals keep the mean's decimals; a dotted time
+        ' with a one-digit hour is read.
+        Dim path = WriteLog(2, seconds:=75, valueFormat:="#0.00000")
+        File.WriteAllText(path, File.ReadAllText(path).Replace(vbTab & "10:", vbTab & "9:").Replace(":", "."))
+        Using ui = Open(path)
+            Dim f = CType(ui.Form, LoadDataLogForm)
+            Assert.Equal(Tuple.Create("9.00.00", "01min : 15.00sec", "1.50000"), ui.Run(Function() Tuple.Create(f.TimeLBL.Text, f.SampleRateLBL.Text, f.AverageLBL.Text)))
         End Using
     End Sub
 

@@ -558,6 +558,18 @@ Public Class PcLinkFORMTests
                        Assert.Equal(0.55, area.AxisY.Maximum, 6)
                        Assert.DoesNotContain(data.Points, Function(p) Math.Abs(p.YValues(0)) = 0.5)
                    End Sub)
+            ' Auto-size X past a day of points: the axis stays the right way round.
+            ui.Run(Sub()
+                       UiThread.Fire(g.AUTOSIZING_CHBX, "OnClick")
+                       g.AcquisitionRate = 99000
+                       g.ResetGraphBTN.PerformClick()
+                       For i = 1 To 5000
+                           g.Sample = 1
+                           Assert.True(area.AxisX.Minimum < area.AxisX.Maximum)
+                           If area.AxisX.Maximum - area.AxisX.Minimum > 2 Then Exit For
+                       Next
+                       Assert.True(area.AxisX.Maximum - area.AxisX.Minimum > 2)
+                   End Sub)
             ' Password 1607 offers the temperature axis.
             Dim pw = ui.Run(Function() GALILEO.My.MyProject.Forms.EEPROM_PW)
             f.BeginInvoke(New Action(Sub() Press(f.EEPROMBTN)))
@@ -662,6 +674,10 @@ Public Class PcLinkFORMTests
                                                UiThread.Fire(d.EditableMinSlideLBL, "OnKeyPress", New KeyPressEventArgs("-"c))
                                            End Sub))
             Assert.Contains("not a number", ui.AnswerDialog(button:="OK"))
+            ' Both ends equal: the process limits still switch on.
+            ui.Run(Sub() UiThread.TypeEnter(d.EditableMinSlideLBL, "25"))
+            Click(ui, Window(ui).SetLimitsCHBX)
+            ui.WaitFor(Function() d.ProcessMaxLine.Visible)
             Shut(ui)
         End Using
     End Sub

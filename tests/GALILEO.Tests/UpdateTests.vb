@@ -146,10 +146,13 @@ Public Class UpdateTests
         Dim server = StartServer(same)
         Try
             Using ui = OpenStart(dontCheck:=True)
-                File.WriteAllText(Path.Combine(same, "Version.txt"), ui.Run(Function() ui.Form.ProductVersion))
                 Dim info = OpenAbout(ui)
-                ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
-                Assert.Contains("No updates available", ui.AnswerDialog(button:="OK", title:="UPDATES INFORMATION"))
+                ' The same version, also as a file that ends with a new line.
+                For Each ending In {"", vbCrLf}
+                    File.WriteAllText(Path.Combine(same, "Version.txt"), ui.Run(Function() ui.Form.ProductVersion) & ending)
+                    ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
+                    Assert.Contains("No updates available", ui.AnswerDialog(button:="OK", title:="UPDATES INFORMATION"))
+                Next
                 ' With no server to ask, the check finds no update either.
                 GALILEO.My.MySettings.Default.UpdateServer = "http://127.0.0.1:" & FreePort()
                 ui.Form.BeginInvoke(New Action(Sub() info.CheckNowUpdatesBTN.PerformClick()))
