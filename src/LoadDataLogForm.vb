@@ -363,8 +363,9 @@ Public Class LoadDataLogForm
                 TheoricDate1 = timeofselection1
             End If
             ' the points are plotted evenly at the average rate, so the index is the time from the
-            ' first sample over that rate, and Count past the last sample
-            Dim StartSelectionInList As Integer = CInt(Math.Min(SamplesList.Count, TheoricDate1.Subtract(AcquisitionDate(0)).TotalSeconds / acquisitionrate))
+            ' first sample over that rate, and Count past the last sample; a rate of 0 (one sample, or
+            ' all in one second) gives 0
+            Dim StartSelectionInList As Integer = CInt(Math.Min(SamplesList.Count, If(acquisitionrate > 0, TheoricDate1.Subtract(AcquisitionDate(0)).TotalSeconds / acquisitionrate, 0)))
 
             'once we found the date in the list, the value of its same index is the position of the cursor
             Dim dateofselection2 As DateTime = DateTime.FromOADate(Segment2)
@@ -384,7 +385,7 @@ Public Class LoadDataLogForm
                 CursorEndPosLBL.Text = dateofselection2.ToString("T")
             End If
 
-            Dim EndSelectionInList As Integer = CInt(Math.Min(SamplesList.Count, TheoricDate2.Subtract(AcquisitionDate(0)).TotalSeconds / acquisitionrate))
+            Dim EndSelectionInList As Integer = CInt(Math.Min(SamplesList.Count, If(acquisitionrate > 0, TheoricDate2.Subtract(AcquisitionDate(0)).TotalSeconds / acquisitionrate, 0)))
 
             ' an index of -1 becomes Count, one past the last sample
             If EndSelectionInList = -1 Then

@@ -57,9 +57,11 @@ Public Class LoadDataLogFormTests
                        Assert.Equal("10.0sec", f.TotalAcqTimeLBL.Text)
                    End Sub)
         End Using
-        ' A single sample has no interval.
+        ' A single sample has no interval; a range dragged over it selects nothing.
         Using ui = Open(WriteLog(1))
-            Assert.Equal("1", ui.Run(Function() CType(ui.Form, LoadDataLogForm).NumSamplesLBL.Text))
+            Dim f = CType(ui.Form, LoadDataLogForm)
+            Drag(ui, f.Chart1, 0.5, 0)
+            Assert.Equal("1", ui.Run(Function() f.NumSamplesLBL.Text))
         End Using
         ' 75 s between samples is 1 min 15 s; five decimals keep the mean's decimals; a dotted time
         ' with a one-digit hour is read.
